@@ -102,7 +102,7 @@ namespace Autodesk.Revit.DB
         internal ParameterSet(List<Parameter> list) { this.list = list; }
         public int Size { get { return list.Count; } }
         public bool IsEmpty { get { return list.Count == 0; } }
-        public IEnumerator<Parameter> GetEnumerator() { return list.GetEnumerator(); }
+        public IEnumerator<Parameter> GetEnumerator() { return new ParameterSetIterator(list); }
         System.Collections.IEnumerator System.Collections.IEnumerable.GetEnumerator() { return list.GetEnumerator(); }
     }
 
