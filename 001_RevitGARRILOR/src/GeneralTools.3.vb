@@ -357,7 +357,7 @@ Partial Public Class GeneralTools
             Return FeetInput / 0.3048
 
         ElseIf MyUnitType = DisplayUnitType.DUT_DECIMAL_FEET Then
-            Return FeetInput / 12
+            Return FeetInput
 
 
         ElseIf MyUnitType = DisplayUnitType.DUT_FEET_FRACTIONAL_INCHES Then
