@@ -98,11 +98,18 @@ namespace Autodesk.Revit.UI
         protected RibbonItemData(string name, string text) { Name = name; Text = text; }
         public string Name { get; }
         public string Text { get; set; }
+        public string ToolTip { get; set; }
+        public ContextualHelp ContextualHelp { get; private set; }
+        public void SetContextualHelp(ContextualHelp help) { ContextualHelp = help; }
     }
 
     public abstract class ButtonData : RibbonItemData
     {
         protected ButtonData(string name, string text) : base(name, text) { }
+        // Kept as object: a field of a WPF type would stop the class from loading where WPF is missing.
+        object image, largeImage;
+        public ImageSource Image { get { return (ImageSource)image; } set { image = value; } }
+        public ImageSource LargeImage { get { return (ImageSource)largeImage; } set { largeImage = value; } }
     }
 
     public class PushButtonData : ButtonData
@@ -127,16 +134,16 @@ namespace Autodesk.Revit.UI
         public RibbonItemData Data { get; }
         public string Name { get { return Data.Name; } }
         public string ItemText { get { return Data.Text; } }
-        public string ToolTip { get; set; }
-        public ContextualHelp ContextualHelp { get; private set; }
-        public void SetContextualHelp(ContextualHelp help) { ContextualHelp = help; }
+        public string ToolTip { get { return Data.ToolTip; } set { Data.ToolTip = value; } }
+        public ContextualHelp ContextualHelp { get { return Data.ContextualHelp; } }
+        public void SetContextualHelp(ContextualHelp help) { Data.SetContextualHelp(help); }
     }
 
     public class RibbonButton : RibbonItem
     {
-        internal RibbonButton(RibbonItemData data) : base(data) { }
-        public ImageSource Image { get; set; }
-        public ImageSource LargeImage { get; set; }
+        internal RibbonButton(ButtonData data) : base(data) { }
+        public ImageSource Image { get { return ((ButtonData)Data).Image; } set { ((ButtonData)Data).Image = value; } }
+        public ImageSource LargeImage { get { return ((ButtonData)Data).LargeImage; } set { ((ButtonData)Data).LargeImage = value; } }
     }
 
     public class PushButton : RibbonButton
