@@ -125,6 +125,7 @@ namespace Autodesk.Revit.DB
         public TransactionStatus Commit()
         {
             if (status != TransactionStatus.Started) throw new InvalidOperationException("The transaction has not been started.");
+            UpdaterRegistry.Committing(doc, doc.openSnapshot);
             doc.openTransaction = null;
             doc.openSnapshot = null;
             status = TransactionStatus.Committed;

@@ -32,6 +32,9 @@ namespace StandIn
             doc.IsModified = false;
             app.Documents.Insert(doc);
             if (app.ActiveDocument == null) app.ActiveDocument = doc;
+            // A link type with model="file.xml" brings that model file in as the open linked document.
+            foreach (var link in doc.AllElements.OfType<RevitLinkType>().Where(l => l.Attr("model") != null).ToList())
+                Load(System.IO.Path.Combine(System.IO.Path.GetDirectoryName(System.IO.Path.GetFullPath(path)), link.Attr("model")), app);
             return doc;
         }
 

@@ -43,6 +43,7 @@ namespace Autodesk.Revit.UI.Selection
                 foreach (var id in doc.SelectedIds) { var e = doc.GetElement(id); if (e != null) set.Insert(e); }
                 return set;
             }
+            set { doc.SelectedIds.Clear(); doc.SelectedIds.AddRange(value.Select(e => e.Id)); }
         }
         public ICollection<ElementId> GetElementIds() { return doc.SelectedIds.ToList(); }
         public void SetElementIds(ICollection<ElementId> ids) { doc.SelectedIds.Clear(); doc.SelectedIds.AddRange(ids); }
@@ -74,6 +75,7 @@ namespace Autodesk.Revit.UI.Selection
             if (e == null || (filter != null && !filter.AllowElement(e)))
                 throw new System.InvalidOperationException("The scripted pick " + (string)pick.Attribute("id") + " is not an element this pick allows.");
             var r = new Reference(e);
+            if (pick.Attribute("linked") != null) r.LinkedElementId = new ElementId((int)pick.Attribute("linked"));
             if (pick.Attribute("xyz") != null) r.GlobalPoint = ParseXYZ((string)pick.Attribute("xyz"));
             return r;
         }
