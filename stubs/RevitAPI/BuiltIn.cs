@@ -152,8 +152,8 @@ namespace Autodesk.Revit.DB
             var hit = Names.FirstOrDefault(n => n.Value == name);
             return hit.Value == null ? new Category(BuiltInCategory.INVALID, name) : Get(hit.Key);
         }
-        public Category get_Item(BuiltInCategory bic) { return Get(bic); }
-        public Category get_Item(string name) { var c = Find(name); return c.BuiltInCategory == BuiltInCategory.INVALID ? null : c; }
+        public Category this[BuiltInCategory bic] { get { var c = Get(bic); c.doc = doc; return c; } }
+        public Category this[string name] { get { var c = Find(name); c.doc = doc; return c.BuiltInCategory == BuiltInCategory.INVALID ? null : c; } }
         public int Size { get { return Names.Count; } }
         public IEnumerator<Category> GetEnumerator() { return Names.Keys.Select(Get).GetEnumerator(); }
         IEnumerator IEnumerable.GetEnumerator() { return GetEnumerator(); }

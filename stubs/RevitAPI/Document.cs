@@ -100,7 +100,7 @@ namespace Autodesk.Revit.DB
     {
         readonly Document doc;
         internal Settings(Document doc) { this.doc = doc; }
-        public Categories Categories { get { return new Categories(); } }
+        public Categories Categories { get { return new Categories { doc = doc }; } }
     }
 
     public enum TransactionStatus { Uninitialized, Started, RolledBack, Committed, Pending, Error, Proceed }
