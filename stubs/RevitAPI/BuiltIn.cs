@@ -14,7 +14,7 @@ namespace Autodesk.Revit.DB
         OST_Levels = -2000002,
         OST_Sheets = -2000003,
         OST_MEPSpaces = -2000004,
-        OST_RvtLinks = -2000005,
+        OST_RvtLinks = -2001352, // Revit's number: Create3DViews names the category by it
         OST_Windows = -2000006,
         OST_Doors = -2000007,
         OST_VolumeOfInterest = -2000008,

@@ -54,6 +54,11 @@ Public Class AddInsTests
         Assert.Equal("-10,-10,12 50,30,24", Box("Level 2_Section Box_"))
     End Sub
 
+    <Fact> Public Sub AllLevelsTakesALinkedModelsExtents()
+        Run(Plan(extra:=<element id="50" class="RevitLinkInstance" name="Site.rvt" category="OST_RvtLinks" point="0,0,0"><box min="-5,-6,0" max="70,80,30"/></element>), "Create3DViews")
+        Assert.Equal("-5,-6,0 70,80,12", Box("Level 1_Section Box_"))
+    End Sub
+
     <Fact> Public Sub CurrentLevelEndsHalfAFootBelowTheNextLevel()
         Run(Plan(), "Create3DViews", "LevelOnly")
         Assert.Equal("-10,-10,0 50,30,11.5", Box("Level 1_Section Box_"))
