@@ -171,6 +171,8 @@ Partial Public Class PLink
             For Each em In ElementMaps
                 OrigElementMaps.Add(em)
             Next
+            OrigMatchElementRules.Clear()
+            OrigMatchElementRules.AddRange(MatchElementRules)
 
             'When the linked parameter file writes out save the file date here.
             'This way if a colleague opens the project, the program will know

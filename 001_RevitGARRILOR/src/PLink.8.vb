@@ -608,6 +608,8 @@ Partial Public Class PLink
         OrigParameterMaps.Clear()
         AllElementMaps.Clear()
         OrigElementMaps.Clear()
+        AllMatchElementRules.Clear()
+        OrigMatchElementRules.Clear()
         Dim MapLists As List(Of Object)
         Dim PLinkFilePath As String = GetPLinkFilePath()
         MapLists = ReadElementAndParameterMapsFromTextFile(PLinkFilePath)
@@ -634,6 +636,11 @@ Partial Public Class PLink
                 For Each myElementMap As ElementMap In AllElementMaps
                     OrigElementMaps.Add(myElementMap)
                 Next
+            End If
+            If MapLists(2) IsNot Nothing Then
+                AllMatchElementRules = CType(MapLists(2), List(Of MatchElementsRule))
+                OrigMatchElementRules.Clear()
+                OrigMatchElementRules.AddRange(AllMatchElementRules)
             End If
         End If
         ' After the lists are replaced, the grid, the parameter-map combo boxes and the sort
