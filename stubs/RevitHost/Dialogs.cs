@@ -34,6 +34,7 @@ namespace RevitHost
             var form = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible && f.Modal && !seen.Contains(f));
             if (form == null) return;
             seen.Add(form);
+            form.FormClosed += (s, e) => seen.Remove(form); // a window shown again (same instance) is answered again
             var field = form.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
             string text = field != null ? (string)field.GetValue(form) : "";
             var answer = answers.Count > 0 ? answers.Dequeue() : null;
@@ -55,6 +56,9 @@ namespace RevitHost
             var button = wanted == null ? buttons.FirstOrDefault() : buttons.FirstOrDefault(b => Plain(b.Text) == wanted || b.Name == wanted);
             say("dialog \"" + form.Text + "\"" + (text == "" ? "" : ": " + text.Replace("\n", " ").Replace("\r", "")) + " -> " + (button == null ? "closed" : Plain(button.Text)));
             if (button != null) button.PerformClick(); else form.Close();
+            // A window its button left open takes the next entry too; with none left, it is closed.
+            if (form.Visible && answers.Count > 0) seen.Remove(form);
+            else if (form.Visible) { say("window closed: \"" + form.Text + "\""); form.Close(); }
         }
 
         public void Dispose() { timer?.Dispose(); }
