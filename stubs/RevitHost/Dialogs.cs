@@ -55,10 +55,14 @@ namespace RevitHost
             var wanted = (string)answer?.Attribute("button");
             var button = wanted == null ? buttons.FirstOrDefault() : buttons.FirstOrDefault(b => Plain(b.Text) == wanted || b.Name == wanted);
             say("dialog \"" + form.Text + "\"" + (text == "" ? "" : ": " + text.Replace("\n", " ").Replace("\r", "")) + " -> " + (button == null ? "closed" : Plain(button.Text)));
-            if (button != null) button.PerformClick(); else form.Close();
-            // A window its button left open takes the next entry too; with none left, it is closed.
-            if (form.Visible && answers.Count > 0) seen.Remove(form);
-            else if (form.Visible) { say("window closed: \"" + form.Text + "\""); form.Close(); }
+            // Clicked after this tick returns, so that dialogs the click opens are answered too.
+            form.BeginInvoke((Action)(() =>
+            {
+                if (button != null) button.PerformClick(); else form.Close();
+                // A window its button left open takes the next entry too; with none left, it is closed.
+                if (form.Visible && answers.Count > 0) seen.Remove(form);
+                else if (form.Visible) { say("window closed: \"" + form.Text + "\""); form.Close(); }
+            }));
         }
 
         public void Dispose() { timer?.Dispose(); }
