@@ -41,7 +41,7 @@ namespace RevitHost
             foreach (var pair in ((string)answer?.Attribute("set") ?? "").Split(new[] { ';' }, StringSplitOptions.RemoveEmptyEntries))
             {
                 var kv = pair.Split(new[] { '=' }, 2);
-                var control = All(form).FirstOrDefault(c => c.Name == kv[0]);
+                var control = All(form).FirstOrDefault(c => c.Name == kv[0] || (c.Name == "" && c.GetType().Name == kv[0])); // unnamed: by its class (InputBox's TextBox)
                 if (control is CheckBox) ((CheckBox)control).Checked = kv[1] == "true";
                 else if (control is RadioButton) ((RadioButton)control).Checked = kv[1] == "true";
                 else if (control is ListBox)
