@@ -5,6 +5,7 @@ cd "$(dirname "$0")"
 for project in \
     stubs/RevitHost/RevitHost.csproj \
     stubs/Excel/Excel.csproj \
+    002_RevitGARRILOR/src/RevitGARRILOR.vbproj \
     005_Revit/src/Ribbon.csproj \
     004_RFToolsWebUpdater/src/RFToolsWebUpdater.vbproj
 do

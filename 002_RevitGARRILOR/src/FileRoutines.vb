@@ -7,7 +7,7 @@ Module FileRoutines
     Private Const Yearnum As Integer = 14
 
     Public Function GetInquiry() As Integer
-        Dim licenseInt As Integer = Mac2.status(Yearnum, False)
+        Dim licenseInt As Integer = Mac2.get_status(Yearnum, False)
         If licenseInt = 3 Then
             Dim licenseForm As LicenseInfoForm
             licenseForm = New LicenseInfoForm()
