@@ -1,5 +1,6 @@
 // Part of the host example: answers the add-in's modal dialogs, as a person at the screen would, from the model
-// file's <dialog button=".." set="Control=value;.."/> entries in order, or with the dialog's first button.
+// file's <dialog button=".." set="Control=value;.."/> entries in order, or with the dialog's first button; a dialog
+// still open after its answer takes the next entry, or is closed when none is left.
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -14,7 +15,7 @@ namespace RevitHost
         readonly Queue<XElement> answers;
         readonly Action<string> say;
         readonly Timer timer;
-        readonly HashSet<Form> seen = new HashSet<Form>();
+        readonly HashSet<Form> seen = new HashSet<Form>(), clicking = new HashSet<Form>();
 
         public Dialogs(IEnumerable<XElement> scripted, Action<string> say)
         {
@@ -31,9 +32,9 @@ namespace RevitHost
 
         void AnswerTopDialog()
         {
-            var form = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible && f.Modal && !seen.Contains(f));
-            if (form == null) return;
-            seen.Add(form);
+            var form = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible && f.Modal);
+            if (form == null || clicking.Contains(form)) return;
+            if (!seen.Add(form) && answers.Count == 0) { say("dialog \"" + form.Text + "\" -> closed"); form.Close(); return; }
             var field = form.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
             string text = field != null ? (string)field.GetValue(form) : "";
             var answer = answers.Count > 0 ? answers.Dequeue() : null;
@@ -54,7 +55,10 @@ namespace RevitHost
             var wanted = (string)answer?.Attribute("button");
             var button = wanted == null ? buttons.FirstOrDefault() : buttons.FirstOrDefault(b => Plain(b.Text) == wanted || b.Name == wanted);
             say("dialog \"" + form.Text + "\"" + (text == "" ? "" : ": " + text.Replace("\n", " ").Replace("\r", "")) + " -> " + (button == null ? "closed" : Plain(button.Text)));
-            if (button != null) button.PerformClick(); else form.Close();
+            if (button == null) { form.Close(); return; }
+            // Clicked from the form's own message loop, so dialogs the click opens are answered too.
+            clicking.Add(form);
+            form.BeginInvoke((Action)(() => { button.PerformClick(); clicking.Remove(form); }));
         }
 
         public void Dispose() { timer?.Dispose(); }
