@@ -155,7 +155,7 @@ Public Class CreateRevisionSheetList
                         Dim v As View = TryCast(viewItem, View)
                         ' Templates are skipped, because a template can have the same name as
                         ' a real view.
-                        If Not v Is Nothing And v.IsTemplate = False Then
+                        If Not v Is Nothing AndAlso v.IsTemplate = False Then
                             If v.ViewName = vname And v.ViewType = vt Then
                                 For Each p As Autodesk.Revit.DB.Parameter In viewItem.Parameters
                                     ' The sheet fields come from the view's own Sheet Name and
@@ -313,9 +313,12 @@ Public Class CreateRevisionSheetList
             ' Data starts at A2 so the template's header in row 1 is kept. Resize makes the
             ' range exactly as large as the filled rows, so unused array rows are never
             ' written.
-            rng = mExcelWorksheet.Range("A2")
-            rng = rng.Resize(rowCount, 8)
-            rng.Value = revisionData
+            ' With no rows to write (no revision clouds) the template's header stands alone.
+            If rowCount > 0 Then
+                rng = mExcelWorksheet.Range("A2")
+                rng = rng.Resize(rowCount, 8)
+                rng.Value = revisionData
+            End If
 
             Try
                 ' Errors from maximizing the window are caught and ignored, and the export
