@@ -5,6 +5,7 @@ cd "$(dirname "$0")"
 for project in \
     stubs/RevitHost/RevitHost.csproj \
     stubs/Excel/Excel.csproj \
+    stubs/Skinner/Skinner.csproj \
     005_Revit/src/Ribbon.csproj \
     001_RevitGARRILOR/src/RevitGARRILOR.vbproj \
     004_RFToolsWebUpdater/src/RFToolsWebUpdater.vbproj

@@ -353,7 +353,7 @@ NextLoop:
                     End If
                     Dim myFamySymbol As FamilyInstance = TryCast(myElem, FamilyInstance)
                     If Not myFamySymbol Is Nothing Then
-                        Dim MyFamyString As String = GetFamilyStringFromElement(myElem)
+                        Dim MyFamyString As String = New GeneralTools().GetFamilyStringFromElement(myElem, MyDoc)
                         If FamilyList.Contains(MyFamyString) Then
                             GoTo NextLoop
                         Else
@@ -497,7 +497,7 @@ NextLoop:
         If myElems.Size = 0 Then Exit Sub
         For Each myElem As Element In myElems
             Try
-                Dim MyFamyString As String = GetFamilyStringFromElement(myElem)
+                Dim MyFamyString As String = New GeneralTools().GetFamilyStringFromElement(myElem, MyDoc)
                 If Not SelectedFamiliesListBox.Items.Contains(MyFamyString) Then SelectedFamiliesListBox.Items.Add(MyFamyString)
 
 

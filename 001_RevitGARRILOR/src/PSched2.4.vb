@@ -46,7 +46,7 @@ Partial Public Class PSched2
                     ' If this or anything below throws, the family is never added to
                     ' FamilyStringList. Parameters already added for it stay in the list, and a
                     ' later element of the same family is tried again.
-                    Dim familyString As String = GetFamilyStringFromElement(element)
+                    Dim familyString As String = New GeneralTools().GetFamilyStringFromElement(element, MyDoc)
 
                     'Check the selected families to filter
                     If SelectedFamiliesListBox.SelectedItems.Contains(familyString) Then

@@ -17,6 +17,7 @@ Imports System.Windows.Forms
 Partial Public Class PSched2
     Inherits System.Windows.Forms.Form
 
+#If False Then ' issue 9: these fields stand in PSched2.vb and PSched2.3.vb
     ''' <summary>
     ''' Revit UI application whose Application.SharedParametersFilename is temporarily redirected
     ''' when a shared parameter file is read.
@@ -80,6 +81,7 @@ Partial Public Class PSched2
     Friend WithEvents NoFoundParametersLabel As System.Windows.Forms.Label
     Friend WithEvents Data As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents Formula As System.Windows.Forms.DataGridViewTextBoxColumn
+#End If
 
     '----------------------------------------------------------------------------------------
     '----------------------------------------------------------------------------------------

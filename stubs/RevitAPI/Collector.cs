@@ -14,6 +14,7 @@ namespace Autodesk.Revit.DB
         {
             doc = document;
             var view = document.GetElement(viewId) as View;
+            if (view is ViewSchedule) { items = ((ViewSchedule)view).ShownElements(); return; }
             // Elements of the view's level (or of no level) that are not views, plus those owned by the view.
             items = document.AllElements.Where(e => !(e is View) && !(e is ElementType) &&
                 (e.OwnerViewId == viewId || (e.OwnerViewId == ElementId.InvalidElementId &&

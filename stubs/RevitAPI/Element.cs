@@ -41,7 +41,7 @@ namespace Autodesk.Revit.DB
         internal Parameter(Element owner, string name, BuiltInParameter bip, StorageType type, object value, bool readOnly)
         {
             Element = owner;
-            Definition = new InternalDefinition(name, bip);
+            Definition = new InternalDefinition(name, bip) { Owner = this };
             StorageType = type;
             Value = value;
             IsReadOnly = readOnly;
@@ -52,7 +52,7 @@ namespace Autodesk.Revit.DB
         public bool IsReadOnly { get; internal set; }
         public bool HasValue { get { return Value != null; } }
         public bool IsShared { get; internal set; }
-        public ElementId Id { get { return new ElementId(Element.ParameterList.IndexOf(this) + 1); } }
+        public ElementId Id { get { return SharedElementId() ?? new ElementId(Element.ParameterList.IndexOf(this) + 1); } }
         internal object Value;
 
         public string AsString() { return StorageType == StorageType.String ? (string)Value : null; }

@@ -81,6 +81,7 @@ namespace StandIn
                         : (object)v;
                     var prm = e.AddParameter((string)p.Attribute("name"), bip, type, value, (string)p.Attribute("readonly") == "true");
                     prm.IsShared = (string)p.Attribute("shared") == "true";
+                    prm.guid = (string)p.Attribute("guid");
                 }
                 foreach (var child in x.Elements().Where(c => c.Name != "param" && c.Name != "box")) e.Children.Add(new XElement(child));
             }
@@ -123,6 +124,7 @@ namespace StandIn
                         px.Add(new XAttribute("value", p.Value is double ? F((double)p.Value) : p.Value.ToString()));
                     if (p.IsReadOnly) px.Add(new XAttribute("readonly", "true"));
                     if (p.IsShared) px.Add(new XAttribute("shared", "true"));
+                    if (p.guid != null) px.Add(new XAttribute("guid", p.guid));
                     x.Add(px);
                 }
                 foreach (var c in e.Children) x.Add(new XElement(c));

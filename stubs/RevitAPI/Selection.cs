@@ -43,6 +43,7 @@ namespace Autodesk.Revit.UI.Selection
                 foreach (var id in doc.SelectedIds) { var e = doc.GetElement(id); if (e != null) set.Insert(e); }
                 return set;
             }
+            set { doc.SelectedIds.Clear(); foreach (Element e in value) doc.SelectedIds.Add(e.Id); }
         }
         public ICollection<ElementId> GetElementIds() { return doc.SelectedIds.ToList(); }
         public void SetElementIds(ICollection<ElementId> ids) { doc.SelectedIds.Clear(); doc.SelectedIds.AddRange(ids); }
