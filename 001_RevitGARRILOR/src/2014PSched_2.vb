@@ -163,7 +163,7 @@ Partial Public Class PSched2
         SPListDataGrid.Columns(4).Visible = ShowDetailsSPListCheckBox.Checked
     End Sub
 
-    Private Sub SelectedParamsDataGrid_DataError(sender As Object, e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles SelectedParamsDataGrid.DataError
+    Private Sub SelectedParamsDataGrid_DataError(sender As Object, e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles SelectedParamsDataGrid.DataError, ProjectReviewParamenterDataGridView.DataError
         ' Cell values the grid cannot format or parse raise no exception here.
         e.ThrowException = False
     End Sub

@@ -170,7 +170,7 @@ Partial Public Class PSched2
 
             Try
                 'Create the new shared parameters from the retrieved definitions.
-                For Each ParameterData As ParameterInfo In MyParameterList
+                For Each ParameterData As ParameterInfo In MyParameterList.ToList()
                     Try
                         Dim ParamGUID As String = ParameterData.GUID
                         Dim ParamName As String = ParameterData.Name
