@@ -41,7 +41,8 @@ namespace RevitHost
             foreach (var pair in ((string)answer?.Attribute("set") ?? "").Split(new[] { ';' }, StringSplitOptions.RemoveEmptyEntries))
             {
                 var kv = pair.Split(new[] { '=' }, 2);
-                var control = All(form).FirstOrDefault(c => c.Name == kv[0]);
+                // By control name, or, for a dialog whose controls have none (a file dialog), by the first of that type.
+                var control = All(form).FirstOrDefault(c => c.Name == kv[0]) ?? All(form).FirstOrDefault(c => c.GetType().Name == kv[0]);
                 if (control is CheckBox) ((CheckBox)control).Checked = kv[1] == "true";
                 else if (control is RadioButton) ((RadioButton)control).Checked = kv[1] == "true";
                 else if (control is ListBox)
