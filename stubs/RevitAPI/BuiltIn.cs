@@ -1,5 +1,6 @@
 // Stand-in for Revit's Autodesk.Revit.DB BuiltInCategory and BuiltInParameter enums and Categories (RevitAPI.dll):
-// only the members the add-ins name; the numbers are the stand-in's own.
+// only the members the add-ins name; the numbers are the stand-in's own, except those the add-ins write as numbers
+// (circuits -2008152, fixtures and their tags -20010xx/-20050xx).
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -18,14 +19,14 @@ namespace Autodesk.Revit.DB
         OST_Windows = -2000006,
         OST_Doors = -2000007,
         OST_VolumeOfInterest = -2000008,
-        OST_ElectricalCircuit = -2000009,
+        OST_ElectricalCircuit = -2008152,
         OST_Walls = -2000010,
         OST_Rooms = -2000011,
-        OST_ElectricalFixtures = -2000012,
-        OST_ElectricalFixtureTags = -2000013,
+        OST_ElectricalFixtures = -2001060,
+        OST_ElectricalFixtureTags = -2005004,
         OST_TitleBlocks = -2000014,
         OST_RoomTags = -2000015,
-        OST_MechanicalEquipment = -2000016,
+        OST_MechanicalEquipment = -2001140,
         OST_Lines = -2000017,
         OST_CurtainWallPanels = -2000018,
         OST_Materials = -2000019,
@@ -38,8 +39,8 @@ namespace Autodesk.Revit.DB
         OST_ProjectBasepoint = -2000026,
         OST_PlumbingFixtures = -2000027,
         OST_Phases = -2000028,
-        OST_LightingFixtures = -2000029,
-        OST_LightingFixtureTags = -2000030,
+        OST_LightingFixtures = -2001120,
+        OST_LightingFixtureTags = -2005008,
         OST_LightingDevices = -2000031,
         OST_LightingDeviceTags = -2000032,
         OST_Floors = -2000033,
@@ -55,6 +56,7 @@ namespace Autodesk.Revit.DB
         OST_Furniture = -2000043,
         OST_Viewports = -2000044,
         OST_TextNotes = -2000045,
+        OST_MechanicalEquipmentTags = -2005009,
     }
 
     public enum BuiltInParameter
@@ -142,6 +144,7 @@ namespace Autodesk.Revit.DB
             { BuiltInCategory.OST_Furniture, "Furniture" },
             { BuiltInCategory.OST_Viewports, "Viewports" },
             { BuiltInCategory.OST_TextNotes, "Text Notes" },
+            { BuiltInCategory.OST_MechanicalEquipmentTags, "Mechanical Equipment Tags" },
         };
         internal static Category Get(BuiltInCategory bic) { return new Category(bic, Names[bic]); }
         /// <summary>A category by its BuiltInCategory name (OST_...) or its display name.</summary>

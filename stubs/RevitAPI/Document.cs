@@ -76,9 +76,9 @@ namespace Autodesk.Revit.DB
             CheckModifiable();
             if (!elements.ContainsKey(id.IntegerValue)) throw new ArgumentException("The element does not exist in the document.");
             var gone = new List<ElementId> { id };
-            // Elements hosted by or owned by the deleted one go with it.
+            // Elements hosted by, tagging or owned by the deleted one go with it.
             foreach (var e in elements.Values.ToList())
-                if (e.Attr("host") == id.IntegerValue.ToString() || e.OwnerViewId == id) gone.AddRange(Delete(e.Id));
+                if (e.Attr("host") == id.IntegerValue.ToString() || e.Attr("tagged") == id.IntegerValue.ToString() || e.OwnerViewId == id) gone.AddRange(Delete(e.Id));
             elements.Remove(id.IntegerValue);
             SelectedIds.Remove(id);
             IsModified = true;

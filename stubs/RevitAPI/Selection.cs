@@ -39,7 +39,7 @@ namespace Autodesk.Revit.UI.Selection
         {
             get
             {
-                var set = new SelElementSet();
+                var set = new SelElementSet { doc = doc };
                 foreach (var id in doc.SelectedIds) { var e = doc.GetElement(id); if (e != null) set.Insert(e); }
                 return set;
             }
