@@ -6,6 +6,7 @@ for project in \
     stubs/RevitHost/RevitHost.csproj \
     stubs/Excel/Excel.csproj \
     005_Revit/src/Ribbon.csproj \
+    001_RevitGARRILOR/src/RevitGARRILOR.vbproj \
     004_RFToolsWebUpdater/src/RFToolsWebUpdater.vbproj
 do
     dotnet build "$project" -nologo -v q -clp:ErrorsOnly

@@ -165,8 +165,9 @@ namespace Autodesk.Revit.DB
         public bool Contains(Element e) { return list.Any(x => x.Id == e.Id); }
         public int Erase(Element e) { return list.RemoveAll(x => x.Id == e.Id); }
         public void Clear() { list.Clear(); }
-        public IEnumerator<Element> GetEnumerator() { return list.GetEnumerator(); }
-        System.Collections.IEnumerator System.Collections.IEnumerable.GetEnumerator() { return list.GetEnumerator(); }
+        // Over a copy, as Revit's set lets a caller erase members while it goes through them.
+        public IEnumerator<Element> GetEnumerator() { return list.ToList().GetEnumerator(); }
+        System.Collections.IEnumerator System.Collections.IEnumerable.GetEnumerator() { return GetEnumerator(); }
         public ElementSetIterator ForwardIterator() { return new ElementSetIterator(list); }
     }
 
