@@ -54,7 +54,8 @@ namespace RevitHost
             var wanted = (string)answer?.Attribute("button");
             var button = wanted == null ? buttons.FirstOrDefault() : buttons.FirstOrDefault(b => Plain(b.Text) == wanted || b.Name == wanted);
             say("dialog \"" + form.Text + "\"" + (text == "" ? "" : ": " + text.Replace("\n", " ").Replace("\r", "")) + " -> " + (button == null ? "closed" : Plain(button.Text)));
-            if (button != null) button.PerformClick(); else form.Close();
+            // After this tick returns, so that a dialog the click opens is answered too.
+            form.BeginInvoke((Action)(() => { if (button != null) button.PerformClick(); else form.Close(); }));
         }
 
         public void Dispose() { timer?.Dispose(); }
