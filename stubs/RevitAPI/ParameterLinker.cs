@@ -19,7 +19,6 @@ namespace Autodesk.Revit.UI.Selection
     public partial class SelElementSet
     {
         public static SelElementSet Create() { return new SelElementSet(); }
-        public void Add(Element e) { Insert(e); }
     }
 
     public partial class Selection
