@@ -75,6 +75,7 @@ namespace Autodesk.Revit.UI.Selection
             if (e == null || (filter != null && !filter.AllowElement(e)))
                 throw new System.InvalidOperationException("The scripted pick " + (string)pick.Attribute("id") + " is not an element this pick allows.");
             var r = new Reference(e);
+            if (pick.Attribute("linked") != null) r.LinkedElementId = new ElementId((int)pick.Attribute("linked"));
             if (pick.Attribute("xyz") != null) r.GlobalPoint = ParseXYZ((string)pick.Attribute("xyz"));
             return r;
         }
