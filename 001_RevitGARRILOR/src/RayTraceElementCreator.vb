@@ -416,6 +416,10 @@ Public Class RayTraceElementCreator
             ' values are hidden and not read.
             PointRaySet = GetPerimeterRays(ValidSpaceArray, MyLinkedDoc, MyTransaction, My3Dview, MyFamilySymbol, CDbl(TextBoxDeviceSpacing.Text), 2, 2, CDbl(TextBoxMinDistanceFromCorners.Text))
         End If
+        If PointRaySet Is Nothing Then  'GetPerimeterRays failed and said why
+            MyTransaction.RollBack()
+            Exit Sub
+        End If
 
         'engage progressbar1
         ProgressBar1.Value = 0
@@ -1204,6 +1208,8 @@ Public Class RayTraceElementCreator
                                         End If
                                     Next
                                 Next
+                                MsgBox("No connecting boundary segment found for space " + SpaceElement.Name + ".", , "Raytrace Element Creator")
+                                Return Nothing  'a bad boundary ends here instead of walking forever
                             Catch ex As Exception
                             End Try
 

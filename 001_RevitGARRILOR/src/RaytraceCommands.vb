@@ -159,8 +159,14 @@ Public Class FreeMove
 
         ' Both points are picked with the snaps set above, and only their X and Y differences are
         ' used.
-        Dim FreeHandStart As XYZ = ThisApp.ActiveUIDocument.Selection.PickPoint(OSnap, "Click to enter move start point")
-        Dim FreeHandEnd As XYZ = ThisApp.ActiveUIDocument.Selection.PickPoint(OSnap, "Click to enter move end point")
+        Dim FreeHandStart, FreeHandEnd As XYZ
+        Try
+            FreeHandStart = ThisApp.ActiveUIDocument.Selection.PickPoint(OSnap, "Click to enter move start point")
+            FreeHandEnd = ThisApp.ActiveUIDocument.Selection.PickPoint(OSnap, "Click to enter move end point")
+        Catch ex As Autodesk.Revit.Exceptions.OperationCanceledException
+            tx.RollBack()
+            Return Result.Cancelled
+        End Try
 
         Dim ElemMoveCount As Integer = 0
         Dim ElemStartLoc() As XYZ

@@ -570,6 +570,7 @@ MovePC:
                         End If
                     End If
                 Next
+                If ReferenceElement Is Nothing Then Continue For 'no wall found for this element
 
                 Dim mySourceWall As Element = MyLink.GetElement(SelectedReference)
                 ' The move has no Z part, so the element keeps its height and slides in plan to
@@ -1134,6 +1135,7 @@ MovePC:
                         End If
                     End If
                 Next
+                If ReferenceElement Is Nothing Then Continue For 'no wall found for this element
 
                 Dim mySourceWall As Element = MyLink.GetElement(SelectedReference)
                 Dim delta As XYZ = New XYZ(ShortestPoint.X - ElementLocation.X, ShortestPoint.Y - ElementLocation.Y, 0)
