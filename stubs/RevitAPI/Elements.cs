@@ -55,7 +55,7 @@ namespace Autodesk.Revit.DB
 
     public partial class Wall : Element { }
 
-    public partial class RevitLinkInstance : Element { }
+    public partial class RevitLinkInstance : Instance { }
 }
 
 namespace Autodesk.Revit.DB.Architecture

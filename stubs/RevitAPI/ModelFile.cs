@@ -32,6 +32,9 @@ namespace StandIn
             doc.IsModified = false;
             app.Documents.Insert(doc);
             if (app.ActiveDocument == null) app.ActiveDocument = doc;
+            // A linked model: its link type names the model file (file="..", beside this one) that Revit would open with it.
+            foreach (var file in root.Elements("element").Select(x => (string)x.Attribute("file")).Where(f => f != null))
+                Load(System.IO.Path.Combine(System.IO.Path.GetDirectoryName(System.IO.Path.GetFullPath(path)), file), app);
             return doc;
         }
 

@@ -79,7 +79,7 @@ namespace Autodesk.Revit.DB
     {
         internal readonly List<Face> faces = new List<Face>();
         internal readonly List<Edge> edges = new List<Edge>();
-        public IEnumerable<Face> Faces { get { return faces; } }
+        public FaceArray Faces { get { return new FaceArray(faces); } }
         public IEnumerable<Edge> Edges { get { return edges; } }
         /// <summary>The solid box between two corners.</summary>
         internal static Solid Box(XYZ a, XYZ b)
