@@ -1,7 +1,7 @@
 // Stand-in for Revit's ray casting and placement members (RevitAPI.dll) that the ray cast tools call: rays
 // (ReferenceIntersector, FindReferencesWithContextByDirection) hit the faces of the elements' bounding boxes;
 // face references, UV points and triangulation of those box faces; Creation.Document's NewFamilyInstance (face-
-// and host-based), NewRoomTag, NewReferencePlane; Wall.Create; link instances; point picks with snaps.
+// and host-based), NewRoomTag, NewReferencePlane; link instances; point picks with snaps.
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -187,17 +187,6 @@ namespace Autodesk.Revit.DB
     public partial class ReferencePlane : Element
     {
         public Reference Reference { get { return new Reference(this); } }
-    }
-
-    public partial class Wall
-    {
-        public static Wall Create(Document document, Curve curve, ElementId levelId, bool structural)
-        {
-            var w = document.AddElement(new Wall(), "Wall", BuiltInCategory.OST_Walls);
-            w.LevelId = levelId;
-            w.location = new LocationCurve { owner = w, curve = curve };
-            return w;
-        }
     }
 
     public partial class FamilyInstance
