@@ -26,7 +26,7 @@ Public Class PLinkTests
                  <element id="101" class="Room" name="Lab" category="OST_Rooms"><param name="Number" type="String" value="102"/><param name="Occupancy" type="String" value="Lab"/></element>
                  <element id="200" class="Space" name="S1" category="OST_MEPSpaces"><param name="Room Number" type="String" value=""/><param name="Occupancy" type="String" value=""/></element>
                  <element id="201" class="Space" name="S2" category="OST_MEPSpaces"><param name="Room Number" type="String" value="102"/><param name="Occupancy" type="String" value="Lab"/></element>
-                 <element id="300" class="RevitLinkType" name="Arch.rvt" category="OST_RvtLinks" model="Arch.xml"/>
+                 <element id="300" class="RevitLinkType" name="Arch.rvt" category="OST_RvtLinks" file="Arch.xml"/>
                  <element id="301" class="RevitLinkInstance" name="Arch.rvt" category="OST_RvtLinks" type="300"/>
                  <dialog/><%= script %>
              </model>.Save(xml)
