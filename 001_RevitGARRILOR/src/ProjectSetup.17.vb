@@ -24,9 +24,9 @@ Partial Public Class ProjectSetup
     ''' Two overloads of the same Win32 call. The call after the export passes an IntPtr from
     ''' FindWindowByTitle, so it binds to the IntPtr overload.
     ''' </summary>
-    Public Declare Function SetForegroundWindow Lib "user32" (ByVal hWnd As Long) As Long
+    ' (declared in ProjectSetup.vb) Public Declare Function SetForegroundWindow Lib "user32" (ByVal hWnd As Long) As Long
 
-    Public Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As IntPtr) As Long
+    ' (declared in ProjectSetup.vb) Public Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As IntPtr) As Long
 
     Private Sub ManageViewsEditInExcelButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ManageViewsEditInExcelButton.Click
 

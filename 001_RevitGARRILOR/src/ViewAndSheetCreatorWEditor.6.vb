@@ -8,8 +8,8 @@ Partial Public Class ViewAndSheetCreatorWEditor
     ''' Two user32 declarations share this name; the call in OpenExcelSheet2_Click passes an IntPtr,
     ''' so overload resolution picks the IntPtr form below.
     ''' </summary>
-    Public Declare Function SetForegroundWindow Lib "user32" (ByVal hWnd As Long) As Long
-    Public Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As IntPtr) As Long
+    ' (declared in ViewAndSheetCreatorWEditor.vb) Public Declare Function SetForegroundWindow Lib "user32" (ByVal hWnd As Long) As Long
+    ' (declared in ViewAndSheetCreatorWEditor.vb) Public Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As IntPtr) As Long
 
     Private Sub BrowseButton_Click(sender As Object, e As System.EventArgs) Handles BrowseButton.Click
         Dim MyDocumentsPath As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)

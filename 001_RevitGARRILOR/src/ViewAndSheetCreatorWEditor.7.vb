@@ -13,8 +13,8 @@ Partial Public Class ViewAndSheetCreatorWEditor
     ''' Two overloads of the same Win32 import. The write handler passes an IntPtr window handle, so
     ''' overload resolution picks the IntPtr declaration.
     ''' </summary>
-    Public Declare Ansi Function SetForegroundWindow Lib "user32" (ByVal hWnd As Long) As Long
-    Public Declare Ansi Function SetForegroundWindow Lib "user32" (ByVal hwnd As IntPtr) As Long
+    ' (declared in ViewAndSheetCreatorWEditor.vb) Public Declare Ansi Function SetForegroundWindow Lib "user32" (ByVal hWnd As Long) As Long
+    ' (declared in ViewAndSheetCreatorWEditor.vb) Public Declare Ansi Function SetForegroundWindow Lib "user32" (ByVal hwnd As IntPtr) As Long
 
 #End Region
 

@@ -12,7 +12,7 @@ namespace Microsoft.Office.Interop.Excel
     public enum XlWindowState { xlMaximized = -4137, xlMinimized = -4140, xlNormal = -4143 }
 
     [ProgId("Excel.Application"), ComVisible(true)]
-    public class Application
+    public partial class Application
     {
         static readonly List<Application> running = new List<Application>();
         static bool exitDone;

@@ -32,13 +32,7 @@ namespace Autodesk.Revit.DB
     public partial class ViewPlan : View { }
     public partial class ViewSection : View { }
     public partial class ViewDrafting : View { }
-    public partial class ViewSheet : View
-    {
-        public string SheetNumber
-        {
-            get { var p = get_Parameter(BuiltInParameter.SHEET_NUMBER); return p == null ? Attr("number") : p.AsString(); }
-        }
-    }
+    public partial class ViewSheet : View { } // SheetNumber: ProjectSetup.cs
 
     public partial class Family : Element { }
 
@@ -55,23 +49,17 @@ namespace Autodesk.Revit.DB
 
     public partial class Wall : Element { }
 
-    public partial class RevitLinkInstance : Element { }
+    public partial class RevitLinkInstance : Instance { }
 }
 
 namespace Autodesk.Revit.DB.Architecture
 {
-    public partial class Room : Element
-    {
-        public string Number { get { var p = get_Parameter(BuiltInParameter.ROOM_NUMBER); return p == null ? null : p.AsString(); } }
-    }
+    public partial class Room : SpatialElement { } // Number: SpatialElement (ProjectSetup.cs)
 }
 
 namespace Autodesk.Revit.DB.Mechanical
 {
-    public partial class Space : Element
-    {
-        public string Number { get { var p = get_Parameter(BuiltInParameter.ROOM_NUMBER); return p == null ? null : p.AsString(); } }
-    }
+    public partial class Space : SpatialElement { } // Number: SpatialElement (ProjectSetup.cs)
 }
 
 namespace Autodesk.Revit.DB.Electrical

@@ -6,7 +6,7 @@ using Autodesk.Revit.DB;
 
 namespace Autodesk.Revit.UI
 {
-    public enum PostableCommand { Default3DView }
+    public enum PostableCommand { Default3DView, ScopeBox }
 
     public partial class RevitCommandId
     {
