@@ -1,5 +1,6 @@
 // Part of the host example: answers the add-in's modal dialogs, as a person at the screen would, from the model
-// file's <dialog button=".." set="Control=value;.."/> entries in order, or with the dialog's first button.
+// file's <dialog button=".." set="Control=value;.."/> entries in order, or with the dialog's first button
+// (a button the window lacks closes it).
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -31,7 +32,9 @@ namespace RevitHost
 
         void AnswerTopDialog()
         {
-            var form = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible && f.Modal && !seen.Contains(f));
+            // A window that stays open after a button (a tool window) is answered again when the next entry says again="true".
+            bool again = answers.Count > 0 && (string)answers.Peek().Attribute("again") == "true";
+            var form = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible && f.Modal && (again || !seen.Contains(f)));
             if (form == null) return;
             seen.Add(form);
             var field = form.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
