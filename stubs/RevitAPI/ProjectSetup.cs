@@ -78,8 +78,9 @@ namespace Autodesk.Revit.DB
         {
             var file = Attr("model");
             if (file == null || Document.Application == null || Document.LinkDocument(this) != null) return;
-            var linked = StandIn.ModelFile.Load(file, Document.Application);
-            linked.Title = Name;
+            var app = Document.Application; var active = app.ActiveDocument;
+            StandIn.ModelFile.Load(file, app).Title = Name;
+            app.ActiveDocument = active; // the host model becomes the active one, not the link
         }
     }
 

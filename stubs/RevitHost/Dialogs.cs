@@ -36,10 +36,11 @@ namespace RevitHost
             bool again = answers.Count > 0 && (string)answers.Peek().Attribute("again") == "true";
             var form = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible && f.Modal && (again || !seen.Contains(f)));
             if (form == null) return;
+            // Such an entry is kept for the tool window: a new dialog before it takes its first button.
+            var answer = answers.Count > 0 && !(again && !seen.Contains(form)) ? answers.Dequeue() : null;
             seen.Add(form);
             var field = form.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
             string text = field != null ? (string)field.GetValue(form) : "";
-            var answer = answers.Count > 0 ? answers.Dequeue() : null;
             foreach (var pair in ((string)answer?.Attribute("set") ?? "").Split(new[] { ';' }, StringSplitOptions.RemoveEmptyEntries))
             {
                 var kv = pair.Split(new[] { '=' }, 2);
@@ -57,7 +58,8 @@ namespace RevitHost
             var wanted = (string)answer?.Attribute("button");
             var button = wanted == null ? buttons.FirstOrDefault() : buttons.FirstOrDefault(b => Plain(b.Text) == wanted || b.Name == wanted);
             say("dialog \"" + form.Text + "\"" + (text == "" ? "" : ": " + text.Replace("\n", " ").Replace("\r", "")) + " -> " + (button == null ? "closed" : Plain(button.Text)));
-            if (button != null) button.PerformClick(); else form.Close();
+            // Clicked after this tick returns, so dialogs the click opens are answered too.
+            if (button != null) form.BeginInvoke((Action)button.PerformClick); else form.Close();
         }
 
         public void Dispose() { timer?.Dispose(); }
