@@ -82,7 +82,7 @@ Partial Public Class ProjectSetup
             Dim WS As Excel.Worksheet
             For Each WS In mExcelWorkbook.Worksheets
                 If WS.Name = "Sheet2" Then
-                    'is Sheet2
+                    mExcelWorksheet = WS 'is Sheet2
                 End If
             Next
 

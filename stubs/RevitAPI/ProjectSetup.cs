@@ -259,6 +259,12 @@ namespace Autodesk.Revit.DB
         double D(string key) { return double.Parse(Attr(key) ?? "0", CultureInfo.InvariantCulture); }
         void D(string key, double v) { Document.CheckModifiable(); Attributes[key] = v.ToString("R", CultureInfo.InvariantCulture); }
         public Level Level { get { return Document.GetElement(LevelId) as Level; } }
+        /// <summary>The name is the Name parameter (ROOM_NAME) when there is one.</summary>
+        public override string Name
+        {
+            get { var p = get_Parameter(BuiltInParameter.ROOM_NAME); return p == null ? name : p.AsString(); }
+            set { base.Name = value; var p = get_Parameter(BuiltInParameter.ROOM_NAME); if (p != null) p.Set(value); }
+        }
         public Level UpperLimit
         {
             get { return Document.GetElement(new ElementId(int.Parse(Attr("upperLimit") ?? "-1"))) as Level; }
