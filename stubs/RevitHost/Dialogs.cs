@@ -56,7 +56,8 @@ namespace RevitHost
             }
             var buttons = All(form).OfType<Button>().Where(b => b.Visible).ToList();
             var wanted = (string)answer?.Attribute("button");
-            var button = wanted == null ? buttons.FirstOrDefault() : buttons.FirstOrDefault(b => Plain(b.Text) == wanted || b.Name == wanted);
+            // A button named in the entry may sit on a tab page not shown.
+            var button = wanted == null ? buttons.FirstOrDefault() : buttons.FirstOrDefault(b => Plain(b.Text) == wanted) ?? All(form).OfType<Button>().FirstOrDefault(b => b.Name == wanted);
             say("dialog \"" + form.Text + "\"" + (text == "" ? "" : ": " + text.Replace("\n", " ").Replace("\r", "")) + " -> " + (button == null ? "closed" : Plain(button.Text)));
             // Clicked after this tick returns, so dialogs the click opens are answered too.
             if (button != null) form.BeginInvoke((Action)button.PerformClick); else form.Close();
