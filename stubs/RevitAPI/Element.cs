@@ -41,7 +41,7 @@ namespace Autodesk.Revit.DB
         internal Parameter(Element owner, string name, BuiltInParameter bip, StorageType type, object value, bool readOnly)
         {
             Element = owner;
-            Definition = new InternalDefinition(name, bip);
+            Definition = new InternalDefinition(name, bip) { Owner = this };
             StorageType = type;
             Value = value;
             IsReadOnly = readOnly;
@@ -52,7 +52,7 @@ namespace Autodesk.Revit.DB
         public bool IsReadOnly { get; internal set; }
         public bool HasValue { get { return Value != null; } }
         public bool IsShared { get; internal set; }
-        public ElementId Id { get { return new ElementId(Element.ParameterList.IndexOf(this) + 1); } }
+        public ElementId Id { get { return SharedElementId() ?? new ElementId(Element.ParameterList.IndexOf(this) + 1); } }
         internal object Value;
 
         public string AsString() { return StorageType == StorageType.String ? (string)Value : null; }
@@ -165,8 +165,9 @@ namespace Autodesk.Revit.DB
         public bool Contains(Element e) { return list.Any(x => x.Id == e.Id); }
         public int Erase(Element e) { return list.RemoveAll(x => x.Id == e.Id); }
         public void Clear() { list.Clear(); }
-        public IEnumerator<Element> GetEnumerator() { return list.GetEnumerator(); }
-        System.Collections.IEnumerator System.Collections.IEnumerable.GetEnumerator() { return list.GetEnumerator(); }
+        // Over a copy, as Revit's set lets a caller erase members while it goes through them.
+        public IEnumerator<Element> GetEnumerator() { return list.ToList().GetEnumerator(); }
+        System.Collections.IEnumerator System.Collections.IEnumerable.GetEnumerator() { return GetEnumerator(); }
         public ElementSetIterator ForwardIterator() { return new ElementSetIterator(list); }
     }
 

@@ -37,7 +37,6 @@ namespace Autodesk.Revit.DB
 
     public partial class Document
     {
-        public Creation.Document Create { get { return new Creation.Document(this); } }
         public DisplayUnit DisplayUnitSystem
         {
             get { var d = GetUnits().GetDisplayUnitType(); return d <= DisplayUnitType.DUT_MILLIMETERS || d == DisplayUnitType.DUT_METERS_CENTIMETERS || d == DisplayUnitType.DUT_DECIMETERS ? DisplayUnit.METRIC : DisplayUnit.IMPERIAL; }
@@ -88,7 +87,6 @@ namespace Autodesk.Revit.DB
     {
         void SetAttr(string key, string value) { Document.CheckModifiable(); Attributes[key] = value; }
         static string P(XYZ p) { return string.Join(",", new[] { p.X, p.Y, p.Z }.Select(d => d.ToString("R", CultureInfo.InvariantCulture))); }
-        public int Scale { get { return int.Parse(Attr("scale") ?? "96"); } set { SetAttr("scale", value.ToString()); } }
         public Level Level { get { return GenLevel; } }
         public ElementId ViewTemplateId
         {
@@ -106,16 +104,12 @@ namespace Autodesk.Revit.DB
                 if (p != null && !p.IsReadOnly && p.StorageType == tp.StorageType && tp.Definition.Name != "View Name") p.Value = tp.Value;
             }
         }
-        public ICollection<ElementId> GetDependentViewIds()
-        {
-            return Document.AllElements.Where(v => v.Attr("parent") == Id.IntegerValue.ToString()).Select(v => v.Id).ToList();
-        }
         public BoundingBoxXYZ CropBox
         {
             get { var b = get_BoundingBox(null) ?? new BoundingBoxXYZ(); return Attr("cropMin") == null ? b : new BoundingBoxXYZ { Min = UI.Selection.Selection.ParseXYZ(Attr("cropMin")), Max = UI.Selection.Selection.ParseXYZ(Attr("cropMax")) }; }
             set { SetAttr("cropMin", P(value.Min)); SetAttr("cropMax", P(value.Max)); }
         }
-        /// <summary>A copy of the view (a dependent one follows its parent: attribute parent).</summary>
+        /// <summary>A copy of the view (a dependent one names its primary view: attribute primary, Revisions.cs).</summary>
         public ElementId Duplicate(ViewDuplicateOption option)
         {
             var name = option == ViewDuplicateOption.AsDependent ? Document.UniqueName("Dependent on " + Name, n => "Dependent (" + n + ") on " + Name)
@@ -125,7 +119,7 @@ namespace Autodesk.Revit.DB
             v.LevelId = LevelId; v.TypeId = TypeId; v.box = box;
             foreach (var a in Attributes) v.Attributes[a.Key] = a.Value;
             foreach (var p in ParameterList) v.AddParameter(p.Definition.Name, ((InternalDefinition)p.Definition).BuiltInParameter, p.StorageType, p.Value, p.IsReadOnly);
-            if (option == ViewDuplicateOption.AsDependent) v.Attributes["parent"] = Id.IntegerValue.ToString();
+            if (option == ViewDuplicateOption.AsDependent) v.Attributes["primary"] = Id.IntegerValue.ToString();
             var dep = v.get_Parameter(BuiltInParameter.VIEW_DEPENDENCY);
             if (dep != null) dep.Value = option == ViewDuplicateOption.AsDependent ? "Dependent on " + Name : "Independent";
             var vn = v.get_Parameter(BuiltInParameter.VIEW_NAME);
@@ -371,9 +365,6 @@ namespace Autodesk.Revit.Creation
 
     public partial class Document
     {
-        readonly DB.Document doc;
-        internal Document(DB.Document doc) { this.doc = doc; }
-
         public ViewDrafting NewViewDrafting()
         {
             var v = doc.AddElement(new ViewDrafting(), doc.UniqueName("Drafting 1", n => "Drafting " + n), BuiltInCategory.OST_Views);
@@ -417,10 +408,4 @@ namespace Autodesk.Revit.Creation
             return t;
         }
     }
-}
-
-namespace Autodesk.Revit.UI.Selection
-{
-    [Flags]
-    public enum ObjectSnapTypes { None = 0, Endpoints = 1, Midpoints = 2, Nearest = 4, WorkPlaneGrid = 8, Intersections = 16, Centers = 32 }
 }

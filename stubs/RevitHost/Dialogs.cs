@@ -1,6 +1,6 @@
 // Part of the host example: answers the add-in's modal dialogs, as a person at the screen would, from the model
-// file's <dialog button=".." set="Control=value;.."/> entries in order, or with the dialog's first button
-// (a button the window lacks closes it).
+// file's <dialog button=".." set="Control=value;.."/> entries in order, or with the dialog's first button; a dialog
+// still open after its answer takes the next entry, or is closed when none is left.
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -15,7 +15,7 @@ namespace RevitHost
         readonly Queue<XElement> answers;
         readonly Action<string> say;
         readonly Timer timer;
-        readonly HashSet<Form> seen = new HashSet<Form>();
+        readonly HashSet<Form> seen = new HashSet<Form>(), clicking = new HashSet<Form>();
 
         public Dialogs(IEnumerable<XElement> scripted, Action<string> say)
         {
@@ -32,19 +32,17 @@ namespace RevitHost
 
         void AnswerTopDialog()
         {
-            // A window that stays open after a button (a tool window) is answered again when the next entry says again="true".
-            bool again = answers.Count > 0 && (string)answers.Peek().Attribute("again") == "true";
-            var form = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible && f.Modal && (again || !seen.Contains(f)));
-            if (form == null) return;
-            // Such an entry is kept for the tool window: a new dialog before it takes its first button.
-            var answer = answers.Count > 0 && !(again && !seen.Contains(form)) ? answers.Dequeue() : null;
-            seen.Add(form);
+            var form = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible && f.Modal);
+            if (form == null || clicking.Contains(form)) return;
+            if (!seen.Add(form) && answers.Count == 0) { say("dialog \"" + form.Text + "\" -> closed"); form.Close(); return; }
             var field = form.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
             string text = field != null ? (string)field.GetValue(form) : "";
+            var answer = answers.Count > 0 ? answers.Dequeue() : null;
             foreach (var pair in ((string)answer?.Attribute("set") ?? "").Split(new[] { ';' }, StringSplitOptions.RemoveEmptyEntries))
             {
                 var kv = pair.Split(new[] { '=' }, 2);
-                var control = All(form).FirstOrDefault(c => c.Name == kv[0]);
+                // By control name, or, for a dialog whose controls have none (a file dialog), by the first of that type.
+                var control = All(form).FirstOrDefault(c => c.Name == kv[0]) ?? All(form).FirstOrDefault(c => c.GetType().Name == kv[0]);
                 if (control is CheckBox) ((CheckBox)control).Checked = kv[1] == "true";
                 else if (control is RadioButton) ((RadioButton)control).Checked = kv[1] == "true";
                 else if (control is ListBox)
@@ -59,8 +57,10 @@ namespace RevitHost
             // A button named in the entry may sit on a tab page not shown.
             var button = wanted == null ? buttons.FirstOrDefault() : buttons.FirstOrDefault(b => Plain(b.Text) == wanted) ?? All(form).OfType<Button>().FirstOrDefault(b => b.Name == wanted);
             say("dialog \"" + form.Text + "\"" + (text == "" ? "" : ": " + text.Replace("\n", " ").Replace("\r", "")) + " -> " + (button == null ? "closed" : Plain(button.Text)));
-            // Clicked after this tick returns, so dialogs the click opens are answered too.
-            if (button != null) form.BeginInvoke((Action)button.PerformClick); else form.Close();
+            if (button == null) { form.Close(); return; }
+            // Clicked from the form's own message loop, so dialogs the click opens are answered too.
+            clicking.Add(form);
+            form.BeginInvoke((Action)(() => { button.PerformClick(); clicking.Remove(form); }));
         }
 
         public void Dispose() { timer?.Dispose(); }

@@ -26,8 +26,9 @@ Public Class ProjectSetupTests
                  <element id="41" class="RevitLinkInstance" category="OST_RvtLinks" type="40" point="100,0,0"/>
                  <dialog/>
                  <dialog set="IsRoomBoundingComboBox=True" button="BatchCopyFromLinkedButton"/>
-                 <dialog again="true" set="CopyLinkedRoomsRadio=true" button="CreateSpacesButton"/>
-                 <dialog again="true" button="(close)"/>
+                 <dialog/>
+                 <dialog set="CopyLinkedRoomsRadio=true" button="CreateSpacesButton"/>
+                 <dialog/>
              </model>.Save(host)
         Dim lines = RevitHost.Host.Run(host, "2014AddIns.dll", "Revit.GARRILOR.CreateViewsAndSheets", "DLRUD")
         Assert.Contains("added: FamilySymbol 42 ""E1""", lines)
