@@ -278,9 +278,6 @@ namespace Autodesk.Revit.UI.Selection
 {
     using DB = Autodesk.Revit.DB;
 
-    [Flags]
-    public enum ObjectSnapTypes { None = 0, Endpoints = 1, Midpoints = 2, Nearest = 4, WorkPlaneGrid = 8, Intersections = 16, Centers = 32, Perpendicular = 64, Tangents = 128, Quadrants = 256, Points = 512 }
-
     /// <summary>Adding to or clearing the selection set writes through to the host's selection.</summary>
     public partial class SelElementSet
     {

@@ -16,10 +16,6 @@ namespace Autodesk.Revit.DB
     public enum UnitType { UT_Length }
     public partial class CopyPasteOptions { }
     public partial class Phase : Element { }
-    public partial class Instance : Element
-    {
-        public Transform GetTransform() { var li = this as RevitLinkInstance; return li == null ? Transform.Identity : li.GetTotalTransform(); }
-    }
     public partial class FormatOptions
     {
         internal FormatOptions(DisplayUnitType dut) { DisplayUnits = dut; }
@@ -300,23 +296,6 @@ namespace Autodesk.Revit.DB
                 if (r != null) { var b = r.get_BoundingBox(null); return new BoundingBoxXYZ { Min = b.Min.Add(o), Max = b.Max.Add(o) }; }
             }
             return null;
-        }
-    }
-}
-
-namespace Autodesk.Revit.DB.Architecture
-{
-    public partial class RoomTag : Element
-    {
-        /// <summary>The tagged room: in this document, or in the linked model of attribute link.</summary>
-        public Room Room
-        {
-            get
-            {
-                var link = Document.GetElement(new ElementId(int.Parse(Attr("link") ?? "-1")));
-                var d = link == null ? Document : Document.LinkDocument(link);
-                return d == null ? null : d.GetElement(new ElementId(int.Parse(Attr("room") ?? "-1"))) as Room;
-            }
         }
     }
 }
