@@ -32,6 +32,9 @@ namespace StandIn
             doc.IsModified = false;
             app.Documents.Insert(doc);
             if (app.ActiveDocument == null) app.ActiveDocument = doc;
+            // A linked model: its link type names the model file (file="..", beside this one) that Revit would open with it.
+            foreach (var file in root.Elements("element").Select(x => (string)x.Attribute("file")).Where(f => f != null))
+                Load(System.IO.Path.Combine(System.IO.Path.GetDirectoryName(System.IO.Path.GetFullPath(path)), file), app);
             return doc;
         }
 
@@ -81,6 +84,7 @@ namespace StandIn
                         : (object)v;
                     var prm = e.AddParameter((string)p.Attribute("name"), bip, type, value, (string)p.Attribute("readonly") == "true");
                     prm.IsShared = (string)p.Attribute("shared") == "true";
+                    prm.guid = (string)p.Attribute("guid");
                 }
                 foreach (var child in x.Elements().Where(c => c.Name != "param" && c.Name != "box")) e.Children.Add(new XElement(child));
             }
@@ -123,6 +127,7 @@ namespace StandIn
                         px.Add(new XAttribute("value", p.Value is double ? F((double)p.Value) : p.Value.ToString()));
                     if (p.IsReadOnly) px.Add(new XAttribute("readonly", "true"));
                     if (p.IsShared) px.Add(new XAttribute("shared", "true"));
+                    if (p.guid != null) px.Add(new XAttribute("guid", p.guid));
                     x.Add(px);
                 }
                 foreach (var c in e.Children) x.Add(new XElement(c));

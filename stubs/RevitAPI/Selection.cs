@@ -39,10 +39,11 @@ namespace Autodesk.Revit.UI.Selection
         {
             get
             {
-                var set = new SelElementSet();
+                var set = new SelElementSet { doc = doc };
                 foreach (var id in doc.SelectedIds) { var e = doc.GetElement(id); if (e != null) set.Insert(e); }
                 return set;
             }
+            set { doc.SelectedIds.Clear(); foreach (Element e in value) doc.SelectedIds.Add(e.Id); }
         }
         public ICollection<ElementId> GetElementIds() { return doc.SelectedIds.ToList(); }
         public void SetElementIds(ICollection<ElementId> ids) { doc.SelectedIds.Clear(); doc.SelectedIds.AddRange(ids); }

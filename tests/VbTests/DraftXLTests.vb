@@ -41,7 +41,7 @@ Public Class DraftXLTests
 
     <Fact>
     Public Sub NamedRangeToDraftingView()
-        Dim model = Setup("<dialog form='DraftXL' set='ExcelFileNameTextBox={dir}/Book.xlsx' button='Process File'/><dialog form='DraftXL' button='(close)'/>")
+        Dim model = Setup("<dialog set='ExcelFileNameTextBox={dir}/Book.xlsx' button='Process File'/>")
         Dim out = String.Join(vbLf, Run(model))
         Dim x = XElement.Load(model)
         Dim view = x.Elements("element").Single(Function(e) e.@class = "ViewDrafting")
@@ -60,9 +60,9 @@ Public Class DraftXLTests
 
     <Fact>
     Public Sub PlainRangeToDxf()
-        Dim model = Setup("<dialog form='DraftXL' set='ExcelFileNameTextBox={dir}/Book.xlsx;SpecifyRangeRadioButton=true;TopLeftCellTextBox=B2;" &
+        Dim model = Setup("<dialog set='ExcelFileNameTextBox={dir}/Book.xlsx;SpecifyRangeRadioButton=true;TopLeftCellTextBox=B2;" &
                           "BottomRightCellTextbox=D5;SaveAsRevitViewCheckBox=false;SaveAsDXFCheckbox=true;DXFFilePathTextBox={dir}/out.dxf' button='Process File'/>" &
-                          "<dialog form='DraftXL' button='(close)'/>")
+                          "")
         Run(model)
         ' The DXF read back as group-code / value pairs.
         Dim v = File.ReadAllLines(Path.Combine(Path.GetDirectoryName(model), "out.dxf"))
@@ -80,9 +80,9 @@ Public Class DraftXLTests
     <Fact>
     Public Sub SettingsSavedAndRestored()
         Dim ini = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "RFTools Files", "RFSettings.ini")
-        Run(Setup("<dialog form='DraftXL' set='TabControl1=Options;ExcelFontSizeTextBox=10;ViewScaleFactorTextBox=48' button='Save Settings as Default'/><dialog form='DraftXL' button='(close)'/>"))
+        Run(Setup("<dialog set='TabControl1=Options;ExcelFontSizeTextBox=10;ViewScaleFactorTextBox=48' button='Save Settings as Default'/>"))
         Assert.Contains("[DraftXLSettings]=10" & vbTab & "3" & vbTab & "32" & vbTab & "inches" & vbTab & "1" & vbTab & "1" & vbTab & "1" & vbTab & "48", File.ReadAllText(ini))
-        Run(Setup("<dialog form='DraftXL' set='TabControl1=Options' button='Restore Defaults'/><dialog form='DraftXL' button='(close)'/>"))
+        Run(Setup("<dialog set='TabControl1=Options' button='Restore Defaults'/>"))
         Assert.DoesNotContain("[DraftXLSettings]=10", File.ReadAllText(ini))
     End Sub
 End Class
