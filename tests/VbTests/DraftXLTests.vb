@@ -3,7 +3,7 @@ Imports System.Xml.Linq
 Imports ClosedXML.Excel
 Imports Xunit
 
-' DraftXL (DXL, message "DLRUD") from the host example on a workbook written here: B2:D2 merged title (14 pt,
+' DraftXL (DXL, message "DLRUD") from the host example (the first <dialog/> answers the ribbon's box) on a workbook written here: B2:D2 merged title (14 pt,
 ' bold, medium border round B2:D5), B3:D5 cells of 11 pt text with thin borders, C4 filled; named range Table1.
 Public Class DraftXLTests
     Shared Function Setup(dialogs As String) As String
@@ -31,7 +31,7 @@ Public Class DraftXLTests
             "<element id='5' class='TextNoteType' name='3/32 Arial'><param name='Text Font' type='String' value='Arial'/>" &
             "<param name='Text Size' type='Double' value='0.0078125'/><param name='Background' type='Integer' value='0'/>" &
             "<param name='Bold' type='Integer' value='0'/><param name='Italic' type='Integer' value='0'/><param name='Underline' type='Integer' value='0'/></element>" &
-            "<element id='6' class='FilledRegionType' name='Invisible Lines'/>" & dialogs.Replace("{dir}", dir) & "</model>")
+            "<element id='6' class='FilledRegionType' name='Invisible Lines'/><dialog/>" & dialogs.Replace("{dir}", dir) & "</model>")
         Return model
     End Function
 
