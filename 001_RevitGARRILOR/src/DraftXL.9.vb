@@ -351,8 +351,8 @@ StartProcess:
  
   ''' <summary>
   ''' Builds the whole DXF as a list of text lines: the header from StartDXF2KFile, one block per
-  ''' drawing command, then the footer. It writes the result over fName in UTF-16
-  ''' (Encoding.Unicode).
+  ''' drawing command, then the footer. It writes the result over fName in the system's
+  ''' default (ANSI) encoding, which DXF readers open.
   ''' </summary>
   Private Sub WriteDXFFromDrawingCommands(ByVal ExcelDrawingCommands As List(Of DrawingCommand), ByVal fName As String)
 
