@@ -9,6 +9,7 @@ for project in \
     002_RevitGARRILOR/src/RevitGARRILOR.vbproj \
     005_Revit/src/Ribbon.csproj \
     001_RevitGARRILOR/src/RevitGARRILOR.vbproj \
+    003_RevitGARRILOR/src/RevitGARRILOR.vbproj \
     004_RFToolsWebUpdater/src/RFToolsWebUpdater.vbproj
 do
     dotnet build "$project" -nologo -v q -clp:ErrorsOnly

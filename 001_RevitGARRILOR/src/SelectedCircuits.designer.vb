@@ -92,7 +92,7 @@ Partial Class SelectedCircuits
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents CircuitsListBox As System.Windows.Forms.ListBox
+    Public WithEvents CircuitsListBox As System.Windows.Forms.ListBox
     Friend WithEvents CktMergeButton As System.Windows.Forms.Button
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents SelectPanelButton As System.Windows.Forms.Button

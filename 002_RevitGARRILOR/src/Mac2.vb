@@ -2,7 +2,7 @@ Imports System.Net.NetworkInformation
 Imports System.Text
 Imports System.Management
 
-Module Mac2
+Public Module Mac2
     Public Function GetMAC() As String
         Dim macAddresses As String = ""
 

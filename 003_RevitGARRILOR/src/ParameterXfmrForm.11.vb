@@ -319,7 +319,7 @@ Partial Public Class ParameterXfmrForm
         ' Yearnum is passed as text. Only a result of 1 or 2 keeps the export, import,
         ' value-changing and filter buttons enabled; any other result disables them and shows
         ' RegLabel.
-        Dim c As Integer = mac.get_status(CStr(Yearnum), True)
+        Dim c As Integer = Mac2.get_status(CStr(Yearnum), True)
         If c <> 1 And c <> 2 Then
             RegLabel.Visible = True
             ExportToExcelButton.Enabled = False
@@ -387,7 +387,7 @@ Partial Public Class ParameterXfmrForm
         Next
         PresetsComboBox.Items.Add("____________________________________________")
         PresetsComboBox.Items.Add("All Items")
-        PresetsComboBox.Items.Add("All Items(Non - System)")
+        PresetsComboBox.Items.Add("All Items (Non-system)")
         PresetsComboBox.Items.Add("Views")
         PresetsComboBox.Items.Add("Sheets")
         PresetsComboBox.Items.Add("____________________________________________")

@@ -319,7 +319,7 @@ Partial Public Class ParameterXfmrForm
         ' not undo the committed selection.
         Try
             If CircuitCount > 0 Then
-                Dim SelectedCircuits As New SelectedCircuits
+                Dim SelectedCircuits As New SelectedCircuits(RevitData)
                 Dim ErrorCounter As Integer
                 For ErrorCounter = 0 To CircuitCount - 1
                     SelectedCircuits.CircuitsListBox.Items.Add(CircuitsList(ErrorCounter))

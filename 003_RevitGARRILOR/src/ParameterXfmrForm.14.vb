@@ -418,7 +418,7 @@ Partial Public Class ParameterXfmrForm
         saveFileDialog1.Filter = "Excel files|*.xls;*.xlsx;*.xlsm|All files (*.*)|*.*"
         Dim DialogResult As System.Windows.Forms.DialogResult = saveFileDialog1.ShowDialog()
 
-        If DialogResult = Windows.Forms.DialogResult.OK Then
+        If DialogResult = System.Windows.Forms.DialogResult.OK Then
             'check file output name.
             MyFilePath = saveFileDialog1.FileName
             Dim Myflag As Boolean = False
@@ -632,7 +632,7 @@ Partial Public Class ParameterXfmrForm
                 Try
                     ' Each collected per-element error becomes one line in the list dialog.
                     If InstanceErrorsList.Count > 0 Then
-                        Dim MyDialogBox1 As New SelectedCircuits
+                        Dim MyDialogBox1 As New SelectedCircuits(RevitData)
                         For Each errorstring As String In InstanceErrorsList
                             MyDialogBox1.CircuitsListBox.Items.Add(errorstring)
                         Next

@@ -11,7 +11,7 @@ Imports System.Threading
 Partial Public Class ParameterXfmrForm
     Inherits System.Windows.Forms.Form
 
-    Private Function TransferArrayBackgroundWorker_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) As Object(,)
+    Private Sub TransferArrayBackgroundWorker_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles TransferArrayBackgroundWorker.DoWork
         Dim WaitHandles As New List(Of System.Threading.WaitHandle)
         Dim ElemSets As New List(Of ElementSet)
 
@@ -77,8 +77,8 @@ Partial Public Class ParameterXfmrForm
         ' most 64 handles, so NumberOfThreadsToUse cannot exceed 64 here.
         WaitHandle.WaitAll(WaitHandles.ToArray())
 
-        Return Nothing
-    End Function
+        Return
+    End Sub
 
 
     Private Sub TransferArrayBackgroundWorker_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles TransferArrayBackgroundWorker.ProgressChanged

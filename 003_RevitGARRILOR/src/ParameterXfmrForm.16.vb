@@ -431,7 +431,7 @@ Partial Public Class ParameterXfmrForm
                     If ErrorIndex > 0 Then
                         ' The SelectedCircuits dialog's list box is reused to show the
                         ' collected messages.
-                        Dim SCDialog As New SelectedCircuits
+                        Dim SCDialog As New SelectedCircuits(RevitData)
                         For i = 0 To (ErrorIndex - 1)
                             SCDialog.CircuitsListBox.Items.Add(ErrorList(i))
                         Next

@@ -145,10 +145,11 @@ Partial Public Class ParameterXfmrForm
                     Dim SchedElementList As ICollection(Of Element) = SchedCollector.ToElements
                     Dim CheckRevision As Boolean = False
                     For Each SchedElement As Element In SchedElementList
+                        CheckRevision = False
                         Try
                             ' The try guards elements whose Category is missing; once
-                            ' CheckRevision is set it stays set for the rest of this schedule, so
-                            ' that element and every one after it are left out.
+                            ' CheckRevision is set, that element is left out (it is reset for
+                            ' each element).
                             If SchedElement.Category.Id.IntegerValue = -2001352 Then CheckRevision = True 'Schedule Revisions tend to not be the result of a filter for elements in the model
                         Catch ex As Exception
 

@@ -287,7 +287,7 @@ EndOfLoop:
             If CheckStringCounter > 0 Then
                 ' The SelectedCircuits dialog is reused to show every collected line, both the
                 ' returned strings and the failure lines.
-                Dim CircuitsForm As New SelectedCircuits
+                Dim CircuitsForm As New SelectedCircuits(RevitData)
                 For CheckStringForCounter = 0 To CheckStringCounter - 1
                     CircuitsForm.CircuitsListBox.Items.Add(DoneModifyList(CheckStringForCounter))
                 Next

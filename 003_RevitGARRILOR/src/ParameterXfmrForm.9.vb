@@ -43,7 +43,7 @@ Partial Public Class ParameterXfmrForm
             Case DisplayUnitType.DUT_METERS_CENTIMETERS  'm
                 Return (FeetInput * 0.3048)
             Case DisplayUnitType.DUT_DECIMAL_FEET ''feet
-                Return (FeetInput * 12.0)
+                Return (FeetInput)
             Case DisplayUnitType.DUT_FEET_FRACTIONAL_INCHES ''feet fractional inches
                 Return (FeetInput)
             Case DisplayUnitType.DUT_FRACTIONAL_INCHES  'fractional inches
@@ -81,7 +81,7 @@ Partial Public Class ParameterXfmrForm
             Case DisplayUnitType.DUT_METERS_CENTIMETERS  'm
                 Return (FeetInput / 0.3048)
             Case DisplayUnitType.DUT_DECIMAL_FEET ''feet
-                Return (FeetInput / 12.0)
+                Return (FeetInput)
             Case DisplayUnitType.DUT_FEET_FRACTIONAL_INCHES ''feet fractional inches
                 Return (FeetInput)
             Case DisplayUnitType.DUT_FRACTIONAL_INCHES  'fractional inches

@@ -728,7 +728,7 @@ skip3:
                 If (j > 0) Then
                     ' SelectedCircuits is used only as a list display. Each collected message or
                     ' failure note becomes one line, in the order it was recorded.
-                    Dim SelectElementsToAdjust As New SelectedCircuits
+                    Dim SelectElementsToAdjust As New SelectedCircuits(RevitData)
                     For counter = 0 To j - 1
                         SelectElementsToAdjust.CircuitsListBox.Items.Add(strElementsWithExcessiveParamValueLength(counter))
                     Next
@@ -2002,7 +2002,7 @@ skip3:
                             ' failure to display the list is reported, and the export still
                             ' finishes.
                             If (j > 0) Then
-                                Dim SelectElementsToAdjust As New SelectedCircuits
+                                Dim SelectElementsToAdjust As New SelectedCircuits(RevitData)
                                 For counter = 0 To j - 1
                                     SelectElementsToAdjust.CircuitsListBox.Items.Add(strElementsWithExcessiveParamValueLength(counter))
                                 Next

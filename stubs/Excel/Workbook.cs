@@ -88,7 +88,7 @@ namespace Microsoft.Office.Interop.Excel
     }
 
     // Defined names: the workbook's, then each sheet's own (named "Sheet!Name" as Excel lists them).
-    public class Names : IEnumerable
+    public partial class Names : IEnumerable
     {
         readonly Workbook wb;
         internal Names(Workbook wb) { this.wb = wb; }
@@ -105,14 +105,14 @@ namespace Microsoft.Office.Interop.Excel
     }
 
     // Excel's Name is an interface (a C# class cannot hold a member named as itself).
-    public interface Name
+    public partial interface Name
     {
         string Name { get; }
         string RefersTo { get; }
         Range RefersToRange { get; }
     }
 
-    public class DefinedName : Name
+    public partial class DefinedName : Name
     {
         readonly Workbook wb;
         readonly IXLNamedRange named;

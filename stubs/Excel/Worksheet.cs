@@ -7,7 +7,7 @@ using ClosedXML.Excel;
 
 namespace Microsoft.Office.Interop.Excel
 {
-    public class Worksheet
+    public partial class Worksheet
     {
         internal readonly Workbook wb;
         internal readonly IXLWorksheet ws;
@@ -44,7 +44,7 @@ namespace Microsoft.Office.Interop.Excel
         internal static bool Given(object o) => o != null && !(o is Missing);
     }
 
-    public class Range
+    public partial class Range
     {
         internal readonly int r1, c1, rows, cols, kind;   // kind: 0 cells, 1 rows, 2 columns
 

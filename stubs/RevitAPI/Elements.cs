@@ -49,7 +49,7 @@ namespace Autodesk.Revit.DB
 
     public partial class FamilyInstance : Element
     {
-        public FamilySymbol Symbol { get { return Document.GetElement(TypeId) as FamilySymbol; } }
+        public FamilySymbol Symbol { get { return Document.GetElement(TypeId) as FamilySymbol; } set { TypeAs(value); } }
         public Element Host { get { return Document.GetElement(new ElementId(int.Parse(Attr("host") ?? "-1"))); } }
     }
 
