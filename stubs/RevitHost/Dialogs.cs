@@ -49,6 +49,7 @@ namespace RevitHost
                     var list = (ListBox)control;
                     foreach (var item in kv[1].Split('|')) { int i = list.FindStringExact(item); if (i >= 0) list.SetSelected(i, true); }
                 }
+                else if (control is TabControl) ((TabControl)control).SelectedTab = ((TabControl)control).TabPages[kv[1]];
                 else if (control != null) control.Text = kv[1];
             }
             var buttons = All(form).OfType<Button>().Where(b => b.Visible).ToList();
