@@ -278,9 +278,6 @@ namespace Autodesk.Revit.UI.Selection
 {
     using DB = Autodesk.Revit.DB;
 
-    [Flags]
-    public enum ObjectSnapTypes { None = 0, Endpoints = 1, Midpoints = 2, Nearest = 4, WorkPlaneGrid = 8, Intersections = 16, Centers = 32, Perpendicular = 64, Tangents = 128, Quadrants = 256, Points = 512 }
-
     /// <summary>Adding to or clearing the selection set writes through to the host's selection.</summary>
     public partial class SelElementSet
     {
@@ -303,22 +300,5 @@ namespace Autodesk.Revit.DB
         public LogicalOrFilter(ElementFilter a, ElementFilter b) { this.a = a; this.b = b; }
         internal override bool Passes(Element e) { return a.Passes(e) || b.Passes(e); }
     }
-    public partial class View
-    {
-        /// <summary>The view scale (attribute scale; 96 = 1/8" = 1'-0").</summary>
-        public int Scale { get { return int.Parse(Attr("scale") ?? "96"); } }
-    }
-    public partial class Document
-    {
-        public Creation.Document Create { get { return new Creation.Document(this); } }
-    }
-}
-
-namespace Autodesk.Revit.Creation
-{
-    public partial class Document
-    {
-        readonly DB.Document doc;
-        internal Document(DB.Document doc) { this.doc = doc; }
-    }
+    // View.Scale, Document.Create and Creation.Document's constructor: one copy, in Drafting.cs (issue 11).
 }

@@ -1,8 +1,8 @@
 // Stand-in for the Revit API members the Parameter Transformer (003, 2014ParameterXfmr.dll) calls:
-// groups, openings, wall sweep hosts, door rooms, subcategories, dependent views, checkout status,
-// worksets as previews, format options, curve comparison and arc/ellipse measures, TaskDialog.
+// groups, openings, wall sweep hosts, door rooms, checkout status, worksets as previews, format
+// options, curve comparison and arc/ellipse measures.
 // Model file: Group/GroupType/Opening elements by class; hosts="id id" on a WallSweep, host="id" on an
-// Opening, fromRoom/toRoom="id" on a door, parentView="id" on a dependent view; an arc or ellipse curve
+// Opening, fromRoom/toRoom="id" on a door; an arc or ellipse curve
 // carries center="x,y,z" and radius (radiusX/radiusY).
 using System;
 using System.Collections.Generic;
@@ -41,30 +41,10 @@ namespace Autodesk.Revit.DB
         public Category FamilyCategory { get { return Category; } }
     }
 
-    // The stand-in's categories have no subcategories.
-    public partial class CategoryNameMap : IEnumerable<Category>
-    {
-        readonly List<Category> items = new List<Category>();
-        public IEnumerator<Category> GetEnumerator() { return items.GetEnumerator(); }
-        System.Collections.IEnumerator System.Collections.IEnumerable.GetEnumerator() { return GetEnumerator(); }
-    }
-    public partial class Category
-    {
-        public CategoryNameMap SubCategories { get { return new CategoryNameMap(); } }
-    }
-
     public partial class ElementCategoryFilter
     {
         public ElementCategoryFilter(ElementId categoryId) : this((BuiltInCategory)categoryId.IntegerValue, false) { }
         public ElementCategoryFilter(ElementId categoryId, bool inverted) : this((BuiltInCategory)categoryId.IntegerValue, inverted) { }
-    }
-
-    public partial class View
-    {
-        public ICollection<ElementId> GetDependentViewIds()
-        {
-            return Document.AllElements.OfType<View>().Where(v => v.Attr("parentView") == Id.IntegerValue.ToString()).Select(v => v.Id).ToList();
-        }
     }
 
     public partial class ExternalFileReference
@@ -135,34 +115,5 @@ namespace Autodesk.Revit.DB
         public XYZ Center { get { return center; } }
         public double RadiusX { get { return radiusX; } }
         public double RadiusY { get { return radiusY; } }
-    }
-}
-
-namespace Autodesk.Revit.UI.Selection
-{
-    public partial class SelElementSet
-    {
-        public static SelElementSet Create() { return new SelElementSet(); }
-    }
-}
-
-namespace Autodesk.Revit.Creation
-{
-    public partial class Application
-    {
-        public DB.Line NewLineBound(DB.XYZ start, DB.XYZ end) { return DB.Line.CreateBound(start, end); }
-    }
-}
-
-namespace Autodesk.Revit.UI
-{
-    // Revit's task dialog: a modal message box with the title and text.
-    public partial class TaskDialog
-    {
-        public static TaskDialogResult Show(string title, string mainInstruction)
-        {
-            System.Windows.Forms.MessageBox.Show(mainInstruction, title);
-            return TaskDialogResult.Close;
-        }
     }
 }
