@@ -13,18 +13,8 @@ namespace Autodesk.Revit.DB
 {
     public enum ViewDuplicateOption { Duplicate, AsDependent, WithDetailing }
     public enum DisplayUnit { IMPERIAL, METRIC }
-    public enum UnitType { UT_Length }
     public partial class CopyPasteOptions { }
     public partial class Phase : Element { }
-    public partial class FormatOptions
-    {
-        internal FormatOptions(DisplayUnitType dut) { DisplayUnits = dut; }
-        public DisplayUnitType DisplayUnits { get; }
-    }
-    public partial class Units
-    {
-        public FormatOptions GetFormatOptions(UnitType unitType) { return new FormatOptions(length); }
-    }
     public partial class ModelPath
     {
         /// <summary>The server of a server-based central model (RSN://server/...); empty for a file path.</summary>
