@@ -373,9 +373,9 @@ Partial Public Class PSched2
             End If
         Next
 
-        ' Sorts ascending by the first column in display order after the rows and selection are
+        ' Sorts ascending by the first column (Mono's GetFirstColumn(None) gives Nothing) after the rows and selection are
         ' set.
-        SPListDataGrid.Sort(SPListDataGrid.Columns.GetFirstColumn(DataGridViewElementStates.None), System.ComponentModel.ListSortDirection.Ascending)
+        SPListDataGrid.Sort(SPListDataGrid.Columns(0), System.ComponentModel.ListSortDirection.Ascending)
 
     End Sub
 

@@ -85,4 +85,78 @@ Public Class ParamSchedulerTests
         Assert.Equal(G1, read.GUID.ToString())
         Assert.Equal(ParameterType.ElectricalPotential, read.ParameterType)
     End Sub
+    ' Answers the modal dialogs a job opens: a category picker gets Pick checked and OK, anything else is closed.
+    Shared Pick As String = "Lighting Fixtures", Said As New List(Of String)
+    Shared Function Answering() As Timer
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each d As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible).ToList()
+                                   Said.Add(d.Text)
+                                   If TypeOf d Is Revit.GARRILOR.CategorySelector Then
+                                       Dim l = d.Controls.OfType(Of CheckedListBox).First()
+                                       l.SetItemChecked(l.Items.IndexOf(Pick), True)
+                                       d.Controls.OfType(Of Button).First().PerformClick()
+                                   Else
+                                       d.Close()
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        Return t
+    End Function
+
+    Shared Function Invoke(f As Object, name As String, ParamArray args() As Object) As Object
+        Return f.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).Invoke(f, args)
+    End Function
+
+    Shared Function SPFile() As String
+        Dim file = Path.GetTempFileName()
+        IO.File.WriteAllText(file, "# This is a Revit shared parameter file." & vbCrLf & "*META" & vbTab & "VERSION" & vbTab & "MINVERSION" & vbCrLf & "META" & vbTab & "2" & vbTab & "1" & vbCrLf &
+            "*GROUP" & vbTab & "ID" & vbTab & "NAME" & vbCrLf & "GROUP" & vbTab & "1" & vbTab & "Electrical" & vbCrLf &
+            "*PARAM" & vbTab & "GUID" & vbTab & "NAME" & vbTab & "DATATYPE" & vbTab & "DATACATEGORY" & vbTab & "GROUP" & vbTab & "VISIBLE" & vbCrLf &
+            "PARAM" & vbTab & G1 & vbTab & "Circuit Note" & vbTab & "TEXT" & vbTab & vbTab & "1" & vbTab & "1" & vbCrLf &
+            "PARAM" & vbTab & G2 & vbTab & "Lamp Load" & vbTab & "INTEGER" & vbTab & vbTab & "1" & vbTab & "1" & vbCrLf)
+        Return file
+    End Function
+
+    ' The form on a document, with the shared parameter file as source and its parameters in the selected grid.
+    Shared Function FromSPFile(doc As Document) As Revit.GARRILOR.PSched2
+        Dim f As New Revit.GARRILOR.PSched2(New ExternalCommandData(New UIApplication(doc.Application)))
+        f.Show()
+        Find(Of ComboBox)(f, "SPFilePathBox").Text = SPFile()
+        Find(Of RadioButton)(f, "SPFileRadioButton").Checked = True
+        Find(Of Button)(f, "AddToListButton").PerformClick()
+        Return f
+    End Function
+
+    Shared Sub Edit(f As Form, row As Integer, col As Integer, value As String)
+        Dim grid = Find(Of DataGridView)(f, "SelectedParamsDataGrid")
+        grid.Rows(row).Cells(col).Value = value
+        grid.CurrentCell = grid.Rows(row).Cells(col)
+        Invoke(f, "SelectedParamsDataGrid_CellEndEdit", grid, Nothing)
+    End Sub
+
+    <Fact> Public Sub SharedParametersAreAddedToAFamilyWithKindGroupFormulaAndValues()
+        Dim file = Path.GetTempFileName() & ".rfa"
+        Call <model title="Lamp.rfa" family="true" activeView="2"><element id="1" class="Family" name="Lamp">
+                 <familyType name="60W"/><familyType name="100W"/></element><element id="2" class="View" name="Ref. Level"/></model>.Save(file)
+        Dim doc = StandIn.ModelFile.Load(file, New Autodesk.Revit.ApplicationServices.Application())
+        doc.IsFamilyDocument = True
+        Dim f = FromSPFile(doc)
+        Dim grid = Find(Of DataGridView)(f, "SelectedParamsDataGrid")
+        Assert.Equal(2, grid.Rows.Count)
+        Dim note = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = "Circuit Note").Index
+        Edit(f, note, 1, "Type") : Edit(f, note, 2, "ELECTRICAL") : Edit(f, note, 10, "A1")
+        Edit(f, 1 - note, 11, "20 * 3")
+        Using Answering()
+            Find(Of Button)(f, "ApplySelectedParametersButton").PerformClick()
+        End Using
+        Dim fm = doc.FamilyManager
+        Assert.False(fm.Parameter("Circuit Note").IsInstance)
+        Assert.Equal(BuiltInParameterGroup.PG_AELECTRICAL, fm.Parameter("Circuit Note").Definition.ParameterGroup)
+        Assert.True(fm.Types.Cast(Of FamilyType).All(Function(t) t.AsString(fm.Parameter("Circuit Note")) = "A1"))
+        Assert.Equal("20 * 3", fm.Parameter("Lamp Load").Formula)
+        Assert.Equal(G2, fm.Parameter("Lamp Load").GUID.ToString())
+        f.Close()
+    End Sub
 End Class
