@@ -125,6 +125,8 @@ namespace Autodesk.Revit.DB
         public TransactionStatus Commit()
         {
             if (status != TransactionStatus.Started) throw new InvalidOperationException("The transaction has not been started.");
+            // A commit that changed the model leaves the document modified (Close(True) then saves it).
+            if (!System.Xml.Linq.XNode.DeepEquals(doc.openSnapshot, StandIn.ModelFile.Save(doc))) doc.IsModified = true;
             doc.openTransaction = null;
             doc.openSnapshot = null;
             status = TransactionStatus.Committed;

@@ -14,7 +14,9 @@ Public Class ParamSchedulerTests
         Dim file = Path.GetTempFileName()
         Dim model = <model title="Offices" activeView="40" selection="20 21">
                         <element id="2" class="Level" name="Level 1" category="OST_Levels"/>
-                        <element id="10" class="Family" name="Lamp"/>
+                        <element id="10" class="Family" name="Lamp">
+                            <familyParameter name="Lamp Load" datatype="Integer" instance="true" guid=<%= G2 %> formula="30 * 2"/>
+                        </element>
                         <element id="11" class="FamilySymbol" name="60W" family="10" category="OST_LightingFixtures"/>
                         <element id="12" class="Family" name="Downlight"/>
                         <element id="13" class="FamilySymbol" name="Small" family="12" category="OST_LightingFixtures"/>
@@ -86,7 +88,8 @@ Public Class ParamSchedulerTests
         Assert.Equal(ParameterType.ElectricalPotential, read.ParameterType)
     End Sub
     ' Answers the modal dialogs a job opens: a category picker gets Pick checked and OK, anything else is closed.
-    Shared Pick As String = "Lighting Fixtures", Said As New List(Of String)
+    ' A dialog with a combo box (template name, file name) gets Text typed and its OK/Save button.
+    Shared Pick As String = "Lighting Fixtures", Said As New List(Of String), Text As String
     Shared Function Answering() As Timer
         Dim t As New Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
@@ -96,6 +99,9 @@ Public Class ParamSchedulerTests
                                        Dim l = d.Controls.OfType(Of CheckedListBox).First()
                                        l.SetItemChecked(l.Items.IndexOf(Pick), True)
                                        d.Controls.OfType(Of Button).First().PerformClick()
+                                   ElseIf Text IsNot Nothing AndAlso All(d).OfType(Of ComboBox).Any() Then
+                                       All(d).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Text
+                                       All(d).OfType(Of Button).First(Function(b) {"OK", "Save", "&Save", "Open", "&Open"}.Contains(b.Text)).PerformClick()
                                    Else
                                        d.Close()
                                    End If
@@ -103,6 +109,10 @@ Public Class ParamSchedulerTests
                            End Sub
         t.Start()
         Return t
+    End Function
+
+    Shared Function All(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(All(x)))
     End Function
 
     Shared Function Invoke(f As Object, name As String, ParamArray args() As Object) As Object
@@ -123,6 +133,7 @@ Public Class ParamSchedulerTests
     Shared Function FromSPFile(doc As Document) As Revit.GARRILOR.PSched2
         Dim f As New Revit.GARRILOR.PSched2(New ExternalCommandData(New UIApplication(doc.Application)))
         f.Show()
+        Find(Of TabControl)(f, "TabControl1").SelectedIndex = 0
         Find(Of ComboBox)(f, "SPFilePathBox").Text = SPFile()
         Find(Of RadioButton)(f, "SPFileRadioButton").Checked = True
         Find(Of Button)(f, "AddToListButton").PerformClick()
@@ -157,6 +168,122 @@ Public Class ParamSchedulerTests
         Assert.True(fm.Types.Cast(Of FamilyType).All(Function(t) t.AsString(fm.Parameter("Circuit Note")) = "A1"))
         Assert.Equal("20 * 3", fm.Parameter("Lamp Load").Formula)
         Assert.Equal(G2, fm.Parameter("Lamp Load").GUID.ToString())
+        f.Close()
+    End Sub
+    <Fact> Public Sub SharedParametersAreAddedToTheSelectedElementsFamilies()
+        Dim doc = Project()
+        Dim f = FromSPFile(doc)
+        Call New UIApplication(doc.Application).ActiveUIDocument.Selection.SetElementIds({New ElementId(21)})
+        Using Answering()
+            Find(Of Button)(f, "AddToSelectedElementsButton").PerformClick()
+        End Using
+        Assert.Equal(G2, doc.GetElement(New ElementId(21)).LookupParameter("Lamp Load").GUID.ToString())
+        Assert.NotNull(doc.EditFamily(doc.GetElement(New ElementId(12))).FamilyManager.Parameter("Circuit Note"))
+        f.Close()
+    End Sub
+
+    <Fact> Public Sub SharedParametersAreBoundToTheCategoriesPicked()
+        Dim doc = Project()
+        Dim f = FromSPFile(doc)
+        Using Answering()
+            Find(Of Button)(f, "ApplySelectedParametersButton").PerformClick()
+        End Using
+        Assert.Equal(2, doc.ParameterBindings.Size)
+        Assert.Contains("Select Categories: All Parameters", Said)
+        Assert.Equal(G2, doc.GetElement(New ElementId(21)).LookupParameter("Lamp Load").GUID.ToString())
+        f.Close()
+    End Sub
+
+    <Fact> Public Sub SelectedParametersAreExportedToASharedParameterFile()
+        Dim doc = Project()
+        Dim f = FromSPFile(doc)
+        Text = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".txt")
+        Using Answering()
+            Find(Of Button)(f, "ExportToFileButton").PerformClick()
+        End Using
+        Dim written = IO.File.ReadAllText(Text)
+        Text = Nothing
+        Assert.Contains(G1 & vbTab & "Circuit Note", written)
+        Assert.Contains(G2 & vbTab & "Lamp Load" & vbTab & "INTEGER", written)
+        f.Close()
+    End Sub
+
+    <Fact> Public Sub ATemplateIsSavedAndReadBack()
+        Dim doc = Project()
+        Dim f = FromSPFile(doc)
+        Text = "Lighting"
+        Using Answering()
+            Find(Of Button)(f, "SaveTemplateButton").PerformClick()
+            Find(Of RadioButton)(f, "ScheduleTemplatesRadioButton").Checked = True
+        End Using
+        Text = Nothing
+        Dim g As New Revit.GARRILOR.PSched2(New ExternalCommandData(New UIApplication(doc.Application)))
+        g.Show()
+        Find(Of RadioButton)(g, "ScheduleTemplatesRadioButton").Checked = True
+        Find(Of ListBox)(g, "ScheduleTypeListBox").SelectedItem = "Lighting"
+        Dim names = Find(Of DataGridView)(g, "SPListDataGrid").Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value) & "|" & CStr(r.Cells(2).Value))
+        Assert.Equal({"Circuit Note|" & G1, "Lamp Load|" & G2}, names.ToArray())
+        f.Close() : g.Close()
+    End Sub
+    Shared Function Column(f As Form, i As Integer) As String()
+        Return Find(Of DataGridView)(f, "SPListDataGrid").Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value) & "=" & CStr(r.Cells(i).Value)).ToArray()
+    End Function
+
+    <Fact> Public Sub ParametersAreGatheredFromSelectedElementsWithFormulasAndValues()
+        Dim doc = Project()
+        Dim f As New Revit.GARRILOR.PSched2(New ExternalCommandData(New UIApplication(doc.Application)))
+        f.Show()
+        Find(Of TabControl)(f, "TabControl1").SelectedIndex = 0
+        Find(Of RadioButton)(f, "CurrentDocumentRadioButton").Checked = True
+        Find(Of RadioButton)(f, "SelectedElemsRadioButton").Checked = True
+        Find(Of CheckBox)(f, "ExtractValuesCheckBox").Checked = True
+        Assert.Equal({"Circuit Note=A1", "Lamp Load=60"}, Column(f, 3))
+        Find(Of CheckBox)(f, "ExtractFormulasCheckBox").Checked = True
+        Assert.Equal({"Circuit Note=", "Lamp Load=30 * 2"}, Column(f, 4))
+        Assert.Equal({"Circuit Note=A1", "Lamp Load="}, Column(f, 3))
+        Dim families = Find(Of ListBox)(f, "SelectedFamiliesListBox")
+        families.SetSelected(families.FindString("Lamp"), False)   ' Downlight alone: no shared parameters
+        Assert.Empty(Column(f, 0))
+        Find(Of Button)(f, "SetSelectedFamiliesButton").PerformClick()
+        Assert.Equal({21}, doc.SelectedIds.Select(Function(i) i.IntegerValue))
+        f.Close()
+    End Sub
+
+    <Fact> Public Sub ParametersAreGatheredFromSchedulesAndTheirElementsSelected()
+        Dim doc = Project()
+        Dim f As New Revit.GARRILOR.PSched2(New ExternalCommandData(New UIApplication(doc.Application)))
+        f.Show()
+        Call New UIApplication(doc.Application).ActiveUIDocument.Selection.SetElementIds({New ElementId(2)})
+        Find(Of TabControl)(f, "TabControl1").SelectedIndex = 0
+        Find(Of RadioButton)(f, "CurrentDocumentRadioButton").Checked = True
+        Find(Of RadioButton)(f, "ScheduledParamsRadioButton").Checked = True
+        Assert.Equal({"Circuit Note=" & G1, "Lamp Load=" & G2}, Column(f, 2))
+        Find(Of Button)(f, "SetScheduledElementsButton").PerformClick()
+        Assert.Equal({20, 21}, doc.SelectedIds.Select(Function(i) i.IntegerValue).OrderBy(Function(i) i))
+        f.Close()
+    End Sub
+
+    <Fact> Public Sub CancelStopsAFolderRun()
+        Dim folder = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        For i = 1 To 40
+            Call <model title="F.rfa" family="true"><element id="1" class="Family" name=<%= "F" & i %>><familyType name="T"/></element></model>.Save(Path.Combine(folder, "F" & i & ".rfa"))
+        Next
+        Dim f = FromSPFile(Project())
+        Dim cancel = Find(Of Button)(f, "ProgressCancelButton")
+        Dim clicker As New Timer With {.Interval = 1}
+        AddHandler clicker.Tick, Sub() If cancel.Visible Then cancel.PerformClick()
+        Text = Path.Combine(folder, "x.rfa")
+        Said.Clear()
+        Using Answering()
+            clicker.Start()
+            Find(Of Button)(f, "ProcessFolderOfFamiliesButton").PerformClick()
+            clicker.Dispose()
+        End Using
+        Text = Nothing
+        Assert.Contains("Cancelled", Said)
+        Dim done = Directory.GetFiles(folder).Count(Function(x) IO.File.ReadAllText(x).Contains("Circuit Note"))
+        Assert.InRange(done, 1, 39)
         f.Close()
     End Sub
 End Class
