@@ -100,7 +100,7 @@ namespace Autodesk.Revit.DB
     {
         readonly Document doc;
         internal Settings(Document doc) { this.doc = doc; }
-        public Categories Categories { get { return new Categories(); } }
+        public Categories Categories { get { return new Categories { doc = doc }; } }
     }
 
     public enum TransactionStatus { Uninitialized, Started, RolledBack, Committed, Pending, Error, Proceed }
@@ -125,6 +125,7 @@ namespace Autodesk.Revit.DB
         public TransactionStatus Commit()
         {
             if (status != TransactionStatus.Started) throw new InvalidOperationException("The transaction has not been started.");
+            UpdaterRegistry.Committing(doc, doc.openSnapshot);
             // A commit that changed the model leaves the document modified (Close(True) then saves it).
             if (!System.Xml.Linq.XNode.DeepEquals(doc.openSnapshot, StandIn.ModelFile.Save(doc))) doc.IsModified = true;
             doc.openTransaction = null;

@@ -300,22 +300,5 @@ namespace Autodesk.Revit.DB
         public LogicalOrFilter(ElementFilter a, ElementFilter b) { this.a = a; this.b = b; }
         internal override bool Passes(Element e) { return a.Passes(e) || b.Passes(e); }
     }
-    public partial class View
-    {
-        /// <summary>The view scale (attribute scale; 96 = 1/8" = 1'-0").</summary>
-        public int Scale { get { return int.Parse(Attr("scale") ?? "96"); } }
-    }
-    public partial class Document
-    {
-        public Creation.Document Create { get { return new Creation.Document(this); } }
-    }
-}
-
-namespace Autodesk.Revit.Creation
-{
-    public partial class Document
-    {
-        readonly DB.Document doc;
-        internal Document(DB.Document doc) { this.doc = doc; }
-    }
+    // View.Scale, Document.Create and Creation.Document's constructor: one copy, in Drafting.cs (issue 11).
 }
