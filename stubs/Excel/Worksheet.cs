@@ -7,7 +7,7 @@ using ClosedXML.Excel;
 
 namespace Microsoft.Office.Interop.Excel
 {
-    public class Worksheet
+    public partial class Worksheet
     {
         internal readonly Workbook wb;
         internal readonly IXLWorksheet ws;
