@@ -588,7 +588,7 @@ namespace Autodesk.Revit.DB
         internal IEnumerable<Element> ShownElements()
         {
             var cat = Attr("scheduleCategory");
-            return Document.AllElements.Where(e => !(e is ElementType) && !(e is View) && e.Category != null && cat != null && Categories.Find(cat).Name == e.Category.Name);
+            return Document.AllElements.Where(e => !(e is ElementType) && !(e is View) && !(e is Family) && e.Category != null && cat != null && Categories.Find(cat).Name == e.Category.Name);
         }
     }
     public partial class ScheduleFieldId
