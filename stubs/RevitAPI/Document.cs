@@ -76,9 +76,10 @@ namespace Autodesk.Revit.DB
             CheckModifiable();
             if (!elements.ContainsKey(id.IntegerValue)) throw new ArgumentException("The element does not exist in the document.");
             var gone = new List<ElementId> { id };
-            // Elements hosted by, tagging or owned by the deleted one go with it.
+            // Elements hosted by, tagging or owned by the deleted one go with it, as do the types of a family and the instances of a type.
             foreach (var e in elements.Values.ToList())
-                if (e.Attr("host") == id.IntegerValue.ToString() || e.Attr("tagged") == id.IntegerValue.ToString() || e.OwnerViewId == id) gone.AddRange(Delete(e.Id));
+                if (elements.ContainsKey(e.Id.IntegerValue) && (e.Attr("host") == id.IntegerValue.ToString() || e.Attr("tagged") == id.IntegerValue.ToString() || e.OwnerViewId == id
+                    || e.TypeId == id || e.Attr("family") == id.IntegerValue.ToString())) gone.AddRange(Delete(e.Id));
             elements.Remove(id.IntegerValue);
             SelectedIds.Remove(id);
             IsModified = true;
