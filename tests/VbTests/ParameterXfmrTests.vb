@@ -1,5 +1,10 @@
 Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
 Imports System.Xml.Linq
+Imports Autodesk.Revit.DB
+Imports Autodesk.Revit.UI
+Imports ClosedXML.Excel
 Imports Xunit
 
 ' Parameter Transformer (issue 13): from the host through the bridge (Updateparametermodifier) to
@@ -38,5 +43,153 @@ Public Class ParameterXfmrTests
     Sub FixedValueIsWritten()
         Dim result = Run(<dialog button="Modify Parameters" set="TabControl1=TabPage2;textbox_byname=Mark;RadioButton_value=true;textbox_value=X1;RadioButton_InstanceOnly=true"/>)
         Assert.Equal({"X1", "X1", "X1"}, {Mark(result, "30"), Mark(result, "31"), Mark(result, "32")})
+    End Sub
+
+    ' The form itself on the example model plus extra elements; modal boxes are answered by a timer (Yes, Save/Open to
+    ' the file SaveAs, all names in the create-parameters list, Save in Manage Presets), their texts kept in Said.
+    Shared Said As New List(Of String), SaveAs As String, Doc As Document, Saved As Boolean
+    Shared Function Open(ParamArray extra As XElement()) As Revit.GARRILOR.ParameterXfmrForm
+        Said.Clear() : Saved = False
+        Dim file = Path.GetTempFileName()
+        Dim m = XElement.Load(Path.Combine(AppContext.BaseDirectory, "..", "examples", "parameterxfmr.xml"))
+        m.Add(extra) : m.Save(file)
+        Doc = StandIn.ModelFile.Load(file, New Autodesk.Revit.ApplicationServices.Application())
+        Dim f As New Revit.GARRILOR.ParameterXfmrForm(New ExternalCommandData(New UIApplication(Doc.Application)))
+        Using Answering() : f.Show() : End Using
+        Return f
+    End Function
+    Shared Function C(Of T As Control)(f As Form, name As String) As T
+        Return CType(f.Controls.Find(name, True)(0), T)
+    End Function
+    Shared Function All(x As Control) As IEnumerable(Of Control)
+        Return x.Controls.Cast(Of Control).SelectMany(Function(y) {y}.Concat(All(y)))
+    End Function
+    Shared Function Answering() As Timer
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each d As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible).ToList()
+                                   Said.Add(d.Text & ": " & CStr(d.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(d)))
+                                   Dim buttons = All(d).OfType(Of Button)
+                                   Dim box = All(d).OfType(Of ComboBox).FirstOrDefault(Function(x) x.DropDownStyle = ComboBoxStyle.DropDown)
+                                   If TypeOf d Is Revit.GARRILOR.ParameterToCreateSelector Then
+                                       Dim l = All(d).OfType(Of ListBox).First()
+                                       For i = 0 To l.Items.Count - 1 : l.SetSelected(i, True) : Next
+                                       buttons.First(Function(b) b.Text = "OK").PerformClick()
+                                   ElseIf d.Text = "Manage Presets" AndAlso Not Saved Then
+                                       Saved = True
+                                       d.BeginInvoke(New Action(AddressOf buttons.First(Function(b) b.Text = "Save Preset").PerformClick))
+                                   ElseIf buttons.Any(Function(b) b.Text.Replace("&", "") = "Yes") Then
+                                       buttons.First(Function(b) b.Text.Replace("&", "") = "Yes").PerformClick()
+                                   ElseIf box IsNot Nothing AndAlso d.Text <> "Manage Presets" Then
+                                       box.Text = SaveAs
+                                       buttons.First(Function(b) {"Save", "&Save", "Open", "&Open"}.Contains(b.Text)).PerformClick()
+                                   Else
+                                       d.Close()
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        Return t
+    End Function
+    Shared Sub Click(f As Form, button As String, Optional tab As Integer = -1)
+        If tab >= 0 Then C(Of TabControl)(f, "TabControl1").SelectedIndex = tab
+        SaveAs = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xlsx")
+        Using Answering() : C(Of Button)(f, button).PerformClick() : End Using
+    End Sub
+    Shared Function Cells(file As String) As String
+        Using wb As New XLWorkbook(file)
+            Return String.Join(" ", wb.Worksheet(1).CellsUsed().Select(Function(x) x.Address.ToStringRelative() & "=" & x.GetString()))
+        End Using
+    End Function
+    Shared Function Present(ParamArray ids As Integer()) As String
+        Return String.Join(" ", ids.Where(Function(i) Doc.GetElement(New ElementId(i)) IsNot Nothing))
+    End Function
+
+    <Fact> Sub ParametersGoToExcelAndEditedValuesComeBackCreatingMissingParameters()
+        Dim f = Open()
+        C(Of RadioButton)(f, "RadioButtonSelectedParams").Checked = True
+        C(Of ListBox)(f, "ListBoxParamsToExport").Items.AddRange({"Comments", "Mark"})
+        Click(f, "ExportToExcelButton", 2)
+        Assert.Equal("A5=ElementID C5=Comments D5=Mark A6=ElementID C6=Comments D6=Mark A7=30 C7=fire rated A8=31 C8=plain A9=32 C9=fire exit", Cells(SaveAs))
+        Using wb As New XLWorkbook(SaveAs)
+            wb.Worksheet(1).Cell("C8").Value = "edited" : wb.Worksheet(1).Cell("E5").Value = "Fire Rating" : wb.Worksheet(1).Cell("E9").Value = "60 min"
+            wb.Save()
+        End Using
+        C(Of CheckBox)(f, "EnableParamCreateCheckBox").Checked = True
+        Using Answering() : C(Of Button)(f, "WriteParamFromXLButton").PerformClick() : End Using
+        Assert.Equal("edited", Doc.GetElement(New ElementId(31)).LookupParameter("Comments").AsString())
+        Assert.Equal("60 min", Doc.GetElement(New ElementId(32)).LookupParameter("Fire Rating").AsString())
+    End Sub
+
+    <Fact> Sub ScheduledElementsAndFieldsAreExported()
+        Dim f = Open(<element id="40" class="SharedParameterElement" name="Comments"/>, <element id="41" class="ViewSchedule" name="Door Schedule" viewType="Schedule" scheduleCategory="OST_Doors" fields="40"/>)
+        C(Of TabControl)(f, "TabControl1").SelectedIndex = 2
+        C(Of RadioButton)(f, "RadioButtonScheduledParams").Checked = True
+        C(Of ListBox)(f, "ListBoxSchedules").SelectedItem = "Door Schedule"
+        Click(f, "UseScheduledElementsButton")
+        Click(f, "ExportToExcelButton")
+        Assert.Equal("A5=ElementID C5=Comments A6=ElementID C6=Comments A7=30 C7=fire rated A8=31 C8=plain A9=32 C9=fire exit", Cells(SaveAs))
+    End Sub
+
+    <Fact> Sub PurgeDeletesTheCheckedKinds()
+        Dim f = Open(<element id="50" class="ViewDrafting" name="Detail 1" category="OST_Views" viewType="DraftingView"/>,
+                     <element id="51" class="ViewSection" name="Section 1" category="OST_Views" viewType="Section"/>,
+                     <element id="52" class="RevitLinkType" name="Site.rvt"/>, <element id="53" class="RevitLinkInstance" name="Site.rvt" type="52" category="OST_RvtLinks"/>,
+                     <element id="54" class="Family" name="Old Chair" category="OST_Furniture"/>, <element id="55" class="FamilySymbol" name="Chair" category="OST_Furniture" family="54"/>,
+                     <element id="56" class="GroupType" name="Group 1" category="OST_IOSModelGroups"/>)
+        Dim l = C(Of CheckedListBox)(f, "PurgeItemsListBox")
+        For i = 0 To l.Items.Count - 1 : l.SetItemChecked(i, {"Drafting Views", "All Section Views", "Revit Links", "Unused Families", "Unused Groups"}.Contains(l.Items(i))) : Next
+        Click(f, "PurgeButton", 3)
+        Assert.Equal("2 20 21 30", Present(2, 20, 21, 30, 50, 51, 52, 53, 54, 55, 56))
+    End Sub
+
+    <Fact> Sub SheetsWithRevisionsGoToExcel()
+        Dim f = Open(<element id="1" class="ProjectInfo" category="OST_ProjectInformation" central="C:\Central\Tower.rvt">
+                         <workset id="101" name='View "Sheet: A101 - First Floor"' kind="ViewWorkset"/></element>,
+                     <element id="60" class="ViewSheet" category="OST_Sheets" name="First Floor"><param name="Sheet Number" bip="SHEET_NUMBER" type="String" value="A101"/></element>,
+                     <element id="61" class="Element" category="OST_RevisionClouds" name="Revision Cloud">
+                         <param name="Revision Number" type="String" value="1"/><param name="Workset" type="Integer" value="101"/></element>)
+        Click(f, "ListOfRevisedSheetsButton", 3)
+        Assert.EndsWith("A2=1 B2=Revision Cloud F2=A101 G2=First Floor H2=60", Cells(SaveAs))
+    End Sub
+
+    <Fact> Sub SavedPresetIsWrittenAndListed()
+        Dim f = Open()
+        C(Of RadioButton)(f, "OtherRadioButton").Checked = True
+        C(Of ListBox)(f, "CategoryListBox").SelectedItem = "Doors"
+        C(Of Button)(f, "AddCategoryToListButton").PerformClick()
+        C(Of ComboBox)(f, "FilterByParamComboBox").Text = "Comments"
+        C(Of ComboBox)(f, "FilterByCompareTypeComboBox").Text = "contains"
+        Click(f, "SaveAsPresetButton")
+        Dim ini = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "RFTools Files", "RFSettings.ini")
+        Assert.StartsWith("[ParameterTransformerPreset:Doors Filter]=Doors Filter" & vbTab & "Doors" & vbTab & "True" & vbTab & "False" & vbTab & "Comments" & vbTab & "contains", File.ReadAllText(ini))
+        Assert.Contains("Doors Filter", C(Of ComboBox)(f, "PresetsComboBox").Items.Cast(Of String))
+    End Sub
+
+    Shared Function PickType(f As Form) As Form
+        C(Of CheckBox)(f, "ItemizeTypesCheckBox").Checked = True
+        C(Of ListBox)(f, "ItemListBox").ClearSelected()
+        C(Of ListBox)(f, "ItemListBox").SelectedItem = "[Doors]->Single Door: 42in"
+        Return f
+    End Function
+
+    <Fact> Sub HighlightedItemsBecomeTheSelection()
+        Click(PickType(Open()), "FilterWholeSelectionButton")
+        Assert.Equal({32}, New UIApplication(Doc.Application).ActiveUIDocument.Selection.GetElementIds().Select(Function(i) i.IntegerValue))
+    End Sub
+
+    <Fact> Sub DeleteRemovesTheFilteredElements()
+        Dim f = PickType(Open())
+        Click(f, "FilterWholeSelectionButton")
+        Click(f, "DeleteElementsButton", 1)
+        Assert.Equal("30 31", Present(30, 31, 32))
+    End Sub
+
+    <Fact> Sub StatisticsSumTheParameterOverTheHighlightedItems()
+        Dim f = Open()
+        Dim t As New Transaction(Doc, "x") : t.Start() : Doc.GetElement(New ElementId(21)).LookupParameter("Type Mark").Set("4") : t.Commit()
+        C(Of Control)(f, "textbox_byname").Text = "Type Mark"
+        Click(f, "ParamStatsButton", 1)
+        Assert.Contains(Said, Function(x) x.Contains("Number of matching parameters: 3") AndAlso x.Contains("Sum of all found parameter values: 8"))
     End Sub
 End Class
