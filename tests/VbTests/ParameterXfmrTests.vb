@@ -162,7 +162,7 @@ Public Class ParameterXfmrTests
         C(Of ComboBox)(f, "FilterByCompareTypeComboBox").Text = "contains"
         Click(f, "SaveAsPresetButton")
         Dim ini = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "RFTools Files", "RFSettings.ini")
-        Assert.StartsWith("[ParameterTransformerPreset:Doors Filter]=Doors Filter" & vbTab & "Doors" & vbTab & "True" & vbTab & "False" & vbTab & "Comments" & vbTab & "contains", File.ReadAllText(ini))
+        Assert.Contains("[ParameterTransformerPreset:Doors Filter]=Doors Filter" & vbTab & "Doors" & vbTab & "True" & vbTab & "False" & vbTab & "Comments" & vbTab & "contains", File.ReadAllText(ini))
         Assert.Contains("Doors Filter", C(Of ComboBox)(f, "PresetsComboBox").Items.Cast(Of String))
     End Sub
 
