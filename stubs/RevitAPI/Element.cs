@@ -123,7 +123,7 @@ namespace Autodesk.Revit.DB
         public ElementId Id { get; internal set; }
         public string UniqueId { get { return "stand-in-" + Id.IntegerValue; } }
         internal string name = "";
-        public virtual string Name { get { return name; } set { Document.CheckModifiable(); name = value; } }
+        public virtual string Name { get { return name; } set { Document.CheckModifiable(); if (string.IsNullOrEmpty(value)) throw new ArgumentException("The name cannot be empty."); name = value; } }
         public Category Category { get; internal set; }
         public ElementId LevelId { get; set; } = ElementId.InvalidElementId;
         public ElementId OwnerViewId { get; internal set; } = ElementId.InvalidElementId;

@@ -1,6 +1,6 @@
 // Stand-in for Revit's members that Project Setup calls (RevitAPI.dll): sheets with title blocks and placeholders,
 // plan/drafting view creation, view templates, dependent views, crop boxes, copying elements between documents,
-// linked models (a RevitLinkType's model="file.xml" is opened as a document titled by the type's name), rooms,
+// linked models (open documents titled as the link type is named; ModelFile opens a link type's file="..."), rooms,
 // spaces, phases and room tags. Settings are kept as attributes of the element in the model file.
 using System;
 using System.Collections.Generic;
@@ -54,19 +54,6 @@ namespace Autodesk.Revit.DB
         public bool Insert(FamilySymbol f) { if (list.Contains(f)) return false; list.Add(f); return true; }
         public IEnumerator<FamilySymbol> GetEnumerator() { return list.GetEnumerator(); }
         System.Collections.IEnumerator System.Collections.IEnumerable.GetEnumerator() { return list.GetEnumerator(); }
-    }
-
-    public partial class RevitLinkType
-    {
-        /// <summary>Opens the linked model file (attribute model) as a document, as Revit has a loaded link open.</summary>
-        internal override void Loaded()
-        {
-            var file = Attr("model");
-            if (file == null || Document.Application == null || Document.LinkDocument(this) != null) return;
-            var app = Document.Application; var active = app.ActiveDocument;
-            StandIn.ModelFile.Load(file, app).Title = Name;
-            app.ActiveDocument = active; // the host model becomes the active one, not the link
-        }
     }
 
     public partial class View

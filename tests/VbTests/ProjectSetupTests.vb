@@ -1,9 +1,14 @@
 Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
 Imports System.Xml.Linq
+Imports Autodesk.Revit.DB
+Imports Autodesk.Revit.UI
 Imports Xunit
 
 ' Project Setup (issue 12) from the host example: the link's rooms become spaces, title blocks come from the link.
 Public Class ProjectSetupTests
+    Implements IDisposable
     Shared ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "ps-" & Guid.NewGuid().ToString("N"))
 
     <Fact> Public Sub LinkSetupCopiesTitleBlocksAndMakesNamedSpacesFromLinkedRooms()
@@ -21,7 +26,7 @@ Public Class ProjectSetupTests
         Dim host = Path.Combine(Dir, "host.xml")
         Call <model title="Mech" path="C:\P\Mech.rvt">
                  <element id="2" class="Level" name="Level 1" category="OST_Levels" elevation="0"/>
-                 <element id="40" class="RevitLinkType" name="Arch.rvt" category="OST_RvtLinks" model=<%= arch %>>
+                 <element id="40" class="RevitLinkType" name="Arch.rvt" category="OST_RvtLinks" file="arch.xml">
                      <param name="Room Bounding" type="Integer" bip="WALL_ATTR_ROOM_BOUNDING" value="0"/></element>
                  <element id="41" class="RevitLinkInstance" category="OST_RvtLinks" type="40" point="100,0,0"/>
                  <dialog/>
@@ -36,5 +41,54 @@ Public Class ProjectSetupTests
         Dim space = XElement.Load(host).<element>.Single(Function(e) e.@class = "Space")
         Assert.Equal("Office", space.@name)
         Assert.Equal("105,5,0", space.@point)
+    End Sub
+
+    ' A model with two levels, plan/ceiling/drafting view types and a title block; the form on it, dialogs closed as they come.
+    Function Open(ByRef doc As Document, Optional more As String = "") As Revit.GARRILOR.ProjectSetup
+        Directory.CreateDirectory(Dir)
+        Dim file = Path.Combine(Dir, Guid.NewGuid().ToString("N") & ".xml")
+        IO.File.WriteAllText(file, "<model title='Mech' activeView='10'><element id='10' class='ViewPlan' name='Level 1' category='OST_Views' level='2' viewType='FloorPlan'/>" &
+            "<element id='2' class='Level' name='Level 1' category='OST_Levels' elevation='0'/><element id='3' class='Level' name='Level 2' category='OST_Levels' elevation='12'/>" &
+            "<element id='5' class='ViewFamilyType' name='FP' viewFamily='FloorPlan'/><element id='6' class='ViewFamilyType' name='CP' viewFamily='CeilingPlan'/><element id='7' class='ViewFamilyType' name='D' viewFamily='Drafting'/>" &
+            "<element id='40' class='Family' name='TB'/><element id='41' class='FamilySymbol' name='E1' family='40' category='OST_TitleBlocks'/>" & more & "</model>")
+        Dim app As New Autodesk.Revit.ApplicationServices.Application()
+        doc = StandIn.ModelFile.Load(file, app)
+        If Closer Is Nothing Then
+            Closer = New Timer With {.Interval = 200}
+            AddHandler Closer.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible).ToList().ForEach(Sub(d) d.Close())
+            Closer.Start()
+        End If
+        Return New Revit.GARRILOR.ProjectSetup(New ExternalCommandData(New UIApplication(app)))
+    End Function
+    Dim Closer As Timer
+    Sub Dispose() Implements IDisposable.Dispose
+        If Closer IsNot Nothing Then Closer.Dispose()
+    End Sub
+    Shared Function Ctl(f As Object, name As String) As Object
+        Return f.GetType().GetField("_" & name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+    End Function
+    Shared Sub Run(f As Object, name As String)
+        Dim m = f.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance)
+        m.Invoke(f, If(m.GetParameters().Length = 0, Nothing, {Nothing, EventArgs.Empty}))
+    End Sub
+    Shared Function Named(doc As Document, t As Type) As List(Of String)
+        Return New FilteredElementCollector(doc).OfClass(t).ToElements().Select(Function(e) e.Name).ToList()
+    End Function
+
+    <Fact> Public Sub TemplateAndLevelMapperMakeSheetsAndViewsPlacedOnThem()
+        Dim doc As Document = Nothing
+        Dim f = Open(doc)
+        Run(f, "InitializeSheetAndViewTemplateGridsIfNotSet")   ' as the CREATE SHEETS tab does: the template workbook is written and read
+        Ctl(f, "LinkSheetListRadioButton").Checked = True
+        Ctl(f, "PlaceViewOnSheetCheckBox").Checked = True
+        Run(f, "CreateViewsSheetsButton_Click")
+        Run(f, "Button9_Click")
+        Dim sheets = New FilteredElementCollector(doc).OfClass(GetType(ViewSheet)).Cast(Of ViewSheet)().ToList()
+        Assert.Equal({"M001", "M11", "M12"}, sheets.Select(Function(s) s.SheetNumber).OrderBy(Function(s) s))
+        Assert.Contains("LEVEL 2 - MECHANICAL PLAN", sheets.Select(Function(s) s.Name))
+        Assert.Contains("Level 2 - MECHANICAL CEILING", Named(doc, GetType(ViewPlan)))
+        Assert.Contains("MECHANICAL LEGEND", Named(doc, GetType(ViewDrafting)))
+        Dim m12 = sheets.Single(Function(s) s.SheetNumber = "M12")
+        Assert.Equal("Level 2 - MECHANICAL PLAN", doc.GetElement(CType(doc.GetElement(m12.GetAllViewports().Single()), Viewport).ViewId).Name)
     End Sub
 End Class
