@@ -202,6 +202,15 @@ namespace Autodesk.Revit.DB
         }
         internal static Element CopyOne(Document src, Element e, Document dst)
         {
+            // A document has one Project Information: a copied one gives its values to it.
+            var info = e is ProjectInfo && src != dst ? dst.AllElements.OfType<ProjectInfo>().FirstOrDefault() : null;
+            if (info != null)
+            {
+                foreach (var p in e.ParameterList)
+                    if (info.get_Parameter(p.Definition.Name) != null) info.get_Parameter(p.Definition.Name).Value = p.Value;
+                    else info.AddParameter(p.Definition.Name, ((InternalDefinition)p.Definition).BuiltInParameter, p.StorageType, p.Value, p.IsReadOnly);
+                return info;
+            }
             var c = (Element)Activator.CreateInstance(e.GetType());
             dst.AddElement(c, e.Name, e.Category == null ? (BuiltInCategory?)null : e.Category.BuiltInCategory);
             foreach (var a in e.Attributes) c.Attributes[a.Key] = a.Value;

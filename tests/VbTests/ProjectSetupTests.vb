@@ -18,6 +18,7 @@ Public Class ProjectSetupTests
                  <element id="2" class="Level" name="L1" category="OST_Levels" elevation="0"/>
                  <element id="20" class="Room" category="OST_Rooms" level="2" point="5,5,0"><box min="0,0,0" max="10,10,10"/>
                      <param name="Number" type="String" bip="ROOM_NUMBER" value="101"/><param name="Name" type="String" bip="ROOM_NAME" value="Office"/></element>
+                 <element id="3" class="ProjectInfo" category="OST_ProjectInformation"><param name="Project Name" type="String" value="Tower"/></element>
                  <element id="40" class="Family" name="Arch TB"/>
                  <element id="41" class="FamilySymbol" name="E1" family="40" category="OST_TitleBlocks"/>
                  <element id="50" class="ViewSheet" name="S" category="OST_Sheets"/>
@@ -26,6 +27,7 @@ Public Class ProjectSetupTests
         Dim host = Path.Combine(Dir, "host.xml")
         Call <model title="Mech" path="C:\P\Mech.rvt">
                  <element id="2" class="Level" name="Level 1" category="OST_Levels" elevation="0"/>
+                 <element id="3" class="ProjectInfo" category="OST_ProjectInformation"><param name="Project Name" type="String" value="Mech"/></element>
                  <element id="40" class="RevitLinkType" name="Arch.rvt" category="OST_RvtLinks" file="arch.xml">
                      <param name="Room Bounding" type="Integer" bip="WALL_ATTR_ROOM_BOUNDING" value="0"/></element>
                  <element id="41" class="RevitLinkInstance" category="OST_RvtLinks" type="40" point="100,0,0"/>
@@ -39,6 +41,7 @@ Public Class ProjectSetupTests
         Assert.Contains("added: FamilySymbol 42 ""E1""", lines)
         Assert.Contains("changed: RevitLinkType 40 ""Arch.rvt"" parameter Room Bounding: 0 -> 1", lines)
         Dim space = XElement.Load(host).<element>.Single(Function(e) e.@class = "Space")
+        Assert.Contains("changed: ProjectInfo 3 """" parameter Project Name: Mech -> Tower", lines)   ' replaced, not a second one
         Assert.Equal("Office", space.@name)
         Assert.Equal("105,5,0", space.@point)
     End Sub
