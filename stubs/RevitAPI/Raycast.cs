@@ -189,16 +189,6 @@ namespace Autodesk.Revit.DB
         public Reference Reference { get { return new Reference(this); } }
     }
 
-    public partial class Wall
-    {
-        public static Wall Create(Document document, Curve curve, ElementId levelId, bool structural)
-        {
-            var w = document.AddElement(new Wall(), "Wall", BuiltInCategory.OST_Walls);
-            w.LevelId = levelId;
-            w.location = new LocationCurve { owner = w, curve = curve };
-            return w;
-        }
-    }
 
     public partial class FamilyInstance
     {
