@@ -67,7 +67,7 @@ Public Class FamilyLoadForm
             Dim di As New IO.DirectoryInfo(sNetworkFamiliesPath)
             If di.Exists Then
                 ' Shell starts Explorer with Wait set to False, so the command returns at once.
-                Shell("C:\WINDOWS\explorer.exe " & Chr(34) & sNetworkFamiliesPath & "", SHOW_NORMAL, False)
+                Shell("C:\WINDOWS\explorer.exe " & Chr(34) & sNetworkFamiliesPath & Chr(34), SHOW_NORMAL, False)
             Else
                 MsgBox("Cannot locate family folder on network drive.")
             End If
@@ -98,7 +98,7 @@ Public Class AHUWizard
         dllPath = GetType(AHUWizard).Assembly.Location
         ' The companion path is made by replacing part of this assembly's file name. If this
         ' assembly's file name lacks that text, the path stays unchanged.
-        dllPath = dllPath.Replace("2013AddIns.dll", "2013AHUCreator.dll")
+        dllPath = dllPath.Replace("2014AddIns.dll", "2014AHUCreator.dll")
         Dim assm = System.Reflection.Assembly.LoadFrom(dllPath)
         Dim typ As String = "Revit.GARRILOR.frmAHU"
         Dim params = New Object() {revit}

@@ -70,7 +70,11 @@ namespace Autodesk.Revit.DB.Mechanical
 {
     public partial class Space : Element
     {
-        public string Number { get { var p = get_Parameter(BuiltInParameter.ROOM_NUMBER); return p == null ? null : p.AsString(); } }
+        public string Number
+        {
+            get { var p = get_Parameter(BuiltInParameter.ROOM_NUMBER); return p == null ? null : p.AsString(); }
+            set { Document.CheckModifiable(); (get_Parameter(BuiltInParameter.ROOM_NUMBER) ?? AddParameter("Number", BuiltInParameter.ROOM_NUMBER, StorageType.String, null, false)).Value = value; }
+        }
     }
 }
 
