@@ -1,7 +1,7 @@
 // Stand-in for Revit's ray casting and placement members (RevitAPI.dll) that the ray cast tools call: rays
 // (ReferenceIntersector, FindReferencesWithContextByDirection) hit the faces of the elements' bounding boxes;
 // face references, UV points and triangulation of those box faces; Creation.Document's NewFamilyInstance (face-
-// and host-based), NewRoomTag, NewReferencePlane; Wall.Create; link instances; point picks with snaps.
+// and host-based), NewRoomTag, NewReferencePlane; link instances; point picks with snaps.
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -17,7 +17,6 @@ namespace Autodesk.Revit.DB
 
     public abstract partial class Curve
     {
-        public XYZ EndPoint(int index) { return GetEndPoint(index); }
         public double ApproximateLength { get { return Length; } }
     }
 
@@ -62,7 +61,6 @@ namespace Autodesk.Revit.DB
         {
             return Raycast.Hits(this, origin, direction, null);
         }
-        public Creation.Document Create { get { return new Creation.Document(this); } }
     }
 
     static class Raycast
@@ -174,13 +172,6 @@ namespace Autodesk.Revit.DB
         public Transform GetTransform() { var link = this as RevitLinkInstance; return link != null ? link.GetTotalTransform() : Transform.Identity; }
     }
 
-    public partial class LogicalOrFilter : ElementFilter
-    {
-        readonly ElementFilter a, b;
-        public LogicalOrFilter(ElementFilter a, ElementFilter b) { this.a = a; this.b = b; }
-        internal override bool Passes(Element e) { return a.Passes(e) || b.Passes(e); }
-    }
-
     public partial class Panel : FamilyInstance { }
     public partial class PanelType : ElementType { }
 
@@ -188,7 +179,6 @@ namespace Autodesk.Revit.DB
     {
         public Reference Reference { get { return new Reference(this); } }
     }
-
 
     public partial class FamilyInstance
     {
@@ -236,9 +226,6 @@ namespace Autodesk.Revit.Creation
 
     public partial class Document
     {
-        readonly DB.Document doc;
-        internal Document(DB.Document doc) { this.doc = doc; }
-
         /// <summary>Face-based: placed on the referenced face (kept as faceHost; the instance stays when that element goes).</summary>
         public FamilyInstance NewFamilyInstance(Reference face, XYZ location, XYZ referenceDirection, FamilySymbol symbol)
         {

@@ -16,7 +16,6 @@ namespace Autodesk.Revit.DB
 {
     public partial class Phase : Element { }
     public partial class Options { public View View { get; set; } }
-    public enum Domain { DomainUndefined, DomainHvac, DomainElectrical, DomainPiping, DomainCableTrayConduit }
     public partial class Plane { internal Plane(XYZ normal, XYZ origin) { Normal = normal; Origin = origin; } public XYZ Normal { get; } public XYZ Origin { get; } }
     public partial class SketchPlane : Element { }
     public partial class CurveArray : List<Curve> { public void Append(Curve c) { Add(c); } }
@@ -69,19 +68,6 @@ namespace Autodesk.Revit.DB
         {
             get { if (!IsFamilyDocument) throw new Exceptions.InvalidOperationException("Not a family document."); return new Creation.FamilyItemFactory(this); }
         }
-        /// <summary>Loads the family file (a model file) into this project; False when the project has that family already.</summary>
-        public bool LoadFamily(string path)
-        {
-            CheckModifiable();
-            var fam = Application.OpenDocumentFile(path);
-            try
-            {
-                if (AllElements.OfType<Family>().Any(f => f.Name == fam.OwnerFamily.Name)) return false;
-                fam.LoadFamily(this, null);
-                return true;
-            }
-            finally { fam.Close(false); }
-        }
     }
 
     public partial class Level
@@ -122,11 +108,6 @@ namespace Autodesk.Revit.DB.Architecture
         public double BaseOffset { get { return D("BaseOffset"); } set { SetAttr("BaseOffset", value); } }
         public double LimitOffset { get { return D("LimitOffset"); } set { SetAttr("LimitOffset", value); } }
     }
-}
-
-namespace Autodesk.Revit.DB.Electrical
-{
-    public enum ElectricalSystemType { UndefinedSystemType, Data, PowerCircuit, PowerBalanced, PowerUnBalanced, Telephone, Security, FireAlarm }
 }
 
 namespace Autodesk.Revit.DB.Mechanical
