@@ -16,6 +16,7 @@ namespace RevitHost
         readonly Action<string> say;
         readonly Timer timer;
         readonly HashSet<Form> seen = new HashSet<Form>(), clicking = new HashSet<Form>();
+        readonly List<Form> order = new List<Form>();
 
         public Dialogs(IEnumerable<XElement> scripted, Action<string> say)
         {
@@ -34,7 +35,8 @@ namespace RevitHost
         {
             var form = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible && f.Modal);
             if (form == null || clicking.Contains(form)) return;
-            if (!seen.Add(form) && answers.Count == 0) { say("dialog \"" + form.Text + "\" -> closed"); form.Close(); return; }
+            if (seen.Add(form)) order.Add(form);
+            else if (answers.Count == 0) { say("dialog \"" + form.Text + "\" -> closed"); form.Close(); return; }
             var field = form.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
             string text = field != null ? (string)field.GetValue(form) : "";
             var answer = answers.Count > 0 ? answers.Dequeue() : null;
@@ -62,6 +64,8 @@ namespace RevitHost
             form.BeginInvoke((Action)(() => { button.PerformClick(); clicking.Remove(form); }));
         }
 
-        public void Dispose() { timer?.Dispose(); }
+        // Dialogs closed but not disposed are disposed here, the last opened first: Mono's finalizer of a dialog whose
+        // owner is gone fails and ends the process.
+        public void Dispose() { timer?.Dispose(); for (int i = order.Count - 1; i >= 0; i--) if (!order[i].IsDisposed) order[i].Dispose(); }
     }
 }
