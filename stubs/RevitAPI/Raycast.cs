@@ -208,10 +208,19 @@ namespace Autodesk.Revit.DB.Structure
 
 namespace Autodesk.Revit.DB.Architecture
 {
-    /// <summary>A room tag: attribute room = the tagged room's id, in the view it was placed in.</summary>
+    /// <summary>A room tag: attribute room = the tagged room's id, in the view it was placed in (in the linked model of
+    /// attribute link when it tags a linked room, ProjectSetup.cs).</summary>
     public partial class RoomTag : Element
     {
-        public Room Room { get { return Document.GetElement(new ElementId(int.Parse(Attr("room") ?? "-1"))) as Room; } }
+        public Room Room
+        {
+            get
+            {
+                var link = Document.GetElement(new ElementId(int.Parse(Attr("link") ?? "-1")));
+                var d = link == null ? Document : Document.LinkDocument(link);
+                return d == null ? null : d.GetElement(new ElementId(int.Parse(Attr("room") ?? "-1"))) as Room;
+            }
+        }
     }
 }
 

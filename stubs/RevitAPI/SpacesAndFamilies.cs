@@ -1,8 +1,6 @@
-// Stand-in for Revit's members that Space And Zone Tools and the family parameter fixer call (RevitAPI.dll): rooms' and
-// spaces' limits and energy properties (kept as attributes of the model file's element, e.g. BaseOffset="0.5"), spaces
-// made on levels (NewSpace at a point takes the box of the room there, in this model or a linked one; NewSpaces2 makes
-// one per room box of the level without a space), zones holding spaces (attribute spaces = ids), phases, and a family
-// document's extrusions and electrical connectors (elements of the family document).
+// Stand-in for Revit's members that Space And Zone Tools and the family parameter fixer call (RevitAPI.dll): zones holding
+// spaces (attribute spaces = ids; the zone's name is its Name parameter), and a family document's extrusions and
+// electrical connectors (elements of the family document).
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -14,7 +12,6 @@ using Autodesk.Revit.DB.Mechanical;
 
 namespace Autodesk.Revit.DB
 {
-    public partial class Phase : Element { }
     public partial class Options { public View View { get; set; } }
     public partial class Plane { internal Plane(XYZ normal, XYZ origin) { Normal = normal; Origin = origin; } public XYZ Normal { get; } public XYZ Origin { get; } }
     public partial class SketchPlane : Element { }
@@ -45,12 +42,6 @@ namespace Autodesk.Revit.DB
         }
     }
 
-    public partial class Family
-    {
-        /// <summary>The family's category: the family document's category attribute on its Family element.</summary>
-        public Category FamilyCategory { get { return Category; } }
-    }
-
     public partial class FamilyManager
     {
         /// <summary>Ties an element's parameter to a family parameter (kept as associated="elementId:parameter" on it).</summary>
@@ -70,87 +61,10 @@ namespace Autodesk.Revit.DB
         }
     }
 
-    public partial class Level
-    {
-        internal static Level Nearest(Document doc, double elevation)
-        {
-            return doc.AllElements.OfType<Level>().OrderBy(l => Math.Abs(l.Elevation - elevation)).FirstOrDefault();
-        }
-    }
-
-    /// <summary>What rooms and spaces share: limits and offsets.</summary>
-    public partial class Element
-    {
-        internal double D(string key) { return double.Parse(Attr(key) ?? "0", CultureInfo.InvariantCulture); }
-        internal void SetAttr(string key, object value)
-        {
-            Document.CheckModifiable();
-            Attributes[key] = value is double ? ((double)value).ToString("R", CultureInfo.InvariantCulture) : value.ToString();
-        }
-        internal T E<T>(string key, T otherwise) where T : struct { T v; return Enum.TryParse(Attr(key) ?? "", out v) ? v : otherwise; }
-        internal Level LimitLevel
-        {
-            get { return Document.GetElement(new ElementId(int.Parse(Attr("upperLimit") ?? "-1"))) as Level; }
-            set
-            {
-                if (value != null && value.Document != Document) throw new ArgumentException("The level is not in this document.");
-                SetAttr("upperLimit", value == null ? -1 : value.Id.IntegerValue);
-            }
-        }
-    }
-}
-
-namespace Autodesk.Revit.DB.Architecture
-{
-    public partial class Room
-    {
-        public Level UpperLimit { get { return LimitLevel; } set { LimitLevel = value; } }
-        public double BaseOffset { get { return D("BaseOffset"); } set { SetAttr("BaseOffset", value); } }
-        public double LimitOffset { get { return D("LimitOffset"); } set { SetAttr("LimitOffset", value); } }
-    }
 }
 
 namespace Autodesk.Revit.DB.Mechanical
 {
-    public enum ConditionType { Heated, Cooled, HeatedAndCooled, Unconditioned, Vented, NaturallyVentedOnly }
-    public enum SpaceType { kNoSpaceType, kOffice, kConferenceMeetingMultipurpose, kCorridorTransition }
-    public enum ReturnAirflowType { Specified, Specified_SupplyAirflow, Calculated }
-    public enum LoadDensityUnit { WattsPerSquareFoot, WattsPerSquareMeter }
-    public enum OccupancyUnit { AreaperPerson, NumberOfPeople }
-
-    public partial class Space
-    {
-        public Level UpperLimit { get { return LimitLevel; } set { LimitLevel = value; } }
-        public bool IsPointInSpace(XYZ p)
-        {
-            var b = get_BoundingBox(null);
-            return b != null && p.X >= b.Min.X && p.X <= b.Max.X && p.Y >= b.Min.Y && p.Y <= b.Max.Y && p.Z >= b.Min.Z && p.Z <= b.Max.Z;
-        }
-        public double BaseOffset { get { return D("BaseOffset"); } set { SetAttr("BaseOffset", value); } }
-        public double LimitOffset { get { return D("LimitOffset"); } set { SetAttr("LimitOffset", value); } }
-        public double CeilingReflectance { get { return D("CeilingReflectance"); } set { SetAttr("CeilingReflectance", value); } }
-        public double FloorReflectance { get { return D("FloorReflectance"); } set { SetAttr("FloorReflectance", value); } }
-        public double WallReflectance { get { return D("WallReflectance"); } set { SetAttr("WallReflectance", value); } }
-        public double DesignCoolingLoad { get { return D("DesignCoolingLoad"); } set { SetAttr("DesignCoolingLoad", value); } }
-        public double DesignExhaustAirflow { get { return D("DesignExhaustAirflow"); } set { SetAttr("DesignExhaustAirflow", value); } }
-        public double DesignHVACLoadperArea { get { return D("DesignHVACLoadperArea"); } set { SetAttr("DesignHVACLoadperArea", value); } }
-        public double DesignOtherLoadperArea { get { return D("DesignOtherLoadperArea"); } set { SetAttr("DesignOtherLoadperArea", value); } }
-        public double DesignReturnAirflow { get { return D("DesignReturnAirflow"); } set { SetAttr("DesignReturnAirflow", value); } }
-        public double DesignSupplyAirflow { get { return D("DesignSupplyAirflow"); } set { SetAttr("DesignSupplyAirflow", value); } }
-        public double LightingCalculationWorkplane { get { return D("LightingCalculationWorkplane"); } set { SetAttr("LightingCalculationWorkplane", value); } }
-        public double AreaperPerson { get { return D("AreaperPerson"); } set { SetAttr("AreaperPerson", value); } }
-        public double NumberofPeople { get { return D("NumberofPeople"); } set { SetAttr("NumberofPeople", value); } }
-        public double DesignPowerLoad { get { return D("DesignPowerLoad"); } set { SetAttr("DesignPowerLoad", value); } }
-        public double LatentHeatGainperPerson { get { return D("LatentHeatGainperPerson"); } set { SetAttr("LatentHeatGainperPerson", value); } }
-        public double SensibleHeatGainperPerson { get { return D("SensibleHeatGainperPerson"); } set { SetAttr("SensibleHeatGainperPerson", value); } }
-        public ConditionType ConditionType { get { return E("ConditionType", ConditionType.HeatedAndCooled); } set { SetAttr("ConditionType", value); } }
-        public SpaceType SpaceType { get { return E("SpaceType", SpaceType.kNoSpaceType); } set { SetAttr("SpaceType", value); } }
-        public ReturnAirflowType ReturnAirflow { get { return E("ReturnAirflow", ReturnAirflowType.Specified_SupplyAirflow); } set { SetAttr("ReturnAirflow", value); } }
-        public LoadDensityUnit LightingLoadUnit { get { return E("LightingLoadUnit", LoadDensityUnit.WattsPerSquareFoot); } set { SetAttr("LightingLoadUnit", value); } }
-        public LoadDensityUnit PowerLoadUnit { get { return E("PowerLoadUnit", LoadDensityUnit.WattsPerSquareFoot); } set { SetAttr("PowerLoadUnit", value); } }
-        public OccupancyUnit OccupancyUnit { get { return E("OccupancyUnit", OccupancyUnit.AreaperPerson); } set { SetAttr("OccupancyUnit", value); } }
-    }
-
     public partial class SpaceSet : IEnumerable<Space>
     {
         internal readonly List<Space> list = new List<Space>();
@@ -171,7 +85,8 @@ namespace Autodesk.Revit.DB.Mechanical
         }
         public bool AddSpaces(SpaceSet spaces)
         {
-            SetAttr("spaces", string.Join(" ", Ids.Union(spaces.Select(s => s.Id.IntegerValue))));
+            Document.CheckModifiable();
+            Attributes["spaces"] = string.Join(" ", Ids.Union(spaces.Select(s => s.Id.IntegerValue)));
             return true;
         }
     }
@@ -207,53 +122,6 @@ namespace Autodesk.Revit.Creation
 
     public partial class Document
     {
-        static int NextNumber(DB.Document d) { return d.AllElements.OfType<Space>().Count() + 1; }
-        Space MakeSpace(Level level, XYZ at, BoundingBoxXYZ box)
-        {
-            var s = doc.AddElement(new Space(), "Space", BuiltInCategory.OST_MEPSpaces);
-            s.LevelId = level.Id;
-            s.location = new LocationPoint { owner = s, point = at };
-            s.AddParameter("Number", BuiltInParameter.ROOM_NUMBER, StorageType.String, NextNumber(doc).ToString(), false);
-            s.AddParameter("Occupiable", BuiltInParameter.INVALID, StorageType.Integer, 0, false);
-            if (box != null) s.box = box;
-            BindingMap.ApplyAll(doc, s);
-            return s;
-        }
-        /// <summary>The rooms of this model and of its linked models (moved by their link's place), with their boxes.</summary>
-        IEnumerable<Tuple<Room, BoundingBoxXYZ>> RoomBoxes()
-        {
-            foreach (var r in doc.AllElements.OfType<Room>().Where(r => r.box != null)) yield return Tuple.Create(r, r.box);
-            foreach (var link in doc.AllElements.OfType<RevitLinkInstance>())
-            {
-                var type = doc.GetElement(link.GetTypeId());
-                var linked = doc.Application.Documents.FirstOrDefault(d => d != doc && type != null && d.PathName.Contains(type.Name));
-                if (linked == null) continue;
-                var t = link.GetTotalTransform();
-                foreach (var r in linked.AllElements.OfType<Room>().Where(r => r.box != null))
-                    yield return Tuple.Create(r, new BoundingBoxXYZ { Min = t.OfPoint(r.box.Min), Max = t.OfPoint(r.box.Max) });
-            }
-        }
-        public Space NewSpace(Level level, UV point)
-        {
-            var hit = RoomBoxes().FirstOrDefault(rb => point.U >= rb.Item2.Min.X && point.U <= rb.Item2.Max.X && point.V >= rb.Item2.Min.Y && point.V <= rb.Item2.Max.Y);
-            var box = hit == null ? null : new BoundingBoxXYZ { Min = new XYZ(hit.Item2.Min.X, hit.Item2.Min.Y, level.Elevation), Max = new XYZ(hit.Item2.Max.X, hit.Item2.Max.Y, level.Elevation + hit.Item2.Max.Z - hit.Item2.Min.Z) };
-            return MakeSpace(level, new XYZ(point.U, point.V, level.Elevation), box);
-        }
-        /// <summary>A space in each room box on the level (nearest level by the box's floor) that has no space yet.</summary>
-        public ICollection<ElementId> NewSpaces2(Level level, Phase phase, DB.View view)
-        {
-            var made = new List<ElementId>();
-            foreach (var rb in RoomBoxes().ToList())
-            {
-                if (Level.Nearest(doc, rb.Item2.Min.Z) != level) continue;
-                var c = new XYZ((rb.Item2.Min.X + rb.Item2.Max.X) / 2, (rb.Item2.Min.Y + rb.Item2.Max.Y) / 2, rb.Item2.Min.Z + 0.01);
-                if (doc.AllElements.OfType<Space>().Any(s => s.IsPointInSpace(c))) continue;
-                var s2 = MakeSpace(level, new XYZ(c.X, c.Y, rb.Item2.Min.Z), rb.Item2);
-                if (phase != null) s2.Attributes["phase"] = phase.Id.IntegerValue.ToString();
-                made.Add(s2.Id);
-            }
-            return made;
-        }
         public Zone NewZone(Level level, Phase phase)
         {
             var z = doc.AddElement(new Zone(), "Zone", BuiltInCategory.OST_HVAC_Zones);

@@ -52,11 +52,13 @@ namespace RevitHost
                     var list = (ListBox)control;
                     foreach (var item in kv[1].Split('|')) { int i = list.FindStringExact(item); if (i >= 0) list.SetSelected(i, true); }
                 }
+                else if (control is TabControl) ((TabControl)control).SelectedTab = ((TabControl)control).TabPages.Cast<TabPage>().First(t => t.Text == kv[1] || t.Name == kv[1]);
                 else if (control != null) control.Text = kv[1];
             }
             var buttons = All(form).OfType<Button>().Where(b => b.Visible).ToList();
             var wanted = (string)answer?.Attribute("button");
-            var button = wanted == null ? buttons.FirstOrDefault() : buttons.FirstOrDefault(b => Plain(b.Text) == wanted || b.Name == wanted);
+            // A button named in the entry may sit on a tab page not shown.
+            var button = wanted == null ? buttons.FirstOrDefault() : buttons.FirstOrDefault(b => Plain(b.Text) == wanted) ?? All(form).OfType<Button>().FirstOrDefault(b => b.Name == wanted);
             say("dialog \"" + form.Text + "\"" + (text == "" ? "" : ": " + text.Replace("\n", " ").Replace("\r", "")) + " -> " + (button == null ? "closed" : Plain(button.Text)));
             if (button == null) { form.Close(); return; }
             // Clicked from the form's own message loop, so dialogs the click opens are answered too.
