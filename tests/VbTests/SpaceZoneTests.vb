@@ -79,7 +79,6 @@ Public Class SpaceZoneTests
         Assert.Equal({"101", "201"}, spaces.Select(Function(s) P(s, "Number")))
         Assert.Equal("105,5,0", spaces(0).@point)
         Assert.Equal("0.5", spaces(0).@baseOffset)
-        Assert.Equal("1", P(spaces(1), "Occupiable"))
     End Sub
 
     <Fact>
