@@ -94,4 +94,5 @@ Public Class ProjectSetupTests
         Dim m12 = sheets.Single(Function(s) s.SheetNumber = "M12")
         Assert.Equal("Level 2 - MECHANICAL PLAN", doc.GetElement(CType(doc.GetElement(m12.GetAllViewports().Single()), Viewport).ViewId).Name)
     End Sub
+
 End Class
