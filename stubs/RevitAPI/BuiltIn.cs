@@ -84,8 +84,8 @@ namespace Autodesk.Revit.DB
         VIEWPORT_SHEET_NUMBER = -1000020,
         VIEWPORT_VIEW_NAME = -1000021,
         VIEW_DEPENDENCY = -1000022,
-        VIEW_DESCRIPTION = -1000023,
-        VIEW_NAME = -1000024,
+        VIEW_DESCRIPTION = -1005114, // the values Project Setup casts from numbers
+        VIEW_NAME = -1005112,
         VIEW_PHASE = -1000025,
         VIEW_PHASE_FILTER = -1000026,
         VOLUME_OF_INTEREST_NAME = -1000027,

@@ -102,7 +102,7 @@ namespace StandIn
             {
                 e.Saving();
                 var x = new XElement("element", new XAttribute("id", e.Id.IntegerValue), new XAttribute("class", e.GetType().Name));
-                if (e.name != "") x.Add(new XAttribute("name", e.name));
+                if (e.Name != "") x.Add(new XAttribute("name", e.Name));
                 if (e.Category != null) x.Add(new XAttribute("category", e.Category.BuiltInCategory != BuiltInCategory.INVALID ? e.Category.BuiltInCategory.ToString() : e.Category.Name));
                 if (e.LevelId != ElementId.InvalidElementId) x.Add(new XAttribute("level", e.LevelId.IntegerValue));
                 if (e.TypeId != ElementId.InvalidElementId) x.Add(new XAttribute("type", e.TypeId.IntegerValue));

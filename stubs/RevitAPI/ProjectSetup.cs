@@ -61,6 +61,12 @@ namespace Autodesk.Revit.DB
         void SetAttr(string key, string value) { Document.CheckModifiable(); Attributes[key] = value; }
         static string P(XYZ p) { return string.Join(",", new[] { p.X, p.Y, p.Z }.Select(d => d.ToString("R", CultureInfo.InvariantCulture))); }
         public Level Level { get { return GenLevel; } }
+        /// <summary>A view's name is its View Name parameter when it has one.</summary>
+        public override string Name
+        {
+            get { var p = get_Parameter(BuiltInParameter.VIEW_NAME); return p == null ? name : p.AsString(); }
+            set { base.Name = value; var p = get_Parameter(BuiltInParameter.VIEW_NAME); if (p != null) p.Set(value); }
+        }
         public ElementId ViewTemplateId
         {
             get { return new ElementId(int.Parse(Attr("viewTemplate") ?? "-1")); }
@@ -147,6 +153,12 @@ namespace Autodesk.Revit.DB
                 var p = get_Parameter(BuiltInParameter.SHEET_NUMBER);
                 if (p != null) p.Set(value); else { Document.CheckModifiable(); Attributes["number"] = value; }
             }
+        }
+        /// <summary>A sheet's name is its Sheet Name parameter when it has one.</summary>
+        public override string Name
+        {
+            get { var p = get_Parameter(BuiltInParameter.SHEET_NAME); return p == null ? name : p.AsString(); }
+            set { base.Name = value; var p = get_Parameter(BuiltInParameter.SHEET_NAME); if (p != null) p.Set(value); }
         }
         public bool IsPlaceholder { get { var p = get_Parameter(BuiltInParameter.SHEET_IS_PLACEHOLDER); return p != null && p.AsInteger() == 1; } }
         public static ViewSheet Create(Document document, ElementId titleBlockTypeId)

@@ -58,12 +58,18 @@ Public Class ProjectSetupTests
         doc = StandIn.ModelFile.Load(file, app)
         If Closer Is Nothing Then
             Closer = New Timer With {.Interval = 200}
-            AddHandler Closer.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible).ToList().ForEach(Sub(d) d.Close())
+            AddHandler Closer.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible).ToList().ForEach(Sub(d) If Answer Is Nothing Then d.Close() Else Answer(d))
             Closer.Start()
         End If
         Return New Revit.GARRILOR.ProjectSetup(New ExternalCommandData(New UIApplication(app)))
     End Function
     Dim Closer As Timer
+    Dim Answer As Action(Of Form)   ' when set, it answers each dialog instead of closing it
+    ' Presses the dialog's button of that text (Mono's message boxes included), else closes it.
+    Shared Sub Press(d As Form, text As String)
+        Dim b = d.Controls.OfType(Of Button)().FirstOrDefault(Function(x) x.Text.Replace("&", "") = text)
+        If b Is Nothing Then d.Close() Else b.PerformClick()
+    End Sub
     Sub Dispose() Implements IDisposable.Dispose
         If Closer IsNot Nothing Then Closer.Dispose()
     End Sub
@@ -72,7 +78,7 @@ Public Class ProjectSetupTests
     End Function
     Shared Sub Run(f As Object, name As String)
         Dim m = f.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance)
-        m.Invoke(f, If(m.GetParameters().Length = 0, Nothing, {Nothing, EventArgs.Empty}))
+        m.Invoke(f, New Object()() {Nothing, New Object() {False}, New Object() {Nothing, EventArgs.Empty}}(m.GetParameters().Length))
     End Sub
     Shared Function Named(doc As Document, t As Type) As List(Of String)
         Return New FilteredElementCollector(doc).OfClass(t).ToElements().Select(Function(e) e.Name).ToList()
@@ -93,6 +99,68 @@ Public Class ProjectSetupTests
         Assert.Contains("MECHANICAL LEGEND", Named(doc, GetType(ViewDrafting)))
         Dim m12 = sheets.Single(Function(s) s.SheetNumber = "M12")
         Assert.Equal("Level 2 - MECHANICAL PLAN", doc.GetElement(CType(doc.GetElement(m12.GetAllViewports().Single()), Viewport).ViewId).Name)
+    End Sub
+
+    ' Mono's grid raises CellValueChanged for Rows.Add (.NET's does not), so a loaded grid shows every cell red: clear that first.
+    Shared Function Loaded(f As Object, grid As String) As DataGridView
+        Dim g As DataGridView = Ctl(f, grid)
+        For Each r As DataGridViewRow In g.Rows
+            For Each c As DataGridViewCell In r.Cells
+                c.Style.ForeColor = Nothing
+            Next
+        Next
+        Return g
+    End Function
+
+    <Fact> Public Sub ManageSheetsApplyRenamesTheSheet()
+        Dim doc As Document = Nothing
+        Dim f = Open(doc, "<element id='60' class='ViewSheet' name='OLD' category='OST_Sheets' number='M1'/>")
+        Run(f, "RefreshCurrentSheetsLists")
+        Loaded(f, "ManageSheetsDataGridView").Rows(0).Cells(2).Value = "NEW"
+        Run(f, "ManageSheetsApplyChangesButton_Click")
+        Assert.Equal("NEW", doc.GetElement(New ElementId(60)).Name)
+    End Sub
+
+    Const Plan = "<element id='11' class='ViewPlan' name='P' category='OST_Views' level='2' viewType='FloorPlan'><param name='View Name' type='String' bip='VIEW_NAME' value='P'/></element>"
+
+    <Fact> Public Sub ManageViewsApplyRenamesThenDuplicateAndDelete()
+        Dim doc As Document = Nothing
+        Dim f = Open(doc, Plan)
+        Run(f, "RefreshProjectViewsLists")
+        Dim g = Loaded(f, "ManageViewsDataGridView")
+        Dim row = g.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(1).Value) = "P")
+        row.Cells(1).Value = "Q"
+        Run(f, "ManageViewsApplyChangesButton_Click")
+        Assert.Equal("Q", doc.GetElement(New ElementId(11)).Name)
+        Answer = Sub(d) Press(d, "Duplicate")
+        g.ClearSelection()
+        g.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(1).Value) = "Q").Cells(1).Selected = True
+        Run(f, "ManageViewsDuplicateButton_Click")
+        Assert.Contains("Q_Copy", Named(doc, GetType(ViewPlan)))
+        Answer = Sub(d) Press(d, "Yes")
+        g.ClearSelection()
+        g.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(1).Value) = "Q").Cells(1).Selected = True
+        Run(f, "ManageViewsDeleteButton_Click")
+        Assert.Equal({"Level 1", "Q_Copy"}, Named(doc, GetType(ViewPlan)).OrderBy(Function(n) n))
+    End Sub
+
+    <Fact> Public Sub ManageViewsAppliesTemplateAndSheetsConvertPlaceholder()
+        Dim doc As Document = Nothing
+        Dim f = Open(doc, Plan & "<element id='12' class='ViewPlan' name='T' category='OST_Views' template='true' scale='96'/>")
+        Run(f, "RefreshProjectViewsLists")
+        Dim g = Loaded(f, "ManageViewsDataGridView")
+        g.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(1).Value) = "P").Cells(1).Selected = True
+        Answer = Sub(d)
+                     Dim t = TryCast(d, Revit.GARRILOR.ViewTemplateSelectorForm)
+                     If t IsNot Nothing Then t.ViewTemplateListBox.SelectedItem = "T" : t.OKButton.PerformClick() Else d.Close()
+                 End Sub
+        Run(f, "ManageViewsApplyTemplateButton_Click")
+        Assert.Equal(96, CType(doc.GetElement(New ElementId(11)), ViewPlan).Scale)
+        Dim t2 As New Transaction(doc, "p") : t2.Start() : Dim ph = ViewSheet.CreatePlaceholder(doc) : t2.Commit()
+        Run(f, "RefreshCurrentSheetsLists")
+        Loaded(f, "ManageSheetsDataGridView").Rows(0).Cells(1).Selected = True
+        Run(f, "ManageSheetsConvertPlaceholderButton_Click")
+        Assert.False(ph.IsPlaceholder)
     End Sub
 
 End Class
