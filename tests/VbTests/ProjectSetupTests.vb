@@ -163,4 +163,24 @@ Public Class ProjectSetupTests
         Assert.False(ph.IsPlaceholder)
     End Sub
 
+    <Fact> Public Sub DependentViewsFromScopeBoxesAndRemoved()
+        Dim doc As Document = Nothing
+        Dim f = Open(doc, Plan.Replace("</element>", "<param name='Scope Box' type='ElementId' bip='VIEWER_VOLUME_OF_INTEREST_CROP' value='-1'/></element>") &
+                     "<element id='30' class='Element' name='North' category='OST_VolumeOfInterest'/>")
+        Run(f, "RefreshProjectViewsLists")
+        Run(f, "RefreshCurrentScopeBoxesLists")
+        CType(Ctl(f, "ProjectScopeBoxesCheckedListBox"), CheckedListBox).SetItemChecked(0, True)
+        Ctl(f, "CreateDependentsFromScopeRadioButton").Checked = True
+        Dim g As DataGridView = Ctl(f, "SelectParentViewsDataGridView")
+        g.ClearSelection()
+        g.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value) = "P").Selected = True
+        Run(f, "CreateDependentsFromScopeBoxButton_Click")
+        Dim dep = New FilteredElementCollector(doc).OfClass(GetType(ViewPlan)).Cast(Of ViewPlan)().Single(Function(v) v.Name = "P - North")
+        Assert.Equal(30, dep.Parameter(BuiltInParameter.VIEWER_VOLUME_OF_INTEREST_CROP).AsElementId().IntegerValue)
+        g.ClearSelection()
+        g.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value) = "P").Selected = True
+        Run(f, "RemoveDependentsButton_Click")
+        Assert.Equal({"Level 1", "P"}, Named(doc, GetType(ViewPlan)).OrderBy(Function(n) n))
+    End Sub
+
 End Class
