@@ -86,7 +86,7 @@ namespace Autodesk.Revit.DB
         VIEW_DEPENDENCY = -1000022,
         VIEW_DESCRIPTION = -1005114, // the values Project Setup casts from numbers
         VIEW_NAME = -1005112,
-        VIEW_PHASE = -1000025,
+        VIEW_PHASE = -1012102,
         VIEW_PHASE_FILTER = -1000026,
         VOLUME_OF_INTEREST_NAME = -1000027,
         WALL_ATTR_ROOM_BOUNDING = -1000028,

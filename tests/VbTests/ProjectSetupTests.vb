@@ -50,7 +50,7 @@ Public Class ProjectSetupTests
     Function Open(ByRef doc As Document, Optional more As String = "") As Revit.GARRILOR.ProjectSetup
         Directory.CreateDirectory(Dir)
         Dim file = Path.Combine(Dir, Guid.NewGuid().ToString("N") & ".xml")
-        IO.File.WriteAllText(file, "<model title='Mech' activeView='10'><element id='10' class='ViewPlan' name='Level 1' category='OST_Views' level='2' viewType='FloorPlan'/>" &
+        IO.File.WriteAllText(file, "<model title='Mech' activeView='10'><element id='8' class='Phase' name='New'/><element id='10' class='ViewPlan' name='Level 1' category='OST_Views' level='2' viewType='FloorPlan'><param name='Phase' type='ElementId' bip='VIEW_PHASE' value='8'/></element>" &
             "<element id='2' class='Level' name='Level 1' category='OST_Levels' elevation='0'/><element id='3' class='Level' name='Level 2' category='OST_Levels' elevation='12'/>" &
             "<element id='5' class='ViewFamilyType' name='FP' viewFamily='FloorPlan'/><element id='6' class='ViewFamilyType' name='CP' viewFamily='CeilingPlan'/><element id='7' class='ViewFamilyType' name='D' viewFamily='Drafting'/>" &
             "<element id='40' class='Family' name='TB'/><element id='41' class='FamilySymbol' name='E1' family='40' category='OST_TitleBlocks'/>" & more & "</model>")
@@ -181,6 +181,24 @@ Public Class ProjectSetupTests
         g.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value) = "P").Selected = True
         Run(f, "RemoveDependentsButton_Click")
         Assert.Equal({"Level 1", "P"}, Named(doc, GetType(ViewPlan)).OrderBy(Function(n) n))
+    End Sub
+
+    <Fact> Public Sub UnplacedRoomsThroughExcelAreCreated()
+        Dim doc As Document = Nothing
+        Dim f = Open(doc)
+        Dim g As DataGridView = Ctl(f, "UnplacedRoomsDataGrid")
+        g.Rows.Add("101", "Lobby")
+        g.Rows.Add("102", "Office")
+        Run(f, "EditRoomsInExcelButton_Click")
+        Dim xl As New Microsoft.Office.Interop.Excel.Application()
+        Dim wb = xl.Workbooks.Open(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "RFTools Files", "RoomsToCreate.xlsx"))
+        wb.Worksheets(1).Range("B3").Value = "Corridor"
+        wb.Save() : wb.Close()
+        g.Rows.Clear()
+        Run(f, "ReloadRoomsFromExcelButton_Click")
+        Run(f, "CreateUnplacedRoomsButton_Click")
+        Dim rooms = New FilteredElementCollector(doc).OfClass(GetType(Autodesk.Revit.DB.Architecture.Room)).Cast(Of Autodesk.Revit.DB.Architecture.Room)()
+        Assert.Equal({"101 Lobby", "102 Corridor"}, rooms.Select(Function(r) r.Number & " " & r.Name).OrderBy(Function(n) n))
     End Sub
 
 End Class
