@@ -201,4 +201,20 @@ Public Class ProjectSetupTests
         Assert.Equal({"101 Lobby", "102 Corridor"}, rooms.Select(Function(r) r.Number & " " & r.Name).OrderBy(Function(n) n))
     End Sub
 
+    ' The older editor, made as its button does but not shown: its Load opens Excel through a COM class id, which aborts mono.
+    <Fact> Public Sub OlderEditorCreatesSheetsAndViewsFromItsLists()
+        Dim doc As Document = Nothing
+        Open(doc)
+        Dim f As New Revit.GARRILOR.ViewAndSheetCreatorWEditor(New ExternalCommandData(New UIApplication(doc.Application)))
+        Run(f, "SetupLevelMapper")
+        Ctl(f, "TitleBlockComboBox").Text = "TB: E1"
+        Ctl(f, "CreateSheetsCheckBox").Checked = True
+        Ctl(f, "CreateViewsCheckBox").Checked = True
+        CType(Ctl(f, "SheetsToCreateDataGrid"), DataGridView).Rows.Add("M2", "LEVEL 2 PLAN")
+        CType(Ctl(f, "ViewsToCreateDataGrid"), DataGridView).Rows.Add("L2 CEILING", "Level 2", "", "", "", "", "", "Ceiling", "M2")
+        Run(f, "CreateViewsSheetsButton_Click")
+        Assert.Equal("LEVEL 2 PLAN", New FilteredElementCollector(doc).OfClass(GetType(ViewSheet)).Cast(Of ViewSheet)().Single(Function(v) v.SheetNumber = "M2").Name)
+        Assert.Contains("L2 CEILING", Named(doc, GetType(ViewPlan)))
+    End Sub
+
 End Class
