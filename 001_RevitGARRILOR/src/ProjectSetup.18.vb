@@ -119,16 +119,16 @@ Partial Public Class ProjectSetup
                                                 ' Text equal to "True" sets the flag to 1. Any other
                                                 ' text, such as "Yes" or an empty cell, stores 0,
                                                 ' and the cell is then rewritten as "False".
-                                                ThisSheet.Parameter(BuiltInParameter.SHEET_IS_PLACEHOLDER).Set(1)
+                                                ThisSheet.Parameter(BuiltInParameter.SHEET_SCHEDULED).Set(1)
                                             Else
-                                                ThisSheet.Parameter(BuiltInParameter.SHEET_IS_PLACEHOLDER).Set(0)
+                                                ThisSheet.Parameter(BuiltInParameter.SHEET_SCHEDULED).Set(0)
                                             End If
                                             DoneInitializing = False
                                             ' The cell is rebuilt from the stored integer: 1
                                             ' gives "True" and anything else gives "False".
                                             ' After the write the cell therefore always holds
                                             ' one of those two strings.
-                                            If ThisSheet.Parameter(BuiltInParameter.SHEET_IS_PLACEHOLDER).AsInteger = 1 Then
+                                            If ThisSheet.Parameter(BuiltInParameter.SHEET_SCHEDULED).AsInteger = 1 Then
                                                 selected_cell.Value = "True"
                                             Else
                                                 selected_cell.Value = "False"

@@ -437,7 +437,7 @@ Partial Public Class ProjectSetup
 
                     ' The last column stays empty when the sheet has no placeholder parameter. A
                     ' value of 1 shows "True", and any other value shows "False".
-                    Dim PlaceHolderValue As Parameter = Sh.get_Parameter(BuiltInParameter.Sheet_is_placeholder)
+                    Dim PlaceHolderValue As Parameter = Sh.get_Parameter(BuiltInParameter.SHEET_SCHEDULED)
 
                     If PlaceHolderValue IsNot Nothing Then
 

@@ -93,6 +93,7 @@ namespace Autodesk.Revit.DB
         WALL_BASE_CONSTRAINT = -1000029,
         WALL_HEIGHT_TYPE = -1000030,
         ALL_MODEL_INSTANCE_COMMENTS = -1000031,
+        SHEET_SCHEDULED = -1000032,
     }
 
     public partial class Categories : IEnumerable<Category>

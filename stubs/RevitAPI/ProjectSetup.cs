@@ -177,7 +177,7 @@ namespace Autodesk.Revit.DB
             s.AddParameter("Sheet Number", BuiltInParameter.SHEET_NUMBER, StorageType.String, "A" + n, false);
             s.AddParameter("Sheet Name", BuiltInParameter.SHEET_NAME, StorageType.String, "Unnamed", false);
             s.AddParameter("Placeholder", BuiltInParameter.SHEET_IS_PLACEHOLDER, StorageType.Integer, 1, true);
-            s.AddParameter("Appears In Sheet List", BuiltInParameter.INVALID, StorageType.Integer, 1, false);
+            s.AddParameter("Appears In Sheet List", BuiltInParameter.SHEET_SCHEDULED, StorageType.Integer, 1, false);
             return s;
         }
         public void ConvertToRealSheet(ElementId titleBlockTypeId)

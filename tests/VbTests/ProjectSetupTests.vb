@@ -161,6 +161,9 @@ Public Class ProjectSetupTests
         Loaded(f, "ManageSheetsDataGridView").Rows(0).Cells(1).Selected = True
         Run(f, "ManageSheetsConvertPlaceholderButton_Click")
         Assert.False(ph.IsPlaceholder)
+        Loaded(f, "ManageSheetsDataGridView").Rows(0).Cells(4).Value = "False"   ' Appears In Sheet List
+        Run(f, "ManageSheetsApplyChangesButton_Click")
+        Assert.Equal(0, ph.Parameter(BuiltInParameter.SHEET_SCHEDULED).AsInteger())
     End Sub
 
     <Fact> Public Sub DependentViewsFromScopeBoxesAndRemoved()
