@@ -84,15 +84,16 @@ namespace Autodesk.Revit.DB
         VIEWPORT_SHEET_NUMBER = -1000020,
         VIEWPORT_VIEW_NAME = -1000021,
         VIEW_DEPENDENCY = -1000022,
-        VIEW_DESCRIPTION = -1000023,
-        VIEW_NAME = -1000024,
-        VIEW_PHASE = -1000025,
+        VIEW_DESCRIPTION = -1005114, // the values Project Setup casts from numbers
+        VIEW_NAME = -1005112,
+        VIEW_PHASE = -1012102,
         VIEW_PHASE_FILTER = -1000026,
         VOLUME_OF_INTEREST_NAME = -1000027,
         WALL_ATTR_ROOM_BOUNDING = -1000028,
         WALL_BASE_CONSTRAINT = -1000029,
         WALL_HEIGHT_TYPE = -1000030,
         ALL_MODEL_INSTANCE_COMMENTS = -1000031,
+        SHEET_SCHEDULED = -1000032,
     }
 
     public partial class Categories : IEnumerable<Category>

@@ -1,6 +1,6 @@
 // Stand-in for Revit's members that Project Setup calls (RevitAPI.dll): sheets with title blocks and placeholders,
 // plan/drafting view creation, view templates, dependent views, crop boxes, copying elements between documents,
-// linked models (a RevitLinkType's model="file.xml" is opened as a document titled by the type's name), rooms,
+// linked models (open documents titled as the link type is named; ModelFile opens a link type's file="..."), rooms,
 // spaces, phases and room tags. Settings are kept as attributes of the element in the model file.
 using System;
 using System.Collections.Generic;
@@ -56,24 +56,17 @@ namespace Autodesk.Revit.DB
         System.Collections.IEnumerator System.Collections.IEnumerable.GetEnumerator() { return list.GetEnumerator(); }
     }
 
-    public partial class RevitLinkType
-    {
-        /// <summary>Opens the linked model file (attribute model) as a document, as Revit has a loaded link open.</summary>
-        internal override void Loaded()
-        {
-            var file = Attr("model");
-            if (file == null || Document.Application == null || Document.LinkDocument(this) != null) return;
-            var app = Document.Application; var active = app.ActiveDocument;
-            StandIn.ModelFile.Load(file, app).Title = Name;
-            app.ActiveDocument = active; // the host model becomes the active one, not the link
-        }
-    }
-
     public partial class View
     {
         void SetAttr(string key, string value) { Document.CheckModifiable(); Attributes[key] = value; }
         static string P(XYZ p) { return string.Join(",", new[] { p.X, p.Y, p.Z }.Select(d => d.ToString("R", CultureInfo.InvariantCulture))); }
         public Level Level { get { return GenLevel; } }
+        /// <summary>A view's name is its View Name parameter when it has one.</summary>
+        public override string Name
+        {
+            get { var p = get_Parameter(BuiltInParameter.VIEW_NAME); return p == null ? name : p.AsString(); }
+            set { base.Name = value; var p = get_Parameter(BuiltInParameter.VIEW_NAME); if (p != null) p.Set(value); }
+        }
         public ElementId ViewTemplateId
         {
             get { return new ElementId(int.Parse(Attr("viewTemplate") ?? "-1")); }
@@ -161,6 +154,12 @@ namespace Autodesk.Revit.DB
                 if (p != null) p.Set(value); else { Document.CheckModifiable(); Attributes["number"] = value; }
             }
         }
+        /// <summary>A sheet's name is its Sheet Name parameter when it has one.</summary>
+        public override string Name
+        {
+            get { var p = get_Parameter(BuiltInParameter.SHEET_NAME); return p == null ? name : p.AsString(); }
+            set { base.Name = value; var p = get_Parameter(BuiltInParameter.SHEET_NAME); if (p != null) p.Set(value); }
+        }
         public bool IsPlaceholder { get { var p = get_Parameter(BuiltInParameter.SHEET_IS_PLACEHOLDER); return p != null && p.AsInteger() == 1; } }
         public static ViewSheet Create(Document document, ElementId titleBlockTypeId)
         {
@@ -178,7 +177,7 @@ namespace Autodesk.Revit.DB
             s.AddParameter("Sheet Number", BuiltInParameter.SHEET_NUMBER, StorageType.String, "A" + n, false);
             s.AddParameter("Sheet Name", BuiltInParameter.SHEET_NAME, StorageType.String, "Unnamed", false);
             s.AddParameter("Placeholder", BuiltInParameter.SHEET_IS_PLACEHOLDER, StorageType.Integer, 1, true);
-            s.AddParameter("Appears In Sheet List", BuiltInParameter.INVALID, StorageType.Integer, 1, false);
+            s.AddParameter("Appears In Sheet List", BuiltInParameter.SHEET_SCHEDULED, StorageType.Integer, 1, false);
             return s;
         }
         public void ConvertToRealSheet(ElementId titleBlockTypeId)
@@ -215,6 +214,15 @@ namespace Autodesk.Revit.DB
         }
         internal static Element CopyOne(Document src, Element e, Document dst)
         {
+            // A document has one Project Information: a copied one gives its values to it.
+            var info = e is ProjectInfo && src != dst ? dst.AllElements.OfType<ProjectInfo>().FirstOrDefault() : null;
+            if (info != null)
+            {
+                foreach (var p in e.ParameterList)
+                    if (info.get_Parameter(p.Definition.Name) != null) info.get_Parameter(p.Definition.Name).Value = p.Value;
+                    else info.AddParameter(p.Definition.Name, ((InternalDefinition)p.Definition).BuiltInParameter, p.StorageType, p.Value, p.IsReadOnly);
+                return info;
+            }
             var c = (Element)Activator.CreateInstance(e.GetType());
             dst.AddElement(c, e.Name, e.Category == null ? (BuiltInCategory?)null : e.Category.BuiltInCategory);
             foreach (var a in e.Attributes) c.Attributes[a.Key] = a.Value;
