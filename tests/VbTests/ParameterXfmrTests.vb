@@ -64,10 +64,14 @@ Public Class ParameterXfmrTests
     Shared Function All(x As Control) As IEnumerable(Of Control)
         Return x.Controls.Cast(Of Control).SelectMany(Function(y) {y}.Concat(All(y)))
     End Function
+    ' The dialogs answered, disposed after each click while their owner stands: Mono's finalizer of a dialog whose
+    ' owner is gone crashes the process.
+    Shared ReadOnly Answered As New List(Of Form)
     Shared Function Answering() As Timer
         Dim t As New Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
                                For Each d As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible).ToList()
+                                   If Not Answered.Contains(d) Then Answered.Add(d)
                                    Said.Add(d.Text & ": " & CStr(d.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(d)))
                                    Dim buttons = All(d).OfType(Of Button)
                                    Dim box = All(d).OfType(Of ComboBox).FirstOrDefault(Function(x) x.DropDownStyle = ComboBoxStyle.DropDown)
@@ -95,6 +99,8 @@ Public Class ParameterXfmrTests
         If tab >= 0 Then C(Of TabControl)(f, "TabControl1").SelectedIndex = tab
         SaveAs = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xlsx")
         Using Answering() : C(Of Button)(f, button).PerformClick() : End Using
+        For Each d In Enumerable.Reverse(Answered.ToList()) : d.Dispose() : Next
+        Answered.Clear()
     End Sub
     Shared Function Cells(file As String) As String
         Using wb As New XLWorkbook(file)
