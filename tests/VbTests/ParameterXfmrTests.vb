@@ -198,4 +198,35 @@ Public Class ParameterXfmrTests
         Click(f, "ParamStatsButton", 1)
         Assert.Contains(Said, Function(x) x.Contains("Number of matching parameters: 3") AndAlso x.Contains("Sum of all found parameter values: 8"))
     End Sub
+
+    ' A linked model's doors are filtered with the host's: the linked match is kept apart from the host selection.
+    <Fact> Sub FilterReachesTheLinkedModel()
+        Dim arch = Path.Combine(Path.GetTempPath(), "arch-" & Guid.NewGuid().ToString("N") & ".xml")
+        Call <model title="Arch.rvt" path="C:\Links\Arch.rvt"><element id="20" class="Family" name="Single Door" category="OST_Doors"/>
+                 <element id="21" class="FamilySymbol" name="36in" category="OST_Doors" family="20"/>
+                 <element id="70" class="FamilyInstance" name="36in" category="OST_Doors" type="21"><param name="Comments" value="fire door"/></element></model>.Save(arch)
+        Dim f = Open(<element id="80" class="RevitLinkType" name="Arch.rvt" category="OST_RvtLinks" file=<%= Path.GetFileName(arch) %>/>,
+                     <element id="81" class="RevitLinkInstance" name="Arch.rvt" category="OST_RvtLinks" type="80"/>)
+        C(Of RadioButton)(f, "RadioButton_entireproject").Checked = True
+        C(Of RadioButton)(f, "PresetsRadioButton").Checked = True
+        C(Of ComboBox)(f, "PresetsComboBox").Text = "All Items (Non-system)"
+        C(Of CheckBox)(f, "IncludeLinkedFilesCheckBox").Checked = True
+        C(Of ComboBox)(f, "FilterByParamComboBox").Text = "Comments"
+        C(Of ComboBox)(f, "FilterByCompareTypeComboBox").Text = "contains"
+        C(Of Control)(f, "FilterByValueTextBox").Text = "fire"
+        Click(f, "FilterSelectionButton")
+        Assert.Equal({70}, f.LinkedElementsToModify.Cast(Of Element).Select(Function(x) x.Id.IntegerValue))
+    End Sub
+
+    <Fact> Sub PickedPresetFilters()
+        Dim ini = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "RFTools Files", "RFSettings.ini")
+        Directory.CreateDirectory(Path.GetDirectoryName(ini))
+        Dim enc As Text.Encoding = Text.Encoding.UTF8 ' appended in the file's own encoding (other tools write UTF-16)
+        If File.Exists(ini) Then Using r As New StreamReader(ini, True) : r.ReadToEnd() : enc = r.CurrentEncoding : End Using
+        File.AppendAllText(ini, vbCrLf & "[ParameterTransformerPreset:Exit Doors]=Exit Doors" & vbTab & "Doors" & vbTab & "True" & vbTab & "True" & vbTab & "Comments" & vbTab & "ends with" & vbTab & "exit" & vbTab & "Instance" & vbCrLf, enc)
+        Dim f = Open()
+        Using Answering() : C(Of ComboBox)(f, "PresetsComboBox").SelectedItem = "Exit Doors" : End Using
+        Assert.Equal({"Doors"}, C(Of ListBox)(f, "CategoriesToUseListBox").Items.Cast(Of String))
+        Assert.Equal({32}, New UIApplication(Doc.Application).ActiveUIDocument.Selection.GetElementIds().Select(Function(i) i.IntegerValue))
+    End Sub
 End Class
