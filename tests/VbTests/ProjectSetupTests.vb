@@ -220,4 +220,50 @@ Public Class ProjectSetupTests
         Assert.Contains("L2 CEILING", Named(doc, GetType(ViewPlan)))
     End Sub
 
+    <Fact> Public Sub ManageSheetsFindReplaceThenApplyRenames()
+        Dim doc As Document = Nothing
+        Dim f = Open(doc, "<element id='60' class='ViewSheet' name='FLOOR 1 PLAN' category='OST_Sheets' number='M1'/>")
+        Run(f, "RefreshCurrentSheetsLists")
+        Loaded(f, "ManageSheetsDataGridView").Rows(0).Cells(1).Selected = True
+        Ctl(f, "ManageSheetsFindTextBox").Text = "floor"
+        Ctl(f, "ManageSheetsReplaceTextBox").Text = "Level"
+        Run(f, "ManageSheetsReplaceButton_Click")
+        Run(f, "ManageSheetsApplyChangesButton_Click")
+        Assert.Equal("Level 1 PLAN", doc.GetElement(New ElementId(60)).Name)
+    End Sub
+
+    <Fact> Public Sub ManageViewsTagsHostRoomsInSelectedView()
+        Dim doc As Document = Nothing
+        Dim f = Open(doc, Plan & "<element id='20' class='Room' category='OST_Rooms' level='2' point='5,6,0'/>" &
+                     "<element id='42' class='Family' name='RT'/><element id='43' class='FamilySymbol' name='Std' family='42' category='OST_RoomTags'/>")
+        Run(f, "RefreshProjectViewsLists")
+        Loaded(f, "ManageViewsDataGridView").Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(1).Value) = "P").Cells(1).Selected = True
+        Answer = Sub(d)
+                     If TypeOf d Is Revit.GARRILOR.RoomTagOptions Then Ctl(d, "TagHostRoomsRadioButton").Checked = True : Ctl(d, "OKButton").PerformClick() Else d.Close()
+                 End Sub
+        Run(f, "ManageViewsTagRoomsButton_Click")
+        Dim tag = New FilteredElementCollector(doc).OfClass(GetType(Autodesk.Revit.DB.Architecture.RoomTag)).Cast(Of Autodesk.Revit.DB.Architecture.RoomTag)().Single()
+        Assert.Equal(11, tag.OwnerViewId.IntegerValue)
+        Assert.Equal(20, tag.Room.Id.IntegerValue)
+        Assert.Equal(43, tag.GetTypeId().IntegerValue)
+    End Sub
+
+    <Fact> Public Sub ManageViewsExcelRoundTripThenApplyRenames()
+        Dim doc As Document = Nothing
+        Dim f = Open(doc, Plan)
+        Run(f, "RefreshProjectViewsLists")
+        Loaded(f, "ManageViewsDataGridView")
+        Run(f, "ManageViewsEditInExcelButton_Click")
+        Dim wb = CType(f.GetType().GetField("mExcelWorkbook", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), Microsoft.Office.Interop.Excel.Workbook)
+        Dim ws = wb.Worksheets(1)
+        Dim r = 2
+        While CStr(ws.Range("A" & r).Value) <> "11" : r += 1 : End While
+        Assert.Equal("P", CStr(ws.Range("B" & r).Value))
+        ws.Range("B" & r).Value = "P2"   ' as the user edits and saves the open workbook
+        wb.Save()
+        Run(f, "ManageViewsReloadExcelButton_Click")
+        Run(f, "ManageViewsApplyChangesButton_Click")
+        Assert.Equal("P2", doc.GetElement(New ElementId(11)).Name)
+    End Sub
+
 End Class
