@@ -123,7 +123,7 @@ Partial Public Class ProjectSetup
             Dim M_hwnd As IntPtr = FindWindowByTitle(tmpFile.Name)
 
             'set focus back to excel.
-            SetForegroundWindow(M_hwnd)
+            If M_hwnd <> IntPtr.Zero Then SetForegroundWindow(M_hwnd)
 
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -353,7 +353,7 @@ Partial Public Class ProjectSetup
             Dim M_hwnd As IntPtr = FindWindowByTitle(tmpFile.Name)
 
             'set focus back to excel again.
-            SetForegroundWindow(M_hwnd)
+            If M_hwnd <> IntPtr.Zero Then SetForegroundWindow(M_hwnd)
 
         Catch ex As Exception
             MsgBox(ex.Message)

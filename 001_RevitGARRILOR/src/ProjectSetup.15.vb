@@ -155,7 +155,7 @@ Partial Public Class ProjectSetup
             ' and hands its handle to SetForegroundWindow so that Excel is brought in front of the
             ' dialog.
             Dim hwnd As IntPtr = FindWindowByTitle(workbookInfo.Name)
-            SetForegroundWindow(hwnd)
+            If hwnd <> IntPtr.Zero Then SetForegroundWindow(hwnd)
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try

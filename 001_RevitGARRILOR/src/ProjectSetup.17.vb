@@ -197,7 +197,7 @@ Partial Public Class ProjectSetup
             ' The Excel window is found by its title, using the workbook's file name, and brought
             ' in front of the add-in form.
             Dim wHandle As IntPtr = FindWindowByTitle(TheFileInfo.Name)
-            SetForegroundWindow(wHandle)
+            If wHandle <> IntPtr.Zero Then SetForegroundWindow(wHandle)
 
         Catch ex As Exception
             MsgBox(ex.Message)

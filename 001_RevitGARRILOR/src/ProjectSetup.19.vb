@@ -604,7 +604,6 @@ Partial Public Class ProjectSetup
             ' events the clear fires.
             DoneInitializing = False
             ManageViewsDataGridView.Rows.Clear()
-            DoneInitializing = True
 
             For Each vItem As ViewInfoToManage In AllViewsToManage
                 ' Matching is a case-insensitive substring test; empty text shows every cached
@@ -617,6 +616,7 @@ Partial Public Class ProjectSetup
 
                 End If
             Next
+            DoneInitializing = True
 
             ' Column 1 holds the view name, so the filtered rows are listed alphabetically by
             ' name.

@@ -415,7 +415,6 @@ Partial Public Class ProjectSetup
 
         DoneInitializing = False
         ManageSheetsDataGridView.Rows.Clear()
-        DoneInitializing = True
         For Each Sh As Element In AllViews
             Dim EachSheet As ViewSheet = TryCast(Sh, ViewSheet)
             If EachSheet IsNot Nothing Then
@@ -459,6 +458,7 @@ Partial Public Class ProjectSetup
 
             End If
         Next
+        DoneInitializing = True
         ' The sort uses column 1, the sheet number, because column 0 holds the element Id.
         ManageSheetsDataGridView.Sort(Me.ManageSheetsDataGridView.Columns.Item(1), System.ComponentModel.ListSortDirection.Ascending)
 

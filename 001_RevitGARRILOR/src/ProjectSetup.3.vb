@@ -212,7 +212,6 @@ Partial Public Class ProjectSetup
         DoneInitializing = False
         SelectParentViewsDataGridView.Rows.Clear()
         ManageViewsDataGridView.Rows.Clear()
-        DoneInitializing = True
 
         ' Color.Empty returns both buttons to their default colour.
         ManageViewsDiscardButton.BackColor = System.Drawing.Color.Empty
@@ -463,6 +462,7 @@ Partial Public Class ProjectSetup
                 ManageViewsDataGridView.Rows.Add(myViewInfoToManage.ID, myViewInfoToManage.Name, myViewInfoToManage.SheetNum, myViewInfoToManage.ScopeBox, myViewInfoToManage.Scale, myViewInfoToManage.Level, myViewInfoToManage.ViewType, myViewInfoToManage.Phase, myViewInfoToManage.PhaseFilter, myViewInfoToManage.X, myViewInfoToManage.Y, myViewInfoToManage.Title)
             End If
         Next
+        DoneInitializing = True
 
         'Select Previously Selection Items into SELECT TAB DataGridView
         For Each myRow As DataGridViewRow In SelectParentViewsDataGridView.Rows

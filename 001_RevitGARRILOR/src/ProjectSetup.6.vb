@@ -67,7 +67,6 @@ Partial Public Class ProjectSetup
             SheetsPerLevelDataGrid.Rows.Clear()
             SheetsPerProjectDataGrid.Rows.Clear()
 
-            DoneInitializing = True
             ViewsPerLevelDataGrid.Visible = True
             ViewsPerProjectDataGrid.Visible = True
             SheetsPerLevelDataGrid.Visible = True
@@ -388,6 +387,7 @@ Partial Public Class ProjectSetup
             ' workbook, or saving and closing it. Excel may then be left running.
             MsgBox("Unable to load templates using Microsoft Excel.  You will be unable to load or save templates until this is resolved.  Verify that Microsoft Excel is installed or contact support if you continue to receive this error." & vbNewLine & vbNewLine & "Error: " & ex.Message, vbOKOnly, "Microsoft Excel Missing")
         End Try
+        DoneInitializing = True
 
     End Sub
 

@@ -33,7 +33,6 @@ Partial Public Class ProjectSetup
             ' raised by removing rows.
             DoneInitializing = False
             Me.ViewsToCreateDataGrid.Rows.Clear()
-            DoneInitializing = True
 
             Dim FirstLevel As Autodesk.Revit.DB.Element
             Dim currentLevelName As String
@@ -168,6 +167,7 @@ Partial Public Class ProjectSetup
 
         Catch ex As Exception
         End Try
+        DoneInitializing = True
 
     End Sub
     

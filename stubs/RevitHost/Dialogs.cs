@@ -1,6 +1,7 @@
 // Part of the host example: answers the add-in's modal dialogs, as a person at the screen would, from the model
-// file's <dialog button=".." set="Control=value;.."/> entries in order, or with the dialog's first button; a dialog
-// still open after its answer takes the next entry, or is closed when none is left.
+// file's <dialog button=".." set="Control=value;.."/> entries in order (a list's items a|b are selected, and ticked),
+// or with the dialog's first button; a dialog still open after its answer takes the next entry, or is closed when
+// none is left.
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -50,7 +51,7 @@ namespace RevitHost
                 else if (control is ListBox)
                 {
                     var list = (ListBox)control;
-                    foreach (var item in kv[1].Split('|')) { int i = list.FindStringExact(item); if (i >= 0) list.SetSelected(i, true); }
+                    foreach (var item in kv[1].Split('|')) { int i = list.FindStringExact(item); if (i >= 0) list.SetSelected(i, true); if (i >= 0 && list is CheckedListBox) ((CheckedListBox)list).SetItemChecked(i, true); }
                 }
                 else if (control is TabControl) ((TabControl)control).SelectedTab = ((TabControl)control).TabPages.Cast<TabPage>().First(t => t.Text == kv[1] || t.Name == kv[1]);
                 else if (control != null) control.Text = kv[1];

@@ -101,22 +101,11 @@ Public Class ProjectSetupTests
         Assert.Equal("Level 2 - MECHANICAL PLAN", doc.GetElement(CType(doc.GetElement(m12.GetAllViewports().Single()), Viewport).ViewId).Name)
     End Sub
 
-    ' Mono's grid raises CellValueChanged for Rows.Add (.NET's does not), so a loaded grid shows every cell red: clear that first.
-    Shared Function Loaded(f As Object, grid As String) As DataGridView
-        Dim g As DataGridView = Ctl(f, grid)
-        For Each r As DataGridViewRow In g.Rows
-            For Each c As DataGridViewCell In r.Cells
-                c.Style.ForeColor = Nothing
-            Next
-        Next
-        Return g
-    End Function
-
     <Fact> Public Sub ManageSheetsApplyRenamesTheSheet()
         Dim doc As Document = Nothing
         Dim f = Open(doc, "<element id='60' class='ViewSheet' name='OLD' category='OST_Sheets' number='M1'/>")
         Run(f, "RefreshCurrentSheetsLists")
-        Loaded(f, "ManageSheetsDataGridView").Rows(0).Cells(2).Value = "NEW"
+        Ctl(f, "ManageSheetsDataGridView").Rows(0).Cells(2).Value = "NEW"
         Run(f, "ManageSheetsApplyChangesButton_Click")
         Assert.Equal("NEW", doc.GetElement(New ElementId(60)).Name)
     End Sub
@@ -127,7 +116,7 @@ Public Class ProjectSetupTests
         Dim doc As Document = Nothing
         Dim f = Open(doc, Plan)
         Run(f, "RefreshProjectViewsLists")
-        Dim g = Loaded(f, "ManageViewsDataGridView")
+        Dim g As DataGridView = Ctl(f, "ManageViewsDataGridView")
         Dim row = g.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(1).Value) = "P")
         row.Cells(1).Value = "Q"
         Run(f, "ManageViewsApplyChangesButton_Click")
@@ -148,7 +137,7 @@ Public Class ProjectSetupTests
         Dim doc As Document = Nothing
         Dim f = Open(doc, Plan & "<element id='12' class='ViewPlan' name='T' category='OST_Views' template='true' scale='96'/>")
         Run(f, "RefreshProjectViewsLists")
-        Dim g = Loaded(f, "ManageViewsDataGridView")
+        Dim g As DataGridView = Ctl(f, "ManageViewsDataGridView")
         g.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(1).Value) = "P").Cells(1).Selected = True
         Answer = Sub(d)
                      Dim t = TryCast(d, Revit.GARRILOR.ViewTemplateSelectorForm)
@@ -158,28 +147,47 @@ Public Class ProjectSetupTests
         Assert.Equal(96, CType(doc.GetElement(New ElementId(11)), ViewPlan).Scale)
         Dim t2 As New Transaction(doc, "p") : t2.Start() : Dim ph = ViewSheet.CreatePlaceholder(doc) : t2.Commit()
         Run(f, "RefreshCurrentSheetsLists")
-        Loaded(f, "ManageSheetsDataGridView").Rows(0).Cells(1).Selected = True
+        Ctl(f, "ManageSheetsDataGridView").Rows(0).Cells(1).Selected = True
         Run(f, "ManageSheetsConvertPlaceholderButton_Click")
         Assert.False(ph.IsPlaceholder)
-        Loaded(f, "ManageSheetsDataGridView").Rows(0).Cells(4).Value = "False"   ' Appears In Sheet List
+        Ctl(f, "ManageSheetsDataGridView").Rows(0).Cells(4).Value = "False"   ' Appears In Sheet List
         Run(f, "ManageSheetsApplyChangesButton_Click")
         Assert.Equal(0, ph.Parameter(BuiltInParameter.SHEET_SCHEDULED).AsInteger())
     End Sub
 
-    <Fact> Public Sub DependentViewsFromScopeBoxesAndRemoved()
+    ' Through the host as a user runs it: the grids are shown, so their CellEnter edits run while they are filled.
+    Function Host(dialogs As XElement()) As String
+        Directory.CreateDirectory(Dir)
+        Dim file = Path.Combine(Dir, Guid.NewGuid().ToString("N") & ".xml")
+        Call <model title="Mech" activeView="10"><element id="8" class="Phase" name="New"/>
+                 <element id="2" class="Level" name="Level 1" category="OST_Levels" elevation="0"/>
+                 <element id="10" class="ViewPlan" name="Level 1" category="OST_Views" level="2" viewType="FloorPlan"><param name="Phase" type="ElementId" bip="VIEW_PHASE" value="8"/>
+                     <param name="Scope Box" type="ElementId" bip="VIEWER_VOLUME_OF_INTEREST_CROP" value="-1"/></element>
+                 <element id="5" class="ViewFamilyType" name="FP" viewFamily="FloorPlan"/><element id="6" class="ViewFamilyType" name="CP" viewFamily="CeilingPlan"/>
+                 <element id="7" class="ViewFamilyType" name="D" viewFamily="Drafting"/><element id="40" class="Family" name="TB"/><element id="41" class="FamilySymbol" name="E1" family="40" category="OST_TitleBlocks"/>
+                 <element id="30" class="Element" name="North" category="OST_VolumeOfInterest"/><element id="31" class="Element" name="South" category="OST_VolumeOfInterest"/>
+                 <dialog/><%= dialogs %>
+             </model>.Save(file)
+        Return String.Join(vbLf, RevitHost.Host.Run(file, "2014AddIns.dll", "Revit.GARRILOR.CreateViewsAndSheets", "DLRUD"))
+    End Function
+
+    <Fact> Public Sub CreateViewsFromReloadedTemplateMakesItsFirstRows()
+        Dim lines = Host({<dialog set="TabControl1=TabPage3;LinkViewsListRadioButton=true" button="ReloadViewsTemplateFromExcelButton"/>, <dialog/>, <dialog button="Button9"/>})
+        Assert.Matches("view made: ViewDrafting \d+ ""MECHANICAL LEGEND""", lines)   ' the per-project template's first row
+        Assert.Contains("""Level 1 - MECHANICAL PLAN""", lines)   ' the per-level template's first row
+        Assert.DoesNotContain("""Level 1 - """, lines)
+    End Sub
+
+    <Fact> Public Sub DependentViewsFromTickedScopeBoxes()
+        Dim lines = Host({<dialog set="TabControl1=TabPage4;CreateDependentsFromScopeRadioButton=true;ProjectScopeBoxesCheckedListBox=North|South" button="CreateDependentsFromScopeBoxButton"/>})
+        Assert.Contains("view made: ViewPlan 42 ""Level 1 - North""" & vbLf & "view made: ViewPlan 43 ""Level 1 - South""", lines)
+    End Sub
+
+    <Fact> Public Sub DependentViewsRemoved()
         Dim doc As Document = Nothing
-        Dim f = Open(doc, Plan.Replace("</element>", "<param name='Scope Box' type='ElementId' bip='VIEWER_VOLUME_OF_INTEREST_CROP' value='-1'/></element>") &
-                     "<element id='30' class='Element' name='North' category='OST_VolumeOfInterest'/>")
+        Dim f = Open(doc, Plan & "<element id='12' class='ViewPlan' name='P - North' category='OST_Views' level='2' viewType='FloorPlan' primary='11'/>")
         Run(f, "RefreshProjectViewsLists")
-        Run(f, "RefreshCurrentScopeBoxesLists")
-        CType(Ctl(f, "ProjectScopeBoxesCheckedListBox"), CheckedListBox).SetItemChecked(0, True)
-        Ctl(f, "CreateDependentsFromScopeRadioButton").Checked = True
         Dim g As DataGridView = Ctl(f, "SelectParentViewsDataGridView")
-        g.ClearSelection()
-        g.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value) = "P").Selected = True
-        Run(f, "CreateDependentsFromScopeBoxButton_Click")
-        Dim dep = New FilteredElementCollector(doc).OfClass(GetType(ViewPlan)).Cast(Of ViewPlan)().Single(Function(v) v.Name = "P - North")
-        Assert.Equal(30, dep.Parameter(BuiltInParameter.VIEWER_VOLUME_OF_INTEREST_CROP).AsElementId().IntegerValue)
         g.ClearSelection()
         g.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value) = "P").Selected = True
         Run(f, "RemoveDependentsButton_Click")
@@ -224,7 +232,7 @@ Public Class ProjectSetupTests
         Dim doc As Document = Nothing
         Dim f = Open(doc, "<element id='60' class='ViewSheet' name='FLOOR 1 PLAN' category='OST_Sheets' number='M1'/>")
         Run(f, "RefreshCurrentSheetsLists")
-        Loaded(f, "ManageSheetsDataGridView").Rows(0).Cells(1).Selected = True
+        Ctl(f, "ManageSheetsDataGridView").Rows(0).Cells(1).Selected = True
         Ctl(f, "ManageSheetsFindTextBox").Text = "floor"
         Ctl(f, "ManageSheetsReplaceTextBox").Text = "Level"
         Run(f, "ManageSheetsReplaceButton_Click")
@@ -237,7 +245,7 @@ Public Class ProjectSetupTests
         Dim f = Open(doc, Plan & "<element id='20' class='Room' category='OST_Rooms' level='2' point='5,6,0'/>" &
                      "<element id='42' class='Family' name='RT'/><element id='43' class='FamilySymbol' name='Std' family='42' category='OST_RoomTags'/>")
         Run(f, "RefreshProjectViewsLists")
-        Loaded(f, "ManageViewsDataGridView").Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(1).Value) = "P").Cells(1).Selected = True
+        CType(Ctl(f, "ManageViewsDataGridView"), DataGridView).Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(1).Value) = "P").Cells(1).Selected = True
         Answer = Sub(d)
                      If TypeOf d Is Revit.GARRILOR.RoomTagOptions Then Ctl(d, "TagHostRoomsRadioButton").Checked = True : Ctl(d, "OKButton").PerformClick() Else d.Close()
                  End Sub
@@ -252,7 +260,6 @@ Public Class ProjectSetupTests
         Dim doc As Document = Nothing
         Dim f = Open(doc, Plan)
         Run(f, "RefreshProjectViewsLists")
-        Loaded(f, "ManageViewsDataGridView")
         Run(f, "ManageViewsEditInExcelButton_Click")
         Dim wb = CType(f.GetType().GetField("mExcelWorkbook", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), Microsoft.Office.Interop.Excel.Workbook)
         Dim ws = wb.Worksheets(1)
