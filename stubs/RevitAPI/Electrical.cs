@@ -1,5 +1,5 @@
 // Stand-in for Revit's electrical members (RevitAPI.dll) that the circuit, home-run and tag tools call:
-// ElectricalSystem (circuit data from its parameters, members from its "members" attribute, NewWires,
+// ElectricalSystem (circuit data from its parameters, members from its "members" attribute, NewWires, SelectPanel,
 // Add/RemoveFromCircuit), MEPModel, connectors (a family instance with elec="true" has one electrical connector; a
 // wire's two ends are its "ends" attribute, ids of what each end joins, 0 = free), tags (NewTag, sized from the tag
 // type's width/height at 1/8" scale), and Document.LoadFamily of a family file (XML: <family category=".."><symbol
@@ -243,6 +243,14 @@ namespace Autodesk.Revit.DB.Electrical
             if (components.Any(c => c.Attr("elec") != "true")) return false;
             MemberIds = MemberIds.Union(components.Select(c => c.Id.IntegerValue)).ToList();
             return true;
+        }
+        /// <summary>Puts the circuit on the panel (an electrical equipment instance): its panel and Panel parameter.</summary>
+        public void SelectPanel(FamilyInstance panel)
+        {
+            if (panel.Category == null || panel.Category.BuiltInCategory != BuiltInCategory.OST_ElectricalEquipment)
+                throw new ArgumentException("The element is not a panel.");
+            Set("Panel", panel.Name);
+            Attributes["panel"] = panel.Id.IntegerValue.ToString();
         }
 
         /// <summary>Wires in the view from member to member in circuit order, and a home run (free end) from the
