@@ -116,6 +116,8 @@ Partial Public Class ParameterXfmrForm
                     ' Linear search of the pairs. A type already numbered reuses its stored number
                     ' and jumps to EndOfLoop, so each type is written once and the instance step
                     ' still runs for every element.
+                    FamilyName = GetFamilyStringFromElement(currentElement, MyDoc)
+                    TypeName = GetTypeStringFromElement(currentElement, MyDoc)
                     For i = 0 To EndOfTypesIndexCounter
                         If DoneTypesList(i) = FamilyName + "," + TypeName Then
                             incrcounter = Val(DoneTypesList(i + 1))

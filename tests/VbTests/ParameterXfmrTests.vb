@@ -45,6 +45,13 @@ Public Class ParameterXfmrTests
         Assert.Equal({"X1", "X1", "X1"}, {Mark(result, "30"), Mark(result, "31"), Mark(result, "32")})
     End Sub
 
+    <Fact>
+    Sub TypeOnlyWritesEveryType()
+        Dim result = Run(<dialog button="Modify Parameters" set="TabControl1=TabPage2;textbox_byname=Type Mark;RadioButton_value=true;textbox_value=LX;RadioButton_TypeOnly=true"/>)
+        Dim typeMark = Function(id As String) result.Elements("element").First(Function(e) e.@id = id).Elements("param").First().@value
+        Assert.Equal({"LX", "LX"}, {typeMark("21"), typeMark("22")})
+    End Sub
+
     ' The form itself on the example model plus extra elements; modal boxes are answered by a timer (Yes, Save/Open to
     ' the file SaveAs, all names in the create-parameters list, Save in Manage Presets), their texts kept in Said.
     Shared Said As New List(Of String), SaveAs As String, Doc As Document, Saved As Boolean
