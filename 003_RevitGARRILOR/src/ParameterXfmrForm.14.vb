@@ -643,11 +643,11 @@ Partial Public Class ParameterXfmrForm
                 End Try
                 FinishedLabel.Visible = True
 
-                ' The Excel window is found by the file name in its title and brought to the
-                ' front.
+                ' The Excel window is found by the file name in its title and, when there is
+                ' one, brought to the front.
                 Dim MyFileInfo As New FileInfo(MyFilePath)
                 Dim MyHwnd As IntPtr = FindWindowByTitle(MyFileInfo.Name)
-                SetForegroundWindow(MyHwnd)
+                If MyHwnd <> IntPtr.Zero Then SetForegroundWindow(MyHwnd)
 
             Catch ex As Exception
                 MsgBox("Failed to write to Excel file: " & MyFilePath & vbCrLf & "Error: " & ex.ToString)

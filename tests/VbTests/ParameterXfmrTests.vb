@@ -124,6 +124,7 @@ Public Class ParameterXfmrTests
         C(Of ListBox)(f, "ListBoxParamsToExport").Items.AddRange({"Comments", "Mark"})
         Click(f, "ExportToExcelButton", 2)
         Assert.Equal("A5=ElementID C5=Comments D5=Mark A6=ElementID C6=Comments D6=Mark A7=30 C7=fire rated A8=31 C8=plain A9=32 C9=fire exit", Cells(SaveAs))
+        Assert.DoesNotContain(Said, Function(x) x.Contains("Failed to write"))
         Using wb As New XLWorkbook(SaveAs)
             wb.Worksheet(1).Cell("C8").Value = "edited" : wb.Worksheet(1).Cell("E5").Value = "Fire Rating" : wb.Worksheet(1).Cell("E9").Value = "60 min"
             wb.Save()
