@@ -1,12 +1,17 @@
 ''' <summary>
 ''' The handlers of the controls the designer leaves unjoined (issue 13): the parameter filter
-''' button, the value/sequence choice and the sequence options that show what they govern.
-''' RadioButton_byname needs none: its state is read when Modify or Statistics runs.
+''' button, the value/sequence choice and the sequence options that show what they govern, and
+''' the name choice that sets how the parameter box completes what is typed.
 ''' </summary>
 Partial Public Class ParameterXfmrForm
 
     Private Sub FilterSelectionButton_Click(sender As Object, e As EventArgs) Handles FilterSelectionButton.Click
         RunParameterFilter()
+    End Sub
+
+    ' By Name completes a typed name from the parameter list; Contains keeps a typed fragment as typed.
+    Private Sub RadioButton_byname_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton_byname.CheckedChanged
+        textbox_byname.AutoCompleteMode = If(RadioButton_byname.Checked, AutoCompleteMode.SuggestAppend, AutoCompleteMode.None)
     End Sub
 
     ' Sequential numbering shows its options; a fixed value shows the value box and its hints.

@@ -180,6 +180,21 @@ Public Class ParameterXfmrTests
         Assert.Contains("Doors Filter", C(Of ComboBox)(f, "PresetsComboBox").Items.Cast(Of String))
     End Sub
 
+    ' Contains: "Co" typed into the parameter box as keys (so the box's own completion runs) stays a fragment.
+    <Fact> Sub ContainsChangesEveryParameterWithTheTypedFragment()
+        Dim f = Open(<element id="33" class="FamilyInstance" name="36in" category="OST_Doors" level="1" type="21"><param name="Comments" value=""/><param name="Cost Code" value="C4"/></element>)
+        C(Of RadioButton)(f, "RadioButton_entireproject").Checked = True
+        C(Of RadioButton)(f, "PresetsRadioButton").Checked = True
+        C(Of ComboBox)(f, "PresetsComboBox").Text = "All Items (Non-system)"
+        C(Of RadioButton)(f, "RadioButton_contains").Checked = True
+        C(Of RadioButton)(f, "RadioButton_InstanceOnly").Checked = True
+        C(Of Control)(f, "textbox_value").Text = "N"
+        Dim box = GetType(ComboBox).GetField("textbox_ctrl", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(C(Of ComboBox)(f, "textbox_byname"))
+        For Each ch In "Co" : box.GetType().GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(box, {Message.Create(box.Handle, &H102, New IntPtr(AscW(ch)), IntPtr.Zero)}) : Next
+        Click(f, "button_runvaluechanger", 1)
+        Assert.Equal({"N", "N"}, {Doc.GetElement(New ElementId(33)).LookupParameter("Comments").AsString(), Doc.GetElement(New ElementId(33)).LookupParameter("Cost Code").AsString()})
+    End Sub
+
     Shared Function PickType(f As Form) As Form
         C(Of CheckBox)(f, "ItemizeTypesCheckBox").Checked = True
         C(Of ListBox)(f, "ItemListBox").ClearSelected()
