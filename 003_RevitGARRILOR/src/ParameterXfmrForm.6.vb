@@ -735,7 +735,7 @@ SkipRotation:
                             'BEGINNING OF FIND AND REPLACE SECTION
                             'Handle case "Find and Replace Values" checkbox is checked for Revit Data entry.  
                             'This change supports "inline editing of data, where the goal is to change only the relevant section of the data
-                            If CheckBox_FindReplace.Checked = True Then
+                            If CheckBox_FindReplace.Checked = True And RadioButton_value.Checked = True Then
 
                                 ' With find/replace on, the entered value is the text to find. An
                                 ' empty find text ends the whole type pass immediately, leaving
@@ -1082,7 +1082,7 @@ LevelReassign:
                         'BEGINNING OF FIND AND REPLACE SECTION
                         'Handle case "Find and Replace Values" checkbox is checked for Revit Data entry.  
                         'This change supports "inline editing of data, where the goal is to change only the relevant section of the data
-                        If CheckBox_FindReplace.Checked = True Then
+                        If CheckBox_FindReplace.Checked = True And RadioButton_value.Checked = True Then
 
                             ' As in the type pass, an empty find text ends the instance pass at
                             ' once with nothing written.

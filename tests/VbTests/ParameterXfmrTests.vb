@@ -40,6 +40,12 @@ Public Class ParameterXfmrTests
     End Sub
 
     <Fact>
+    Sub SequentialAfterFindReplaceTickedNumbers()
+        Dim result = Run(<dialog button="Modify Parameters" set="TabControl1=TabPage2;textbox_byname=Mark;CheckBox_FindReplace=true;TextBox_replace=X;RadioButton_sequential=true;RadioButton_InstanceOnly=true"/>)
+        Assert.Equal({"1", "2", "3"}, {Mark(result, "30"), Mark(result, "31"), Mark(result, "32")})
+    End Sub
+
+    <Fact>
     Sub FixedValueIsWritten()
         Dim result = Run(<dialog button="Modify Parameters" set="TabControl1=TabPage2;textbox_byname=Mark;RadioButton_value=true;textbox_value=X1;RadioButton_InstanceOnly=true"/>)
         Assert.Equal({"X1", "X1", "X1"}, {Mark(result, "30"), Mark(result, "31"), Mark(result, "32")})
