@@ -40,9 +40,22 @@ Public Class ParameterXfmrTests
     End Sub
 
     <Fact>
+    Sub SequentialAfterFindReplaceTickedNumbers()
+        Dim result = Run(<dialog button="Modify Parameters" set="TabControl1=TabPage2;textbox_byname=Mark;CheckBox_FindReplace=true;TextBox_replace=X;RadioButton_sequential=true;RadioButton_InstanceOnly=true"/>)
+        Assert.Equal({"1", "2", "3"}, {Mark(result, "30"), Mark(result, "31"), Mark(result, "32")})
+    End Sub
+
+    <Fact>
     Sub FixedValueIsWritten()
         Dim result = Run(<dialog button="Modify Parameters" set="TabControl1=TabPage2;textbox_byname=Mark;RadioButton_value=true;textbox_value=X1;RadioButton_InstanceOnly=true"/>)
         Assert.Equal({"X1", "X1", "X1"}, {Mark(result, "30"), Mark(result, "31"), Mark(result, "32")})
+    End Sub
+
+    <Fact>
+    Sub TypeOnlyWritesEveryType()
+        Dim result = Run(<dialog button="Modify Parameters" set="TabControl1=TabPage2;textbox_byname=Type Mark;RadioButton_value=true;textbox_value=LX;RadioButton_TypeOnly=true"/>)
+        Dim typeMark = Function(id As String) result.Elements("element").First(Function(e) e.@id = id).Elements("param").First().@value
+        Assert.Equal({"LX", "LX"}, {typeMark("21"), typeMark("22")})
     End Sub
 
     ' The form itself on the example model plus extra elements; modal boxes are answered by a timer (Yes, Save/Open to
@@ -117,6 +130,7 @@ Public Class ParameterXfmrTests
         C(Of ListBox)(f, "ListBoxParamsToExport").Items.AddRange({"Comments", "Mark"})
         Click(f, "ExportToExcelButton", 2)
         Assert.Equal("A5=ElementID C5=Comments D5=Mark A6=ElementID C6=Comments D6=Mark A7=30 C7=fire rated A8=31 C8=plain A9=32 C9=fire exit", Cells(SaveAs))
+        Assert.DoesNotContain(Said, Function(x) x.Contains("Failed to write"))
         Using wb As New XLWorkbook(SaveAs)
             wb.Worksheet(1).Cell("C8").Value = "edited" : wb.Worksheet(1).Cell("E5").Value = "Fire Rating" : wb.Worksheet(1).Cell("E9").Value = "60 min"
             wb.Save()
@@ -170,6 +184,21 @@ Public Class ParameterXfmrTests
         Dim ini = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "RFTools Files", "RFSettings.ini")
         Assert.Contains("[ParameterTransformerPreset:Doors Filter]=Doors Filter" & vbTab & "Doors" & vbTab & "True" & vbTab & "False" & vbTab & "Comments" & vbTab & "contains", File.ReadAllText(ini))
         Assert.Contains("Doors Filter", C(Of ComboBox)(f, "PresetsComboBox").Items.Cast(Of String))
+    End Sub
+
+    ' Contains: "Co" typed into the parameter box as keys (so the box's own completion runs) stays a fragment.
+    <Fact> Sub ContainsChangesEveryParameterWithTheTypedFragment()
+        Dim f = Open(<element id="33" class="FamilyInstance" name="36in" category="OST_Doors" level="1" type="21"><param name="Comments" value=""/><param name="Cost Code" value="C4"/></element>)
+        C(Of RadioButton)(f, "RadioButton_entireproject").Checked = True
+        C(Of RadioButton)(f, "PresetsRadioButton").Checked = True
+        C(Of ComboBox)(f, "PresetsComboBox").Text = "All Items (Non-system)"
+        C(Of RadioButton)(f, "RadioButton_contains").Checked = True
+        C(Of RadioButton)(f, "RadioButton_InstanceOnly").Checked = True
+        C(Of Control)(f, "textbox_value").Text = "N"
+        Dim box = GetType(ComboBox).GetField("textbox_ctrl", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(C(Of ComboBox)(f, "textbox_byname"))
+        For Each ch In "Co" : box.GetType().GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(box, {Message.Create(box.Handle, &H102, New IntPtr(AscW(ch)), IntPtr.Zero)}) : Next
+        Click(f, "button_runvaluechanger", 1)
+        Assert.Equal({"N", "N"}, {Doc.GetElement(New ElementId(33)).LookupParameter("Comments").AsString(), Doc.GetElement(New ElementId(33)).LookupParameter("Cost Code").AsString()})
     End Sub
 
     Shared Function PickType(f As Form) As Form
