@@ -14,6 +14,12 @@ namespace StandIn
         static readonly string[] Known = { "id", "class", "name", "category", "level", "type", "owner", "point", "rotation", "curve" };
         static string F(double d) { return d.ToString("R", CultureInfo.InvariantCulture); }
         static string P(XYZ p) { return F(p.X) + "," + F(p.Y) + "," + F(p.Z); }
+        // The classes that have one fixed category in Revit: an element of one gets it when the model file names none.
+        static readonly Dictionary<string, BuiltInCategory> FixedCategory = new Dictionary<string, BuiltInCategory> {
+            { "Level", BuiltInCategory.OST_Levels }, { "Wall", BuiltInCategory.OST_Walls }, { "Floor", BuiltInCategory.OST_Floors },
+            { "Room", BuiltInCategory.OST_Rooms }, { "Space", BuiltInCategory.OST_MEPSpaces }, { "ViewSheet", BuiltInCategory.OST_Sheets },
+            { "Phase", BuiltInCategory.OST_Phases }, { "ProjectInfo", BuiltInCategory.OST_ProjectInformation },
+            { "RevitLinkInstance", BuiltInCategory.OST_RvtLinks }, { "ElectricalSystem", BuiltInCategory.OST_ElectricalCircuit } };
         static XYZ ParseXYZ(string s) { return Autodesk.Revit.UI.Selection.Selection.ParseXYZ(s); }
         static ElementId Id(string s) { return s == null ? ElementId.InvalidElementId : new ElementId(int.Parse(s)); }
 
@@ -53,6 +59,7 @@ namespace StandIn
                 var cat = (string)x.Attribute("category");
                 doc.Insert(e, (int)x.Attribute("id"), (string)x.Attribute("name"), null);
                 if (cat != null) e.Category = Categories.Find(cat);
+                else if (FixedCategory.ContainsKey(e.GetType().Name)) e.Category = Categories.Get(FixedCategory[e.GetType().Name]);
                 e.LevelId = Id((string)x.Attribute("level"));
                 e.TypeId = Id((string)x.Attribute("type"));
                 e.OwnerViewId = Id((string)x.Attribute("owner"));
