@@ -172,6 +172,18 @@ namespace StandIn
                 }
                 var boxB = old.Element("box")?.ToString(); var boxA = kv.Value.Element("box")?.ToString();
                 if (boxB != boxA) lines.Add("changed: " + describe(kv.Value) + " box");
+                // The element's other children (family parameters, family types and their values, bindings, ...), by kind and name.
+                Func<XElement, string> key = c => c.Name + ((string)c.Attribute("name") == null ? "" : " " + (string)c.Attribute("name"));
+                Func<XElement, Dictionary<string, string>> kids = e => e.Elements().Where(c => c.Name != "param" && c.Name != "box")
+                    .SelectMany(c => new[] { c }.Concat(c.Elements()).Select(d => new { k = d == c ? key(c) : key(c) + " " + key(d), d }))
+                    .GroupBy(k => k.k).ToDictionary(g => g.Key, g => string.Join(" ", g.First().d.Attributes().Select(x => x.Name + "=" + x.Value)));
+                var kb = kids(old); var ka = kids(kv.Value);
+                foreach (var k in ka.Keys.Union(kb.Keys))
+                {
+                    string vb, va;
+                    kb.TryGetValue(k, out vb); ka.TryGetValue(k, out va);
+                    if (vb != va) lines.Add("changed: " + describe(kv.Value) + " " + k + ": " + (vb ?? "(none)") + " -> " + (va ?? "(none)"));
+                }
             }
             return lines;
         }
