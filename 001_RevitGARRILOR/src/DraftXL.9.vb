@@ -520,7 +520,7 @@ reLoop:
     Dim vArr As Array = DX2K.ToArray
     Dim vList As IEnumerable(Of String) = TryCast(vArr, IEnumerable(Of String))
 
-    System.IO.File.WriteAllLines(fName, vList, System.Text.Encoding.Default)
+    System.IO.File.WriteAllLines(fName, vList, System.Text.Encoding.GetEncoding(1252))
 
   End Sub
 

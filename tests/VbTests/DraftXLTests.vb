@@ -64,6 +64,8 @@ Public Class DraftXLTests
                           "BottomRightCellTextbox=D5;SaveAsRevitViewCheckBox=false;SaveAsDXFCheckbox=true;DXFFilePathTextBox={dir}/out.dxf' button='Process File'/>" &
                           "")
         Run(model)
+        ' Written in the header's code page (ANSI_1252): no byte-order mark before the first group code.
+        Assert.Equal(AscW("0"c), CInt(File.ReadAllBytes(Path.Combine(Path.GetDirectoryName(model), "out.dxf"))(0)))
         ' The DXF read back as group-code / value pairs.
         Dim v = File.ReadAllLines(Path.Combine(Path.GetDirectoryName(model), "out.dxf"))
         Dim pairs = Enumerable.Range(0, v.Length \ 2).Select(Function(i) Tuple.Create(v(2 * i).Trim(), v(2 * i + 1))).ToList()
