@@ -602,7 +602,6 @@ namespace Autodesk.Revit.DB
         internal ScheduleDefinition(ViewSchedule view) { this.view = view; }
         internal List<ElementId> Ids { get { return (view.Attr("fields") ?? "").Split(new[] { ' ' }, StringSplitOptions.RemoveEmptyEntries).Select(s => new ElementId(int.Parse(s))).ToList(); } }
         public IList<ScheduleFieldId> GetFieldOrder() { return Enumerable.Range(0, Ids.Count).Select(i => new ScheduleFieldId(i)).ToList(); }
-        public int GetFieldCount() { return Ids.Count; }
         public ScheduleField GetField(ScheduleFieldId id) { return new ScheduleField(view, Ids[id.IntegerValue]); }
         public ScheduleField GetField(int index) { return new ScheduleField(view, Ids[index]); }
     }
