@@ -35,7 +35,8 @@ namespace RevitHost
         void AnswerTopDialog()
         {
             var form = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible && f.Modal);
-            if (form == null || clicking.Contains(form)) return;
+            // A form is answered once its Load is done, as a person can click it only then (Load may call DoEvents).
+            if (form == null || clicking.Contains(form) || !(bool)typeof(Form).GetProperty("IsLoaded", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(form)) return;
             if (seen.Add(form)) order.Add(form);
             else if (answers.Count == 0) { say("dialog \"" + form.Text + "\" -> closed"); form.Close(); return; }
             var field = form.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
