@@ -42,6 +42,7 @@ Imports Autodesk.Revit.DB.Electrical
         If dialogone = System.Windows.Forms.DialogResult.Cancel Then
             t.RollBack()
         Else
+            Try
             For Each elem In elems
 
                 Dim ee As Autodesk.Revit.DB.Electrical.ElectricalSystem = TryCast(elem, Autodesk.Revit.DB.Electrical.ElectricalSystem)
@@ -157,6 +158,13 @@ Imports Autodesk.Revit.DB.Electrical
             ' Committing once after the loop makes all tag changes a single undoable step.
             t.Commit()
             MsgBox("Done setting circuit feeder tags.")
+            Catch
+                If t.GetStatus() = TransactionStatus.Started Then
+                    t.RollBack()
+                End If
+                t.Dispose()
+                Throw
+            End Try
         End If
         ' Succeeded is returned even after Cancel, so Revit reports no failure in either case.
         Return Result.Succeeded
