@@ -280,7 +280,7 @@ LoopPoint:
                             ' This vector carries the chosen text point onto the computed
                             ' position, so the tag text rather than the tag origin ends up at the
                             ' offset point.
-                            Dim adjustedtagTextCenter As XYZ = New XYZ(position.X - tagTextCenter.X, position.Y - tagTextCenter.Y, position.Z - tagTextCenter.Z)
+                            Dim adjustedtagTextCenter As XYZ = New XYZ(position.X - tagTextCenter.X, position.Y - tagTextCenter.Y, 0)
 
                             ' Pinned elements are not moved, so such a tag stays at the point it
                             ' was created at.
@@ -409,6 +409,7 @@ CleanUpTransaction:
                 ' committed before the combo box is filled.
                 Dim t As New Transaction(MyDoc, "Load Tag")
                 t.Start()
+                Try
                 Dim MyMyDocumentsLocation As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
                 Dim TagDirectory As String = MyMyDocumentsLocation & "\RFTools Files\"
                 ' The folder is created if missing so the write below has a target; an existing
@@ -428,6 +429,10 @@ CleanUpTransaction:
 
                 End If
                 t.Commit()
+                Catch
+                    If t.GetStatus() = TransactionStatus.Started Then t.RollBack()
+                    Throw
+                End Try
 
             End If
 
@@ -451,7 +456,7 @@ CleanUpTransaction:
                 End If
             Next
         Catch ex As Exception
-
+            MsgBox("Error 3:  " & ex.Message.ToString)
         End Try
 
     End Sub
