@@ -27,6 +27,7 @@ Imports Autodesk.Revit.DB.Electrical
             Dim project = New ProjectSetup(revit)
             ' ShowDialog is modal, so Execute does not return until the dialog is closed.
             project.ShowDialog()
+            project.Dispose()
         Else
             MsgBox("Unable to load components.  Verify that you have the latest version, or contact support@toolmaker.example for more information.", MsgBoxStyle.OkOnly, "Missing Components")
         End If
