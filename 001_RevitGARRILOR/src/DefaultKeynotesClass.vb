@@ -364,6 +364,7 @@ Public Class EditKeynotes
 
         Catch ex As Exception
             MsgBox("Error: " & ex.Message)
+            Return Result.Failed
         End Try
     End Function
 
