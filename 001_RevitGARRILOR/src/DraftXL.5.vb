@@ -35,21 +35,24 @@ Partial Public Class DraftXL
                     ' ElementAtOrDefault. The first name equal to Range wins, so when names are
                     ' duplicated only the first match is used.
                     For iExcelRangeIndex As Integer = 0 To mExcelWorkbook.Names.Count - 1
-                        If mExcelWorkbook.Names.Cast(Of Object)().ElementAtOrDefault(iExcelRangeIndex).Name = Range Then
+                        Dim oExcelName As Object = mExcelWorkbook.Names.Cast(Of Object)().ElementAtOrDefault(iExcelRangeIndex)
+                        If oExcelName.Name = Range Then
                             'Get the index of the worksheet containing the named range
-                            iExcelWorksheetIndex = mExcelWorkbook.Names.Cast(Of Object)().ElementAtOrDefault(iExcelRangeIndex).RefersToRange.Worksheet.index
+                            iExcelWorksheetIndex = oExcelName.RefersToRange.Worksheet.index
                             'If found the range, get the range of cells within the worksheet at that index
-                            ExcelNamedRange = mExcelWorkbook.Worksheets(iExcelWorksheetIndex).Range(mExcelWorkbook.Names.Cast(Of Object)().ElementAtOrDefault(iExcelRangeIndex).RefersTo)
-                            Exit For
+                            ExcelNamedRange = mExcelWorkbook.Worksheets(iExcelWorksheetIndex).Range(oExcelName.RefersTo)
                         End If
+                        Try
+                            ReleaseComObject(oExcelName)
+                        Catch ex As Exception
+                        End Try
+                        If ExcelNamedRange IsNot Nothing Then Exit For
                     Next
 
-                    ' When no name matched, the function exits here before screen updating and
-                    ' window visibility are restored, and it returns Nothing rather than the empty
-                    ' list.
+                    ' When no name matched, an error is shown, screen updating and window
+                    ' visibility are still restored, and the empty list is returned.
                     If ExcelNamedRange Is Nothing Then
                         MsgBox("Error reading range " & Range)
-                        Exit Function
                     Else
                         listOfDrawingCommands = GetDrawingCommandsFromExcelRange(ExcelNamedRange)
                     End If
@@ -60,13 +63,16 @@ Partial Public Class DraftXL
 
                     For Each oExcelWindow In mExcelWorkbook.Windows
                         oExcelWindow.Visible = True
+                        Try
+                            ReleaseComObject(oExcelWindow)
+                        Catch ex As Exception
+                        End Try
                     Next
 
                     'Release
                     Try
-                        ' After the loop, oExcelWindow holds only the last window. Any error from
+                        ' Each window is released inside the loop above. Any error from
                         ' releasing is swallowed.
-                        ReleaseComObject(oExcelWindow)
                         ReleaseComObject(ExcelNamedRange)
                     Catch ex As Exception
                     End Try
