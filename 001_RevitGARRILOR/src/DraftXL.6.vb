@@ -249,7 +249,8 @@ Partial Public Class DraftXL
                 If XLCellHidden = True Then
                     Row = Row + 1
                 End If
-            Loop While XLCellHidden = True
+            Loop While XLCellHidden = True And Row <= XROWS
+            If Row > XROWS Then Exit While
             ' Converts the row height in points to drawing units: a 15-point row gives 15 / 100 ×
             ' 1.12 = 0.168, times YScale. The height is read from column 1 and used for every cell
             ' of the row.
@@ -272,6 +273,7 @@ FindVisibleColumn:
                 'And look for the next nonhidden column
                 If XLCellColumnHidden = True Then
                     Col = Col + 1
+                    If Col > XCOLS Then Exit While
                     XLCellColumnHidden = True
                 End If
                 If XLCellColumnHidden = True Then GoTo FindVisibleColumn
@@ -408,15 +410,16 @@ FindVisibleColumn:
                         StartbottomRow = XLCell.MergeArea.Rows.Count
                         Dim XLRangeXLBorder As Object = _
                                 XLCell.MergeArea.Borders(XlBordersIndex.xlEdgeTop)
-                        Dim TempLineStyle As Integer = XLRangeXLBorder.LineStyle
-                        Dim TempLineStyleWeight As Integer = XLRangeXLBorder.weight
+                        Dim TempLineStyle As Object = XLRangeXLBorder.LineStyle
+                        Dim TempLineStyleWeight As Object = XLRangeXLBorder.weight
 
                         TopLineStyle = SINGLEBOX
                         ' The merge area's outer top edge sets the starting code. The loop below
                         ' then checks the top edge of each cell in the area's first row and clears
                         ' the code to 0 if any of them differs. Two thin cells and one unbordered
                         ' cell therefore give no top line at all.
-                        If XLRangeXLBorder.LineStyle <> INVISIBLEBOX Then
+                        If Not IsDBNull(TempLineStyle) AndAlso Not IsDBNull(TempLineStyleWeight) AndAlso _
+                                XLRangeXLBorder.LineStyle <> INVISIBLEBOX Then
                             TopLineStyle = 1
                             If XLRangeXLBorder.Weight = XlBorderWeight.xlMedium Or _
                                 XLRangeXLBorder.Weight = XlBorderWeight.xlThick Then
@@ -448,11 +451,12 @@ FindVisibleColumn:
                         ' Same check for the bottom edge, against the cells in the area's last row
                         ' (first row + row count - 1).
                         XLRangeXLBorder = XLCell.MergeArea.Borders(XlBordersIndex.xlEdgeBottom)
-                        Dim TempLineStyle2 As Integer = XLRangeXLBorder.LineStyle
-                        Dim TempLineStyleWeight2 As Integer = XLRangeXLBorder.weight
+                        Dim TempLineStyle2 As Object = XLRangeXLBorder.LineStyle
+                        Dim TempLineStyleWeight2 As Object = XLRangeXLBorder.weight
 
                         BottomLineStyle = 0
-                        If XLRangeXLBorder.LineStyle <> INVISIBLEBOX Then
+                        If Not IsDBNull(TempLineStyle2) AndAlso Not IsDBNull(TempLineStyleWeight2) AndAlso _
+                                XLRangeXLBorder.LineStyle <> INVISIBLEBOX Then
                             BottomLineStyle = 1
                             If XLRangeXLBorder.Weight = XlBorderWeight.xlMedium Or _
                                 XLRangeXLBorder.Weight = XlBorderWeight.xlThick Then
