@@ -69,8 +69,8 @@ Partial Public Class DraftXL
                     If HasCancelled = True Then
                         MsgBox("User Cancelled.", 0, "User Cancelled")
                         ' Exit For only ends the text pass; the cell-and-line pass below checks
-                        ' the flag again at its first Rectangle command, shows the message a
-                        ' second time and leaves the method.
+                        ' the flag again at its first Rectangle or Line command, shows the message
+                        ' a second time and leaves the method.
                         Exit For
                     End If
                     Try
@@ -190,31 +190,42 @@ Partial Public Class DraftXL
 
                 'Handle Line Commands
                 If DraftingCommand.TypeName = "Line" Then
-                    ' Line commands get no cancel check and no Try block, so a non-numeric input
-                    ' or a Revit error here is not caught in this method and ends the whole
-                    ' drafting run.
+                    ' Line commands are checked for cancel and handled in a Try block the same
+                    ' way as cells, so one bad line is reported and skipped.
                     ProgressBar1.Value += 1
                     If ProgressBar1.Value Mod 20 = 0 Then
                         Me.Refresh()
                         System.Windows.Forms.Application.DoEvents()
                     End If
-                    ' Start point (Input1, Input2) and end point (Input3, Input4) are converted
-                    ' from inches to feet the same way as cells.
-                    Dim U As Double = CDbl(DraftingCommand.Input1) / 12
-                    Dim L As Double = CDbl(DraftingCommand.Input2) / 12
-
-                    Dim u2 As Double = CDbl(DraftingCommand.Input3) / 12
-                    Dim L2 As Double = CDbl(DraftingCommand.Input4) / 12
-
-                    Dim LineStyle As Integer = CInt(DraftingCommand.Input7)
-
-                    ' Style 1 draws with "Normal" and style 2 with "Thick"; any other value
-                    ' silently draws nothing.
-                    If LineStyle = 1 Then
-                        DrawLineOnView(New XYZ(U, L, 0), New XYZ(u2, L2, 0), "Normal", CurrentView, MyDoc)
-                    ElseIf LineStyle = 2 Then
-                        DrawLineOnView(New XYZ(U, L, 0), New XYZ(u2, L2, 0), "Thick", CurrentView, MyDoc)
+                    If HasCancelled = True Then
+                        MsgBox("User Cancelled.", 0, "User Cancelled")
+                        Exit Sub
                     End If
+                    Try
+                        ' Start point (Input1, Input2) and end point (Input3, Input4) are converted
+                        ' from inches to feet the same way as cells.
+                        Dim U As Double = CDbl(DraftingCommand.Input1) / 12
+                        Dim L As Double = CDbl(DraftingCommand.Input2) / 12
+
+                        Dim u2 As Double = CDbl(DraftingCommand.Input3) / 12
+                        Dim L2 As Double = CDbl(DraftingCommand.Input4) / 12
+
+                        Dim LineStyle As Integer = CInt(DraftingCommand.Input7)
+
+                        ' Style 1 draws with "Normal" and style 2 with "Thick"; any other value
+                        ' silently draws nothing.
+                        If LineStyle = 1 Then
+                            DrawLineOnView(New XYZ(U, L, 0), New XYZ(u2, L2, 0), "Normal", CurrentView, MyDoc)
+                        ElseIf LineStyle = 2 Then
+                            DrawLineOnView(New XYZ(U, L, 0), New XYZ(u2, L2, 0), "Thick", CurrentView, MyDoc)
+                        End If
+                    Catch ex As Exception
+                        If ex.Message.Contains("too small") = True Then
+                            GotSmallLineError = True
+                        Else
+                            TaskDialog.Show("Line Error", ex.Message)
+                        End If
+                    End Try
                 End If
             Next DraftingCommand
 
