@@ -123,7 +123,7 @@ Partial Public Class DraftXL
     ''' <summary>
     ''' Writes the decimal part of d over a power of ten and divides both by their greatest common
     ''' divisor. For 0.125 the digits are "125", so N1 = 125 and D1 = 10^3 = 1000; the loop finds
-    ''' 125, giving "1/8". The whole-number part is not included, so 1.5 gives "1/2". Whole numbers
+    ''' 125, giving "1/8". A nonzero whole-number part is put in front, so 1.5 gives "1 1/2". Whole numbers
     ''' have no index 1 after the split, and long decimal parts overflow an Integer; both fall back
     ''' to d rounded to three places, so 2 returns "2".
     ''' </summary>
@@ -147,6 +147,7 @@ Partial Public Class DraftXL
             Loop
             Dim WholeSide As String = d.ToString.Split(Chr(46))(0)
 
+            If WholeSide <> "0" Then Return WholeSide & " " & (N1 / Y & "/" & D1 / Y)
             Return (N1 / Y & "/" & D1 / Y)
         Catch ex As Exception
             Return Math.Round(d, 3).ToString
@@ -493,12 +494,12 @@ Partial Public Class DraftXL
     Private Sub SelectFileButton_Click(sender As System.Object, e As System.EventArgs) Handles SelectFileButton.Click
         'allow the user to select the Excel file
         Dim fileName As String = ""
-        ' For a workshared model, the dialog starts at the central model's path; otherwise the
+        ' For a workshared model, the dialog starts in the central model's folder; otherwise the
         ' dialog uses its own default.
         Dim CentralModelPath As ModelPath = MyDoc.GetWorksharingCentralModelPath
         If CentralModelPath IsNot Nothing Then
             Dim worksharedPath As String = ModelPathUtils.ConvertModelPathToUserVisiblePath(CentralModelPath)
-            fileName = worksharedPath
+            fileName = IO.Path.GetDirectoryName(worksharedPath)
         End If
 
         Dim FD As New OpenFileDialog
