@@ -137,7 +137,7 @@ StartProcess:
     Next
 
     Try
-      Marshal.ReleaseComObject(myWorksheet)
+      If myWorksheet IsNot mExcelWorksheet Then Marshal.ReleaseComObject(myWorksheet)
     Catch
     End Try
 
@@ -147,7 +147,7 @@ StartProcess:
         Exit For
       Next
       Try
-        Marshal.ReleaseComObject(mastWorksheet)
+        If mastWorksheet IsNot mExcelWorksheet Then Marshal.ReleaseComObject(mastWorksheet)
       Catch
       End Try
     End If
@@ -345,6 +345,10 @@ StartProcess:
       ' Any error is reported together with the WhereLoc stage reached, which tells which step of
       ' the listing failed.
       MsgBox("Error Code: " & WhereLoc & vbCrLf & ex.Message, MsgBoxStyle.OkOnly, "Error")
+      Try
+        CloseExcelWithoutSave()
+      Catch
+      End Try
     End Try
 
   End Sub
@@ -391,9 +395,9 @@ StartProcess:
         temp8 = DF.Input9 'transparency
         temp10 = DF.Input10 'rotation
 
-        ' The Y passed is Input2 minus Input3, and Input3 is also passed as the width. For
-        ' example, Y 10 with Input3 3 gives 7.
-        DX2K.AddRange(DXF2KFunctions.DxfCell2K(temp1, temp2 - temp3, temp3, temp4, temp5, temp6, temp9, temp7, temp8, temp10, tnum))
+        ' The Y passed is Input2 minus Input4, the height, and Input3 is passed as the width. For
+        ' example, Y 10 with Input4 3 gives 7.
+        DX2K.AddRange(DXF2KFunctions.DxfCell2K(temp1, temp2 - temp4, temp3, temp4, temp5, temp6, temp9, temp7, temp8, temp10, tnum))
         tnum += 4
 
       ElseIf DF.TypeName = "Line" Then
@@ -447,9 +451,9 @@ StartProcess:
         Dim PrevI As Integer = 0
         temp = mtStr
 
-' Finds the first CR or LF, stores the text before it in splitline, drops that one character, and
-' rescans the remainder until no break is left. A CR LF pair counts as two breaks, so
-' "A"&vbCrLf&"B" yields "A", "" and "B".
+' Finds the first CR or LF, stores the text before it in splitline, drops that break, and
+' rescans the remainder until no break is left. A CR LF pair counts as one break, so
+' "A"&vbCrLf&"B" yields "A" and "B".
 reLoop:
 
         For i = 1 To Len(temp)
@@ -462,6 +466,7 @@ reLoop:
 
             splitline(PrevI) = Mid(temp, 1, longMid - 1)
             PrevI += 1
+            If Mid(temp, longMid, 2) = vbCrLf Then longMid += 1
             temp = Mid(temp, longMid + 1, Len(temp))
 
             GoTo reLoop
