@@ -152,7 +152,7 @@ Partial Public Class DraftXL
     ''' </summary>
     Private Sub ResetPathLinkLabel_LinkClicked(sender As Object, e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles ResetPathLinkLabel.LinkClicked
         ' Delete the stored Project Path from the Revit model
-        Dim t As Transaction = New Transaction(MyDoc, "RemoveProjectPath")
+        Using t As Transaction = New Transaction(MyDoc, "RemoveProjectPath")
         ' Deleting an entity changes the document, so the change must run inside a started
         ' transaction. It is committed before the path is read again.
         t.Start()
@@ -178,6 +178,7 @@ Partial Public Class DraftXL
         ' data stays in place.
         MyDoc.ProjectInformation.DeleteEntity(schema)
         t.Commit()
+        End Using
         Dim ProjectDirectoryString As String = GetDraftXLFilePath()
         ' Rows are cleared before refilling so that files from the old path are not left in the
         ' grid.
