@@ -23,6 +23,8 @@ Public Class ElecFixtureCktTagger
             ReturnForm1.ShowDialog()
         Catch ex As Exception
 
+        Finally
+            ReturnForm1.Dispose()
         End Try
 
         Return Autodesk.Revit.UI.Result.Succeeded
