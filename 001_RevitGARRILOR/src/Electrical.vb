@@ -444,7 +444,9 @@ Public Class MultiTag
                                 ' The tag is created by category without a leader and kept
                                 ' horizontal. ChangeTypeId then switches it to the matched tag
                                 ' type.
-                                ActiveTag = uidoc.Document.Create.NewTag(activeView, e1, False, TagMode.TM_ADDBY_CATEGORY, TagOrientation.Horizontal, selectloc)
+                                Dim tagLoc As XYZ = selectloc
+                                selectloc = originPoint
+                                ActiveTag = uidoc.Document.Create.NewTag(activeView, e1, False, TagMode.TM_ADDBY_CATEGORY, TagOrientation.Horizontal, tagLoc)
                                 ActiveTag.ChangeTypeId(e3.Id)
                                 ' The position is reset so the next matching tag type for this
                                 ' element is offset from the element again and not from this tag.
