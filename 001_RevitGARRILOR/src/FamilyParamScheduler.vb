@@ -29,6 +29,7 @@ Public Class FamilyParamScheduler
         Dim ReturnForm1 As PSched2
         ReturnForm1 = New PSched2(revit)
         ReturnForm1.ShowDialog()
+        ReturnForm1.Dispose()
 
         Return Result.Succeeded
 
