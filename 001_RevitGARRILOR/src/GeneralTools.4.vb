@@ -97,7 +97,7 @@ Partial Public Class GeneralTools
 					End If
 
 				Else
-					Dim fsMatch As FamilySymbol = Nothing
+					Dim fsMatch As ElementType = Nothing
 					For Each nextTypeId As ElementId In typeIds
 						Dim testFamOnly As String = GetFamilyStringFromElement(MyDoc.GetElement(nextTypeId), MyDoc)
 						' The And joins the two negations, so a candidate is skipped only when its
@@ -123,6 +123,7 @@ Partial Public Class GeneralTools
 				End If
 			Catch ex As Exception
 				Dim s As String = ""
+				strError = "Type could not be changed or renamed to '" & ParamValueToSet & "': " & ex.Message
 			End Try
 			sTypeNameOnly = ""
 		ElseIf ParamNameToSet.ToLower = "family" Or ParamNameToSet.ToLower = sFamOnlyKey.ToLower Then
@@ -173,6 +174,7 @@ Partial Public Class GeneralTools
 			' rebuild the curve. An end X of 20.0000000001 against an input of 20 is treated as
 			' unchanged.
 			If Not Math.Round(ptXYZ.X, 9) = Math.Round(CDbl(ParamValueToSet), 9) Then
+				If lcnCurve Is Nothing Then Return "Element has no location curve, so its end point cannot be set."
 				Dim ptEnd As XYZ = New XYZ(ParamValueToSet, ptXYZ.Y, ptXYZ.Z)
 				Dim lnLine As Line = Line.CreateBound(lcnCurve.Curve.GetEndPoint(0), ptEnd)
 				lcnCurve.Curve = lnLine
@@ -188,6 +190,7 @@ Partial Public Class GeneralTools
 			End If
 			ParamValueToSet = ConvertProjectUnitsToFeet(ParamValueToSet, MyDoc)
 			If Not Math.Round(ptXYZ.Y, 9) = Math.Round(CDbl(ParamValueToSet), 9) Then
+				If lcnCurve Is Nothing Then Return "Element has no location curve, so its end point cannot be set."
 				Dim ptEnd As XYZ = New XYZ(ptXYZ.X, ParamValueToSet, ptXYZ.Z)
 				Dim lnLine As Line = Line.CreateBound(lcnCurve.Curve.GetEndPoint(0), ptEnd)
 				lcnCurve.Curve = lnLine
@@ -203,6 +206,7 @@ Partial Public Class GeneralTools
 			End If
 			ParamValueToSet = ConvertProjectUnitsToFeet(ParamValueToSet, MyDoc)
 			If Not Math.Round(ptXYZ.Z, 9) = Math.Round(CDbl(ParamValueToSet), 9) Then
+				If lcnCurve Is Nothing Then Return "Element has no location curve, so its end point cannot be set."
 				Dim ptEnd As XYZ = New XYZ(ptXYZ.X, ptXYZ.Y, ParamValueToSet)
 				Dim lnLine As Line = Line.CreateBound(lcnCurve.Curve.GetEndPoint(0), ptEnd)
 				lcnCurve.Curve = lnLine
@@ -1123,6 +1127,7 @@ ExitThisSubImmediately:
 								Dim dbDeltaY As Double = dbBottomY - ptCenter.Y + dbVPHeight / 2 + dbBottomSpacing
 								ptInView = New XYZ(dbNewX, dbDeltaY, 0)
 								ElementTransformUtils.MoveElement(MyDoc, vpPort.Id, ptInView)
+								blParameterHasBeenUsed = True
 								Exit For
 							End If
 						Next
@@ -1131,8 +1136,7 @@ ExitThisSubImmediately:
 			End If
 
 			' When nothing matched in either pass, this message replaces strError. The
-			' sheet-placement path above also leaves the flag False, so a successful placement
-			' still returns this text.
+			' sheet-placement path above sets the flag once the view is placed on a sheet.
 			If blParameterHasBeenUsed = False Then
 				strError = "Parameter matching criteria could not be found on one or more elements."
 			End If
