@@ -3,6 +3,7 @@ Option Strict On
 
 Imports Autodesk.Revit.DB
 Imports Autodesk.Revit.DB.Architecture
+Imports System.Globalization
 
 Partial Public Class GeneralTools
 
@@ -212,9 +213,9 @@ Partial Public Class GeneralTools
                             ' end. A closed square of 4 segments therefore gives 5 points,
                             ' with the last equal to the first.
                             If counter = 0 Then
-                                MySpacePoints = Endspt.X.ToString & "," & Endspt.Y.ToString & "," & Endspt.Z.ToString & ";" & Firstpt.X.ToString & "," & Firstpt.Y.ToString & "," & Firstpt.Z.ToString
+                                MySpacePoints = Endspt.X.ToString(CultureInfo.InvariantCulture) & "," & Endspt.Y.ToString(CultureInfo.InvariantCulture) & "," & Endspt.Z.ToString(CultureInfo.InvariantCulture) & ";" & Firstpt.X.ToString(CultureInfo.InvariantCulture) & "," & Firstpt.Y.ToString(CultureInfo.InvariantCulture) & "," & Firstpt.Z.ToString(CultureInfo.InvariantCulture)
                             Else
-                                MySpacePoints = MySpacePoints & ";" & Firstpt.X.ToString & "," & Firstpt.Y.ToString & "," & Firstpt.Z.ToString
+                                MySpacePoints = MySpacePoints & ";" & Firstpt.X.ToString(CultureInfo.InvariantCulture) & "," & Firstpt.Y.ToString(CultureInfo.InvariantCulture) & "," & Firstpt.Z.ToString(CultureInfo.InvariantCulture)
                             End If
 
                             counter = counter + 1
@@ -387,19 +388,21 @@ Partial Public Class GeneralTools
                             End If
 
 
-                            ' Moves the element's point through the link instance's total
-                            ' transform before it is used to query the linked document.
+                            ' Moves the element's point through the inverse of the link instance's
+                            ' total transform before it is used to query the linked document.
                             If MyTransform IsNot Nothing And TheOriginalPoint IsNot Nothing Then
-                                TheOriginalPoint = MyTransform.OfPoint(TheOriginalPoint)
+                                TheOriginalPoint = MyTransform.Inverse.OfPoint(TheOriginalPoint)
                             End If
 
-                            ' The loop stops at the first linked document for which a point
-                            ' exists, whether or not GetRoomAtPoint found a room there. Later
-                            ' linked documents are not searched.
+                            ' The loop stops at the first linked document in which
+                            ' GetRoomAtPoint finds a room. Otherwise later linked documents
+                            ' are searched.
                             If TheOriginalPoint IsNot Nothing Then
                                 RevitRoom = TheDoc.GetRoomAtPoint(TheOriginalPoint)
-                                TheRoomDoc = TheDoc
-                                Exit For
+                                If RevitRoom IsNot Nothing Then
+                                    TheRoomDoc = TheDoc
+                                    Exit For
+                                End If
                             End If
                         Next
                     End If

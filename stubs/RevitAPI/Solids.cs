@@ -25,6 +25,16 @@ namespace Autodesk.Revit.DB
         {
             return new Transform(OfPoint(right.Origin), OfVector(right.BasisX), OfVector(right.BasisY), OfVector(right.BasisZ));
         }
+        /// <summary>The transform that undoes this one (the stand-in's transforms are turns and moves, so the basis is transposed).</summary>
+        public Transform Inverse
+        {
+            get
+            {
+                var t = new Transform(XYZ.Zero, new XYZ(BasisX.X, BasisY.X, BasisZ.X), new XYZ(BasisX.Y, BasisY.Y, BasisZ.Y), new XYZ(BasisX.Z, BasisY.Z, BasisZ.Z));
+                t.Origin = t.OfVector(Origin).Negate();
+                return t;
+            }
+        }
         public static Transform CreateTranslation(XYZ v) { var t = Identity; t.Origin = v; return t; }
         /// <summary>Rotation by the angle about an axis through the point (the axis is taken as Z, as the add-ins use it).</summary>
         public static Transform CreateRotationAtPoint(XYZ axis, double angle, XYZ point)
