@@ -23,7 +23,7 @@ Public Class HomeRunCreator
     Public Function Execute(ByVal revit As ExternalCommandData, ByRef message As String, ByVal elements As ElementSet) As Result Implements IExternalCommand.Execute
         Dim app As UIApplication = revit.Application()
         Dim doc As Document = app.ActiveUIDocument.Document
-        Dim myT As New Transaction(doc, "Create Homeruns")
+        Using myT As New Transaction(doc, "Create Homeruns")
 
         Dim selectedUiDoc As UIDocument = revit.Application.ActiveUIDocument
         Dim CurrentView As View = selectedUiDoc.Document.ActiveView
@@ -46,7 +46,9 @@ Public Class HomeRunCreator
             theCircuit = TryCast(oneCircuitRowElem, Autodesk.Revit.DB.Electrical.ElectricalSystem)
             ' WiringType.Arc makes the new wires curved rather than chamfered, and they are drawn
             ' in the active view passed here.
-            theCircuit.NewWires(CurrentView, WiringType.Arc)
+            If theCircuit IsNot Nothing Then
+                theCircuit.NewWires(CurrentView, WiringType.Arc)
+            End If
         Next
 
         ' Now delete the wires that are connected on both ends, leaving the homeruns...
@@ -104,6 +106,7 @@ Public Class HomeRunCreator
         ' Both passes share this one transaction, so they form a single "Create Homeruns" undo
         ' step.
         myT.Commit()
+        End Using
 
         MsgBox("Done creating homeruns")
 
