@@ -17,8 +17,8 @@ Imports Autodesk.Revit.DB.Mechanical
         ' Passes the same command data, message and element set straight through, so the inner
         ' command sees exactly what Revit sent.
         Dim revsheetmodresult = revsheetmod.Execute(revit, message, elements)
-        ' The inner Result is discarded: Succeeded is returned even if the revision-sheet command
-        ' failed or was cancelled.
-        Return Result.Succeeded
+        ' The inner Result is returned, so a failure or cancellation of the revision-sheet command
+        ' reaches Revit.
+        Return revsheetmodresult
     End Function
 End Class
