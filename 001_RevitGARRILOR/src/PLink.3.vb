@@ -502,7 +502,7 @@ Partial Public Class PLink
                 ' Copies the pending text only when it differs from the stored value. Example:
                 ' with three rows selected, typing "X" in column 5 of one row writes "X" to column
                 ' 5 of all three, and then commits the edit.
-                If (dataGridView.Rows(dataGridViewCell.RowIndex).Cells(dataGridViewCell.ColumnIndex).EditedFormattedValue IsNot Nothing) And (dataGridView.Rows(dataGridViewCell.RowIndex).Cells(dataGridViewCell.ColumnIndex).EditedFormattedValue <> dataGridView.Rows(dataGridViewCell.RowIndex).Cells(dataGridViewCell.ColumnIndex).Value.ToString) Then
+                If (dataGridView.Rows(dataGridViewCell.RowIndex).Cells(dataGridViewCell.ColumnIndex).EditedFormattedValue IsNot Nothing) And (dataGridView.Rows(dataGridViewCell.RowIndex).Cells(dataGridViewCell.ColumnIndex).EditedFormattedValue <> Convert.ToString(dataGridView.Rows(dataGridViewCell.RowIndex).Cells(dataGridViewCell.ColumnIndex).Value)) Then
                     columnValue = CStr(dataGridView.Rows(dataGridViewCell.RowIndex).Cells(dataGridViewCell.ColumnIndex).EditedFormattedValue)
                 End If
 
