@@ -74,6 +74,8 @@ Partial Public Class PLink
         ' than being opened per element.
         Dim trans As New Transaction(MyDoc, "TransferLinkedValues")
         trans.Start()
+        Dim Committed As Boolean = False
+        Try
         For Each ElementMapInArray As ElementMap In SelectedElementMaps
 
             'Figure Out What Documents the element map refers to
@@ -92,14 +94,14 @@ Partial Public Class PLink
 
 
         Next
-
-        Try
-            ' A failed commit is swallowed. The grid refresh and the "Done Linking Values" message
-            ' still follow.
-            trans.Commit()
+            ' A failure in the loop or the commit is rolled back. The grid refresh still follows,
+            ' and a failure message replaces "Done Linking Values".
+            Committed = (trans.Commit() = TransactionStatus.Committed)
         Catch ex As Exception
-
+            Dim ErrorReport As String = ex.Message
         End Try
+        If trans.GetStatus() = TransactionStatus.Started Then trans.RollBack()
+        trans.Dispose()
 
         'Re-enable auto-updates with the new values
         Try
@@ -135,7 +137,11 @@ Partial Public Class PLink
             TransferMapsToDataGrid(False, EmptyElementMap, False)
         End If
 
-        MsgBox("Done Linking Values", , "Parameter Linker")
+        If Committed Then
+            MsgBox("Done Linking Values", , "Parameter Linker")
+        Else
+            MsgBox("Values were not linked", , "Parameter Linker")
+        End If
 
     End Sub
 
@@ -439,10 +445,10 @@ ExitForLoop1:
 SkipThisTry:
 
                                 If TheTransform Is Nothing = False And TheLocation Is Nothing = False Then
-                                    ' The total transform of the matched link instance is applied
-                                    ' to the host-model point before asking the linked model for a
-                                    ' room.
-                                    TheLocation = TheTransform.OfPoint(TheLocation)
+                                    ' The inverse of the total transform of the matched link
+                                    ' instance is applied to the host-model point before asking the
+                                    ' linked model for a room.
+                                    TheLocation = TheTransform.Inverse.OfPoint(TheLocation)
                                 End If
 
                                 If Not TheLocation Is Nothing Then
