@@ -473,7 +473,7 @@ Partial Public Class PLink
             If thiselementmap.SourceParameterSet Is Nothing = False Then
                 'splitString will be array of text before and after the two separating minus symbols
                 Dim SubStrings() As String = thiselementmap.SourceParameterSet.Split(New [Char]() {"-"c})
-                Dim ElementMapSetString As String = SubStrings(0)
+                Dim ElementMapSetString As String = If(thiselementmap.SourceParameterSet.LastIndexOf("-"c) >= 0, thiselementmap.SourceParameterSet.Substring(0, thiselementmap.SourceParameterSet.LastIndexOf("-"c)), SubStrings(0))
                 If ElementMapSetString = CurrentParamSetComboBox.Text Then
                     ' Orientation is kept. "Old-[Element1]" becomes
                     ' "New-[Element1]"/"New-[Element2]", and "Old-[Element2]" becomes
