@@ -86,10 +86,10 @@ Partial Public Class PLink
     Private Sub ImportParamSetsButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ImportParamSetsButton.Click
         Dim InitialTextFileDirectory As String
         Dim OFD As New OpenFileDialog
-        ' For a workshared model the central model's user-visible path is used. Otherwise the
-        ' string stays Nothing, which VB treats as equal to "", so the Else branch runs.
+        ' For a workshared model the folder of the central model's user-visible path is used.
+        ' Otherwise the string stays Nothing, which VB treats as equal to "", so the Else branch runs.
         If Not MyDoc.GetWorksharingCentralModelPath Is Nothing Then
-            InitialTextFileDirectory = ModelPathUtils.ConvertModelPathToUserVisiblePath(MyDoc.GetWorksharingCentralModelPath)
+            InitialTextFileDirectory = System.IO.Path.GetDirectoryName(ModelPathUtils.ConvertModelPathToUserVisiblePath(MyDoc.GetWorksharingCentralModelPath))
         End If
         If InitialTextFileDirectory <> "" Then
             OFD.InitialDirectory = InitialTextFileDirectory
