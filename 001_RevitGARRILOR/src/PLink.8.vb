@@ -88,7 +88,7 @@ Partial Public Class PLink
                             ' New maps start with "+", the same marker the collapse buttons set,
                             ' while the expand buttons set "-".
                             myElementMap.ShowParameters = "+"
-                            If AllElementMaps.Contains(PickedElementsElementMapVariable) = False Then AllElementMaps.Add(myElementMap)
+                            If AllElementMaps.Contains(myElementMap) = False Then AllElementMaps.Add(myElementMap)
                         End If
                     End If
                 Next
@@ -190,6 +190,8 @@ Partial Public Class PLink
         'Update linked values for each parameter map in the element maps list.
         Dim trans As Transaction = New Transaction(MyDoc, "TransferLinkedValues")
         trans.Start()
+        Dim Linked As Boolean = False
+        Try
         For Each ElementMap In AllElementMaps
 
             'Get parameter maps.
@@ -204,6 +206,11 @@ Partial Public Class PLink
         Next
         ' All destination writes are committed together once every map has been processed.
         trans.Commit()
+        Linked = True
+        Catch ex As Exception
+            If trans.HasStarted() AndAlso Not trans.HasEnded() Then trans.RollBack()
+            MsgBox(ex.Message, , "Parameter Linker")
+        End Try
 
         'Turn updater back on, if applicable.
         Try
@@ -216,6 +223,7 @@ Partial Public Class PLink
                 Dim LinkedParameterUpdater As New PlinkUpdater(MyApp.ActiveAddInId)
                 Autodesk.Revit.DB.UpdaterRegistry.RegisterUpdater(LinkedParameterUpdater, True)
                 UpdateTriggerForUpdater(LinkedParameterUpdater.GetUpdaterId)
+                RemoveHandler MyApp.Application.DocumentChanged, AddressOf ApplicationEvent_DocumentChanged_Handler
                 AddHandler MyApp.Application.DocumentChanged, AddressOf ApplicationEvent_DocumentChanged_Handler
                 ToggleAutoUpdatesButton.Text = "Disable Auto-Updates"
                 ToggleAutoUpdatesButton.BackColor = Color.PaleGreen
@@ -230,7 +238,7 @@ Partial Public Class PLink
         Else
             TransferMapsToDataGrid(False, Nothing, False) 'Refresh display of maps in the Element/Parameter Maps DataGrid.
         End If
-        MsgBox("Done Linking Values", , "Parameter Linker")
+        If Linked Then MsgBox("Done Linking Values", , "Parameter Linker")
     End Sub
 
     ''' <summary>
@@ -373,6 +381,7 @@ Partial Public Class PLink
                 Dim LinkedParameterUpdater As New PlinkUpdater(MyApp.ActiveAddInId)
                 Autodesk.Revit.DB.UpdaterRegistry.RegisterUpdater(LinkedParameterUpdater, True)
                 UpdateTriggerForUpdater(LinkedParameterUpdater.GetUpdaterId, False) 'Don't update destination back to the original source in this process.
+                RemoveHandler MyApp.Application.DocumentChanged, AddressOf ApplicationEvent_DocumentChanged_Handler
                 AddHandler MyApp.Application.DocumentChanged, AddressOf ApplicationEvent_DocumentChanged_Handler
                 ToggleAutoUpdatesButton.Text = "Disable Auto-Updates"
                 ToggleAutoUpdatesButton.BackColor = Color.PaleGreen
