@@ -11,7 +11,7 @@ Partial Public Class PLink
     Private Sub ResetPathLinkLabel_LinkClicked(sender As Object, e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles ResetPathLinkLabel.LinkClicked
         ' Revit refuses document changes outside an open transaction, so the entity deletion below
         ' has to happen between Start and Commit.
-        Dim trans As New Transaction(MyDoc, "RemoveProjectPath")
+        Using trans As New Transaction(MyDoc, "RemoveProjectPath")
 
         trans.Start()
         ' create field and schema
@@ -36,6 +36,7 @@ Partial Public Class PLink
         ' The commit comes before the reload, so GetPLinkFilePath reads the document after the
         ' stored entity is gone.
         trans.Commit()
+        End Using
 
         ' Reload filename
         GetPLinkFilePath()
@@ -120,13 +121,15 @@ Partial Public Class PLink
         End Try
 
 ' Both a blank name and a declined overwrite jump back to this label, so the prompt repeats until
-' a name is accepted. InputBox returns an empty string on Cancel, so Cancel also lands in the
-' blank-name branch.
+' a name is accepted or the blank-name message is cancelled. InputBox returns an empty string on
+' Cancel, so Cancel also lands in the blank-name branch.
 NameBlank:
         ' GET RULE NAME
         rule.RuleName = InputBox("Provide a name for this rule:", "Rule Name", rule.SourceCategory & " Rule")
         If rule.RuleName = "" Then
-            MsgBox("Rule name cannot be blank", vbOKOnly, "Enter Valid Name")
+            If MsgBox("Rule name cannot be blank", vbOKCancel, "Enter Valid Name") = MsgBoxResult.Cancel Then
+                Exit Sub
+            End If
             GoTo NameBlank
         End If
         ' Rule names act as keys. Removing r inside the For Each is followed straight away by Exit
@@ -633,7 +636,7 @@ NameBlank:
         ' If the model isn't workshared, startingPath stays Nothing. In VB, Nothing compares equal
         ' to "", so that case takes the Else branch.
         If startingPath <> "" Then
-            ofd.InitialDirectory = startingPath
+            ofd.InitialDirectory = Path.GetDirectoryName(startingPath)
         Else
             ' Try using default location of current project and go from there
             Try
