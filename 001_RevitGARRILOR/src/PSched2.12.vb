@@ -515,7 +515,7 @@ Partial Public Class PSched2
                                                            MessageBoxDefaultButton.Button1)
             If proceed = System.Windows.Forms.DialogResult.No Then Exit Sub
 
-            Dim CurrentTemplateName As String = ScheduleTypeListBox.SelectedItem.ToString
+            Dim CurrentTemplateName As String = Convert.ToString(ScheduleTypeListBox.SelectedItem)
 
             ' create subset list to make sure that we do not accidentally remove parameters from
             ' other templates
@@ -646,9 +646,11 @@ Partial Public Class PSched2
 
                 RefreshVisibilityFromRadionSelection()
                 If Me.ScheduleTemplatesRadioButton.Checked Then
-                    ' Only a name ending in "xlsx" is sent to the Excel reader; every other name
-                    ' goes to the text reader.
-                    If MyTemplatesFilePath.EndsWith("xlsx") Then
+                    ' Only a name ending in "xlsx", ".xls" or ".xlsm", in any case, is sent to the
+                    ' Excel reader; every other name goes to the text reader.
+                    If MyTemplatesFilePath.EndsWith("xlsx", StringComparison.OrdinalIgnoreCase) _
+                            OrElse MyTemplatesFilePath.EndsWith(".xls", StringComparison.OrdinalIgnoreCase) _
+                            OrElse MyTemplatesFilePath.EndsWith(".xlsm", StringComparison.OrdinalIgnoreCase) Then
                         ReadExcelTemplateToArray()
                     Else
                         ReadTextTemplateToArray()
