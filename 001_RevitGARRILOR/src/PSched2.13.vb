@@ -95,7 +95,7 @@ Partial Public Class PSched2
                 ' Overwrite is True, so an existing file at the chosen path is replaced. Any copy
                 ' failure, including an empty source path, reaches the Catch and is reported
                 ' rather than thrown.
-                System.IO.File.Copy(MyTemplatesFilePath, MyDialogBox.FileName, True)
+                System.IO.File.Copy(If(MyTemplatesFilePath <> "", MyTemplatesFilePath, RFToolsFilesPath & "ParameterSchedulerTemplates.rfps"), MyDialogBox.FileName, True)
                 MsgBox("Finished saving file to '" & MyDialogBox.FileName & "'")
             Catch ex As Exception
                 MsgBox("Unable to create backup.  Check the file names.", , "File Not Saved")
@@ -285,7 +285,12 @@ Partial Public Class PSched2
                             OpenDoc = MyApp.Application.OpenDocumentFile(NewPath)
 
                             If OpenDoc.IsFamilyDocument Then
-                                SetFamilyDocumentParameters(OpenDoc, SelectedParameterList)
+                                Try
+                                    SetFamilyDocumentParameters(OpenDoc, SelectedParameterList)
+                                Catch ex As Exception
+                                    If NewPath <> MyApp.ActiveUIDocument.Document.PathName Then OpenDoc.Close(False)
+                                    Throw
+                                End Try
                             End If
                             ' Every opened file except the active document is closed with save set
                             ' to True, which writes the parameter changes to disk. The active
@@ -294,6 +299,7 @@ Partial Public Class PSched2
                                 Try
                                     OpenDoc.Close(True)
                                 Catch ex As Exception
+                                    MsgBox("Unable to save family '" & NewPath & "'.  Error: " & ex.Message, , "File Not Saved")
                                 End Try
                             End If
                         Catch ex As Exception
@@ -361,9 +367,14 @@ NextLoop:
                             ' decides how existing family and parameter values are treated on
                             ' reload.
                             Dim OpenDoc As Document = MyDoc.EditFamily(myFamySymbol.Symbol.Family)
-                            SetFamilyDocumentParameters(OpenDoc, SelectedParameterList)
-                            Dim MyLoadOption As IFamilyLoadOptions = New LoadFamilyOption
-                            OpenDoc.LoadFamily(MyDoc, MyLoadOption)
+                            Try
+                                SetFamilyDocumentParameters(OpenDoc, SelectedParameterList)
+                                Dim MyLoadOption As IFamilyLoadOptions = New LoadFamilyOption
+                                OpenDoc.LoadFamily(MyDoc, MyLoadOption)
+                            Catch ex As Exception
+                                OpenDoc.Close(False)
+                                Throw
+                            End Try
                             ' Closed without saving because LoadFamily has already pushed the
                             ' changes into the project. The temporary family document is not
                             ' needed afterwards.
@@ -383,7 +394,7 @@ NextLoop:
                             End If
 
                         Catch ex As Exception
-
+                            If myElem.Category IsNot Nothing Then MsgBox("Cannot set parameters for category '" & myElem.Category.Name & "'.  Error: " & ex.Message)
                         End Try
 
                     End If
