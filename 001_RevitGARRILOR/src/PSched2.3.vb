@@ -174,11 +174,16 @@ Partial Public Class PSched2
             ' The .txt suffix gives a different path from the temporary file just made, so
             ' File.Create makes that empty file before the whole selected list is exported into
             ' it.
-            Dim TempFilePath As String = System.IO.Path.GetTempFileName()
-            TempFilePath = TempFilePath + ".txt"
-            Using fs As FileStream = File.Create(TempFilePath)
-            End Using
-            ExportSelectedParametersToFile(TempFilePath, SelectedParameterList)
+            Dim BaseTempFilePath As String = System.IO.Path.GetTempFileName()
+            Dim TempFilePath As String = BaseTempFilePath + ".txt"
+            Try
+                Using fs As FileStream = File.Create(TempFilePath)
+                End Using
+                ExportSelectedParametersToFile(TempFilePath, SelectedParameterList)
+            Finally
+                File.Delete(TempFilePath)
+                File.Delete(BaseTempFilePath)
+            End Try
 
             ' Redraws the selected grid from the updated list so that the new entry appears.
             TransferSelectedListToSelectedGrid(False)
