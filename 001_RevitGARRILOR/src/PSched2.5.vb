@@ -410,6 +410,7 @@ Partial Public Class PSched2
 
 
                     If MissingParamString <> "" Then 'the param doesn't exist and wasn't used
+                        MsgBox("The following parameters could not be read and will be omitted: " & MissingParamString & ".", MsgBoxStyle.OkOnly, "Parameters not found")
                     End If
                     If MissingIdString <> "" Then 'the param exists, but was not used
                         ' One message per schedule that has such fields, so selecting several
