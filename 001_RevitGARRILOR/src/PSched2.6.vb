@@ -100,6 +100,8 @@ Partial Public Class PSched2
         ' Gets the first level found; with no level in the project it stays Nothing, and the Id
         ' read on it throws into the outer Catch.
         Dim LevelToWork As Level
+        Dim tempTransaction As Autodesk.Revit.DB.Transaction = Nothing
+        Dim CurrentSet As Autodesk.Revit.DB.ElementSet = Nothing
         'setup vars
         CurrentParameterList.Clear()
         NoFoundParametersLabel.Visible = False
@@ -134,9 +136,8 @@ Partial Public Class PSched2
                 Dim PrevBinding As ElementBinding
                 Dim VisibleDef As Autodesk.Revit.DB.Definition
                 ' The current selection is saved here and put back after the rollback.
-                Dim CurrentSet As Autodesk.Revit.DB.ElementSet = uidoc1.Selection.Elements
+                CurrentSet = uidoc1.Selection.Elements
 
-                Dim tempTransaction As Autodesk.Revit.DB.Transaction
                 Dim tempWall As Autodesk.Revit.DB.Wall
                 ' Wall creation and ReInsert both change the document and need an open
                 ' transaction; RollBack below undoes both.
@@ -237,6 +238,10 @@ Partial Public Class PSched2
             End If
         Catch ex As Exception
             ' On any error the list keeps whatever was gathered before the failure.
+            If tempTransaction IsNot Nothing AndAlso tempTransaction.GetStatus() = TransactionStatus.Started Then
+                tempTransaction.RollBack()
+                If CurrentSet IsNot Nothing Then MyUIDoc.Selection.Elements = CurrentSet
+            End If
             MsgBox(ex.Message)
         End Try
 
@@ -547,8 +552,9 @@ Partial Public Class PSched2
 
 
             Dim fileLocked As Boolean
-            fileLocked = IsFileLocked(FInfo)
             Try
+                mExcelApplication = Nothing
+                fileLocked = IsFileLocked(FInfo)
                 If fileLocked = True Then
                     mExcelWorkbook = CType(Marshal.BindToMoniker(strXlsFile), Excel.Workbook)
                     mExcelApplication = mExcelWorkbook.Parent
@@ -558,6 +564,7 @@ Partial Public Class PSched2
                 End If
             Catch ex As Exception
                 'TempFix for sharepoint link locked excel doc.
+                If fileLocked = False AndAlso mExcelApplication IsNot Nothing Then mExcelApplication.Quit()
                 mExcelApplication = New Excel.Application
                 mExcelWorkbook = mExcelApplication.Workbooks.Open(strXlsFile)
             End Try
@@ -628,10 +635,10 @@ TryToAccessExcelAgain:
             RefreshVisibilityFromRadionSelection()
 
             ' Templates are reread only when the configured path differs from the last one read.
-            ' The "xlsx" test is case-sensitive and has no dot, so "x.XLSX" goes to the text
+            ' The "xlsx" test ignores case and has no dot, so "x.XLSX" goes to the Excel
             ' reader.
             If LastReadTemplateFile <> MyTemplatesFilePath Then
-                If MyTemplatesFilePath.EndsWith("xlsx") Then
+                If MyTemplatesFilePath.EndsWith("xlsx", StringComparison.OrdinalIgnoreCase) Then
                     ReadExcelTemplateToArray()
                 Else
                     ReadTextTemplateToArray()
