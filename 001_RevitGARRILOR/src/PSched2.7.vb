@@ -21,6 +21,7 @@ TryAgain:
         CurrentTemplateList.Clear()
         If Not System.IO.File.Exists(MyTemplatesFilePath) Then
             MsgBox("Unable to find schedules template: " & MyTemplatesFilePath, MsgBoxStyle.OkOnly, "Missing Schedules Template")
+            WaitLabel.Visible = False
             Exit Sub
         End If
         LastReadTemplateFile = MyTemplatesFilePath
@@ -36,6 +37,7 @@ TryAgain:
         Try
             For j = 1 To AllText.Count - 1 'first line is headers
                 Try
+                    aItem = New ParameterInfo
                     If Trim(AllText(j)) = "" Then Continue For
                     ' Columns 0 to 11 are required. A missing one throws IndexOutOfRange, which
                     ' the Catch below turns into a skipped line or a reset to defaults.
@@ -175,6 +177,7 @@ TryAgain:
         CurrentTemplateList.Clear()
         If Not System.IO.File.Exists(MyTemplatesFilePath) Then
             MsgBox("Unable to find schedules template: " & MyTemplatesFilePath, MsgBoxStyle.OkOnly, "Missing Schedules Template")
+            WaitLabel.Visible = False
             Exit Sub
         End If
         LastReadTemplateFile = MyTemplatesFilePath
@@ -185,6 +188,7 @@ TryAgain:
 
         Dim i, j, Row As Integer
         Dim AlreadyContains As Boolean
+        Dim RowsRead As Boolean = False
 
         Try
             ' Minimizing is best effort, and any failure is ignored. Activate then returns focus
@@ -280,6 +284,7 @@ TryAgain:
                 AllParametersFromTemplateList.Add(aItem)
                 i = i + 1
             End While
+            RowsRead = True
 
             ScheduleTypeListBox.Items.Clear()
             For Each aStr0 As String In CurrentTemplateList
@@ -306,7 +311,25 @@ TryAgain:
             End If
         Catch ex As Exception
             MsgBox(ex.Message)
+            If mExcelWorkbook IsNot Nothing Then
+                Try
+                    mExcelApplication.ScreenUpdating = True
+                    mExcelWorkbook.Close(False)
+                    mExcelWorkbook = Nothing
+                    If mExcelApplication.Workbooks.Count = 0 Then
+                        mExcelApplication.Quit()
+                        mExcelApplication = Nothing
+                    End If
+                Catch ex2 As Exception
+
+                End Try
+            End If
         End Try
+
+        If Not RowsRead Then
+            WaitLabel.Visible = False
+            Exit Sub
+        End If
 
         ' The .xlsx path is kept for the backup and delete steps. For example, "C:\T\Sched.xlsx"
         ' becomes "C:\T\Sched.rfps" as the new active path.
@@ -399,6 +422,7 @@ TryAgain:
             End If
         Next
 
+        g.Dispose()
         SPFilePathBox.DropDownWidth = Width
     End Sub
 
@@ -449,6 +473,7 @@ TryAgain:
                     If aParam.Name = aName Then
                         aParam.ParamToReplace = aName
                         Dim aGUIDStr As String = GetNewGUIDForParamInfo(aParam)
+                        If aGUIDStr = "" Then GoTo nextRowNew
                         aParam.GUID = aGUIDStr
                         SelectedParameterList.Add(aParam) 'removes gist of user choice if multiple occurences of same schedule name - must do better
                         ' Jumps past the GUID search, which a "<Not Shared>" row must not enter.
@@ -486,7 +511,8 @@ nextRowNew:
 
         ' GetTempFileName makes a unique path, and appending ".txt" gives a second path next to
         ' it. The Using block creates that file empty and closes it before Revit opens it.
-        Dim TempLibPath As String = System.IO.Path.GetTempFileName & ".txt"
+        Dim TempBasePath As String = System.IO.Path.GetTempFileName
+        Dim TempLibPath As String = TempBasePath & ".txt"
 
         Using System.IO.File.Create(TempLibPath)
 
@@ -525,12 +551,19 @@ nextRowNew:
             End If
             app.SharedParametersFilename = currentSharedParamsFilename
             ' A definition that is not an ExternalDefinition, or an exception, gives an empty
-            ' string. The caller stores that empty string as the parameter's GUID.
+            ' string. The caller skips the parameter when that string is empty.
             Return ""
         Catch ex As Exception
             app.SharedParametersFilename = currentSharedParamsFilename
             MsgBox(ex.Message)
             Return ""
+        Finally
+            Try
+                System.IO.File.Delete(TempBasePath)
+                System.IO.File.Delete(TempLibPath)
+            Catch ex As Exception
+
+            End Try
         End Try
 
     End Function
