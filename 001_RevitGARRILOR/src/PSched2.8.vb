@@ -113,8 +113,8 @@ Partial Public Class PSched2
 
         'check if template file is excel file or text file.  If text file, just read it to array.  If Excel file then give it another try
         'to open the file through Excel.  If it still fails, then show msgbox.
-        If MyTemplatesFilePath.EndsWith("xlsx") Then
-            ' The ending check is case-sensitive, so a name ending in "XLSX" goes to the text
+        If MyTemplatesFilePath.EndsWith("xlsx", StringComparison.OrdinalIgnoreCase) Then
+            ' The ending check ignores case, so a name ending in "XLSX" also goes to the Excel
             ' reader.
             ReadExcelTemplateToArray()
         Else
@@ -131,7 +131,7 @@ Partial Public Class PSched2
         'if Revit's current SP file path is not in the ComboBox then add it.
         Dim Exists As Boolean = False
         Dim FilePath As String
-        For Each FilePath In SPFilePathBox.Items
+        For Each FilePath In New System.Collections.ArrayList(SPFilePathBox.Items)
             ' Paths are compared without regard to case, so "C:\SP.txt" and "c:\sp.txt" count as
             ' the same file and are not added twice.
             If FilePath.ToLower = MyDoc.Application.SharedParametersFilename.ToLower Then
@@ -251,7 +251,8 @@ Partial Public Class PSched2
         Dim TempParamFile As String
         ' GetTempFileName already creates an empty file; adding ".txt" gives a second path, which
         ' is created empty on the next line.
-        TempParamFile = System.IO.Path.GetTempFileName & ".txt"
+        Dim TempBaseFile As String = System.IO.Path.GetTempFileName
+        TempParamFile = TempBaseFile & ".txt"
         Using fs As IO.FileStream = IO.File.Create(TempParamFile)
         End Using
         ' The empty temporary file is made Revit's current shared parameter file before the
@@ -316,6 +317,11 @@ Partial Public Class PSched2
         ' Runs after the shared parameter file is set back, so the user's file is current again
         ' when the changes are committed.
         t.Commit()
+        Try
+            IO.File.Delete(TempParamFile)
+            IO.File.Delete(TempBaseFile)
+        Catch exDeleteTemp As Exception
+        End Try
     End Sub
 
     ''' <summary>
@@ -461,10 +467,16 @@ Partial Public Class PSched2
             NewSharedParam.Data = ScheduleTypeListBox.SelectedItem
             NewSharedParam.Formula = ""
             NewSharedParam.SortOrder = ""
-            ' The Contains check stops a second click on Apply from adding the same entry again to
-            ' the shared selection list.
-            If Not MyParameterListToCreate.Contains(NewSharedParam) Then
+            ' An earlier entry with the same GUID is replaced, so a second click on Apply does not
+            ' add the same parameter again to the shared selection list.
+            Dim ExistingIndex As Integer = -1
+            For idx As Integer = 0 To MyParameterListToCreate.Count - 1
+                If String.Equals(MyParameterListToCreate(idx).GUID, NewSharedParam.GUID, StringComparison.OrdinalIgnoreCase) Then ExistingIndex = idx
+            Next
+            If ExistingIndex < 0 Then
                 MyParameterListToCreate.Add(NewSharedParam)
+            Else
+                MyParameterListToCreate(ExistingIndex) = NewSharedParam
             End If
         End If
 
@@ -474,15 +486,17 @@ Partial Public Class PSched2
             MyDoc.Application.SharedParametersFilename = TempFile
             If Not System.IO.File.Exists(TempFile) Then
                 Dim Result As DialogResult
-                ' While the user answers Yes the messages are shown again; after No the
-                ' transaction is rolled back and no parameter is created.
+                ' While the user answers Yes and the file is still missing the messages are shown
+                ' again; after No the transaction is rolled back and no parameter is created.
                 Do
                     'Pop up a new message and ask to try again
                     MsgBox("Cannot locate shared parameter file at: " & TempFile)
                     Result = MessageBox.Show("Cannot access shared parameter file at:" & TempFile & vbCrLf & vbCrLf & "Try again?", "File Access", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation)
-                Loop While (Result = DialogResult.Yes)
-                t.RollBack()
-                Exit Sub
+                Loop While (Result = DialogResult.Yes) AndAlso Not System.IO.File.Exists(TempFile)
+                If Result <> DialogResult.Yes Then
+                    t.RollBack()
+                    Exit Sub
+                End If
             End If
             'declare  variables    
             Dim TempIsInstance As Boolean
