@@ -204,7 +204,7 @@ Partial Public Class PSched2
                         Dim MyDefinition As Definition = GetOrCreateSharedParamDefinition(MyGroup, ParamType, ParamName, True)
 
                         ' TryCast yields Nothing for a non-external definition. Reading its GUID
-                        ' then throws, and the per-parameter catch skips that parameter with no
+                        ' then throws, and the per-parameter catch skips that parameter with a
                         ' warning.
                         Dim NewDefinition As ExternalDefinition = TryCast(MyDefinition, ExternalDefinition)
 
@@ -235,6 +235,7 @@ Partial Public Class PSched2
 
                     Catch ex As Exception
                         'Shared parameter for existing element parameter may already exist so nothing is added to the file.
+                        WarningList.Add("Parameter '" & ParameterData.Name & "' was skipped: " & ex.Message)
                     End Try
                 Next
             Catch ex As Exception
