@@ -528,6 +528,7 @@ Public Class PlinkUpdater
         ' The set name is the text before the first hyphen. For example, "Fire-[Element2]" gives
         ' "Fire" and selects Element2ParameterName, while "Fire-Rated-[Element1]" gives only
         ' "Fire".
+        If UseParameterSet Is Nothing Then UseParameterSet = ""
         Dim tempparts As String() = UseParameterSet.Split(New Char() {"-"c})
         Dim ParamSet As String = tempparts(0)
         Dim NewParameterMapList As New List(Of ParameterMap)
@@ -555,6 +556,7 @@ Public Class PlinkUpdater
     Private Function SetElementParametersFromMappedValues(ByVal DestinationElement As Element, ByVal DestinationDocument As Document, ByVal ParameterValuePairsToUse As List(Of ParameterMap), ByVal UseParameterSet As String) As Boolean
 
         Dim GT As New GeneralTools()
+        If UseParameterSet Is Nothing Then UseParameterSet = ""
         Dim tempparts As String() = UseParameterSet.Split(New Char() {"-"c})
         Dim ParamSet As String = tempparts(0)
         Dim AllTransfersSuccessful As Boolean = True
@@ -864,10 +866,13 @@ Public Class PlinkUpdater
             Dim DI As DirectoryInfo = FI.Directory
             ToStorePath = DI.FullName
 
-            ' Changing the project information requires an open transaction, which is committed
-            ' right after the entity is set.
+            ' Changing the project information requires an open transaction. One is started here
+            ' only when the document is not already modifiable, and it is committed right after the
+            ' entity is set.
             Dim Trans As New Transaction(MyDoc, "StoreProjectPath")
-            Trans.Start()
+            If Not MyDoc.IsModifiable Then
+                Trans.Start()
+            End If
             'Write the chosen RFSharedFilesPath to ProjectInfo for later retrieval
             Dim schemaGuid As New Guid("DF0080CB-DA99-40DC-9415-E53F280AA1FD")
             ' The schema must match the one rebuilt in GetPLinkFilePath exactly, or the stored
@@ -885,7 +890,9 @@ Public Class PlinkUpdater
             ' SetEntity replaces any earlier entity of this schema, so only the latest chosen
             ' folder is kept.
             MyDoc.ProjectInformation.SetEntity(NewEntity)
-            Trans.Commit()
+            If Trans.HasStarted() Then
+                Trans.Commit()
+            End If
 
         End If
         Return ToStorePath
