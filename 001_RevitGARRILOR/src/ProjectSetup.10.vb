@@ -27,6 +27,7 @@ Partial Public Class ProjectSetup
 
             ' The loop does not exit on a match, so it walks every sheet and keeps the one named
             ' exactly "Sheet1".
+            mExcelWorksheet = Nothing
             For Each w As Microsoft.Office.Interop.Excel.Worksheet In mExcelWorkbook.Worksheets
                 'put name of worksheet to select below
                 If (w.Name = "Sheet1") Then
@@ -168,16 +169,17 @@ Partial Public Class ProjectSetup
 
             'Get Sheet1 Excel information and load into list - Part 3
             Dim mExcelWorksheet1 As Microsoft.Office.Interop.Excel.Worksheet
-            ' The Sheet1 match is stored in the local mExcelWorksheet1, but the read below uses
-            ' the mExcelWorksheet field, so the field must already be set or the fallback below
-            ' must set it.
+            ' The Sheet1 match is stored in the local mExcelWorksheet1 and then copied to the
+            ' mExcelWorksheet field that the read below uses; the fallback below covers a missing
+            ' Sheet1.
             For Each w As Microsoft.Office.Interop.Excel.Worksheet In mExcelWorkbook.Worksheets
                 'put name of worksheet to select below
                 If (w.Name = "Sheet1") Then
                     mExcelWorksheet1 = w
                 End If
             Next
-            ' If no earlier handler set the field, the first worksheet of the workbook is read.
+            mExcelWorksheet = mExcelWorksheet1
+            ' If no Sheet1 was found, the first worksheet of the workbook is read.
             If (mExcelWorksheet Is Nothing) Then
                 For Each w As Microsoft.Office.Interop.Excel.Worksheet In mExcelWorkbook.Worksheets
                     'just grab first
@@ -313,8 +315,8 @@ Partial Public Class ProjectSetup
                 ViewCounterCount = 0
 
                 ' Grid cell c of row i goes to column letter A + c in Excel row 5 + i, so cell 7
-                ' of the first row lands in H5. Unlike the sheet writer, an exception here is
-                ' swallowed with no message, and the save still runs.
+                ' of the first row lands in H5. As in the sheet writer, an exception here is
+                ' shown, and the save still runs.
                 For ViewLineCount = 0 To (Me.ViewsToCreateDataGrid.Rows.Count - 1)
                     'set the view info
                     mExcelWorksheet.Range("A" & ViewCounterCount + ViewLineStart).Value = Me.ViewsToCreateDataGrid.Rows(ViewLineCount).Cells(0).Value
@@ -331,7 +333,7 @@ Partial Public Class ProjectSetup
                 Next
 
             Catch ex As Exception
-
+                MsgBox(ex.Message)
             End Try
 
             'Save changes
@@ -382,6 +384,7 @@ Partial Public Class ProjectSetup
                     mExcelWorksheet1 = w
                 End If
             Next
+            mExcelWorksheet = mExcelWorksheet1
             ' If the field is still Nothing, the first worksheet is read, as in the sheet reload.
             If (mExcelWorksheet Is Nothing) Then
                 For Each w As Microsoft.Office.Interop.Excel.Worksheet In mExcelWorkbook.Worksheets
