@@ -93,11 +93,12 @@ Partial Public Class ProjectSetup
                             ' A locked file is recognised only by this text in the exception
                             ' message. Any other error shows the full exception.
                             If ex.Message.Contains("cannot access") Then
-                                MsgBox("Excel File is in use: '" & MyFilePath & "'." & vbCrLf & vbCrLf & _
+                                MsgBox("Excel File is in use: '" & myFilePathDialog.FileName & "'." & vbCrLf & vbCrLf & _
                                                       "Please close the current Excel file before overwriting it.", , "File In Use")
                             Else
-                                MsgBox("Failed to create new Excel File: " & MyFilePath & " from template." & vbCrLf & "Error: " & ex.ToString)
+                                MsgBox("Failed to create new Excel File: " & myFilePathDialog.FileName & " from template." & vbCrLf & "Error: " & ex.ToString)
                             End If
+                            Exit Sub
                         End Try
                     End If
 
@@ -159,8 +160,8 @@ Partial Public Class ProjectSetup
 
             End Try
 
-            ' Any exception while writing the view blocks is swallowed without a message, and
-            ' execution continues with the sheet blocks.
+            ' Any exception while writing the view blocks is shown to the user, and the workbook
+            ' is left unsaved.
             Try
                 intRowCount = 0
                 ' Clears rows until the first row whose column C is blank. Only C is tested, so a
@@ -230,7 +231,9 @@ Partial Public Class ProjectSetup
                 Next
 
             Catch ex As Exception
-
+                MsgBox(ex.Message)
+                mExcelApplication.ScreenUpdating = True
+                Exit Sub
             End Try
 
             ' Errors in the sheet blocks are shown to the user, but the workbook is still saved
