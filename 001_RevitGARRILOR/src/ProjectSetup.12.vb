@@ -36,13 +36,14 @@ Partial Public Class ProjectSetup
                             File.WriteAllBytes(FD.FileName, My.Resources.View_And_Sheet_Creator_Data)
                         Catch ex As Exception
                             ' The in-use case is recognised only by the exception text containing
-                            ' "cannot access"; either way the code goes on to record the path and
-                            ' open it.
+                            ' "cannot access"; either way the method stops without recording the
+                            ' path or opening it.
                             If ex.Message.Contains("cannot access") Then
-                                MsgBox("Excel File is in use: '" & MyFilePath & "'." & vbCrLf & vbCrLf & "Please close the current Excel file before overwriting it.", , "File In Use")
+                                MsgBox("Excel File is in use: '" & FD.FileName & "'." & vbCrLf & vbCrLf & "Please close the current Excel file before overwriting it.", , "File In Use")
                             Else
-                                MsgBox("Failed to create new Excel File: " & MyFilePath & " from template." & vbCrLf & "Error: " & ex.ToString)
+                                MsgBox("Failed to create new Excel File: " & FD.FileName & " from template." & vbCrLf & "Error: " & ex.ToString)
                             End If
+                            Exit Sub
                         End Try
                     End If
                     ' DoneInitializing is dropped while the path box is changed, so no handler
@@ -155,7 +156,9 @@ Partial Public Class ProjectSetup
                 Loop
 
             Catch ex As Exception
-
+                MsgBox(ex.Message)
+                mExcelApplication.ScreenUpdating = True
+                Exit Sub
             End Try
             Try
                 i = 0
