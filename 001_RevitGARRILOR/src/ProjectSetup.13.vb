@@ -140,6 +140,7 @@ Partial Public Class ProjectSetup
         Dim trans As New Transaction(MyDoc, "Rename Scope Boxes")
         trans.Start()
 
+        Try
         For Each row As DataGridViewRow In Me.ScopeBoxDataGrid.Rows
 
             If Not row.Cells(1).Value Is Nothing And Not row.Cells(0).Value Is Nothing Then
@@ -164,6 +165,14 @@ Partial Public Class ProjectSetup
         Next
 
         trans.Commit()
+        Catch ex As Exception
+            If trans.GetStatus() = TransactionStatus.Started Then
+                trans.RollBack()
+            End If
+            MsgBox("Unable to Rename Scope Boxes")
+        Finally
+            trans.Dispose()
+        End Try
 
         RefreshCurrentScopeBoxesLists()
 
@@ -307,11 +316,14 @@ Partial Public Class ProjectSetup
             End Try
 
             Try
-                For Each elementidtocopy In newDefaultIDs
-                    MoveAtoB(MyDoc, MyDoc.GetElement(elementidtocopy), New XYZ(0, 0, 0), linkbaseTransform.Origin)
-                Next
+                If Not newDefaultIDs Is Nothing Then
+                    For Each elementidtocopy In newDefaultIDs
+                        MoveAtoB(MyDoc, MyDoc.GetElement(elementidtocopy), New XYZ(0, 0, 0), linkbaseTransform.Origin)
+                    Next
+                End If
             Catch ex As Exception
                 Dim debugtest As String = ""
+                MsgBox("Unable to Move Match Lines to the Linked Model Location")
             End Try
 
 
