@@ -94,7 +94,7 @@ Partial Public Class ProjectSetup
                         For Each lev In MyLevels
                             Dim CurrentLevel As Autodesk.Revit.DB.Level = TryCast(lev, Autodesk.Revit.DB.Level)
                             Dim CurrentLevelDiff As Double
-                            CurrentLevelDiff = Math.Abs(CDbl(CurrentLevel.Elevation) - (LRoom.Level.ProjectElevation + LinkTranslation.Z))
+                            CurrentLevelDiff = Math.Abs(CDbl(CurrentLevel.ProjectElevation) - (LRoom.Level.ProjectElevation + LinkTranslation.Z))
                             If ClosestLevelDiff = -1 Or CurrentLevelDiff < ClosestLevelDiff Then
                                 RoomLevel = CurrentLevel
                                 ClosestLevelDiff = CurrentLevelDiff
@@ -158,7 +158,7 @@ Partial Public Class ProjectSetup
                             Else
                                 ' Same nearest-elevation rule as for the base level, applied to
                                 ' the room's upper-limit level shifted by the link's Z offset.
-                                CurrentLevelDiff = Math.Abs(CDbl(CurrentLevel.Elevation) - (LRoom.UpperLimit.ProjectElevation + LinkTranslation.Z))
+                                CurrentLevelDiff = Math.Abs(CDbl(CurrentLevel.ProjectElevation) - (LRoom.UpperLimit.ProjectElevation + LinkTranslation.Z))
 
                                 If ClosestLevelDiff = -1 Or CurrentLevelDiff < ClosestLevelDiff Then
                                     UpperLevel = CurrentLevel
@@ -272,7 +272,7 @@ Partial Public Class ProjectSetup
                             ' Picks the active level whose elevation is closest to the source
                             ' space's level plus the link's Z offset. The -1 marker works as in
                             ' RunRoomCopy.
-                            CurrentLevelDiff = Math.Abs(CDbl(CurrentLevel.Elevation) - (LspaceOriginal.Level.ProjectElevation + LinkTranslation.Z))
+                            CurrentLevelDiff = Math.Abs(CDbl(CurrentLevel.ProjectElevation) - (LspaceOriginal.Level.ProjectElevation + LinkTranslation.Z))
                             If ClosestLevelDiff = -1 Or CurrentLevelDiff < ClosestLevelDiff Then
                                 SpaceLevel = CurrentLevel
                                 ClosestLevelDiff = CurrentLevelDiff
@@ -325,11 +325,25 @@ Partial Public Class ProjectSetup
                         aSpace.ReturnAirflow = LspaceOriginal.ReturnAirflow
                         aSpace.SpaceType = LspaceOriginal.SpaceType
 
-                        ' The upper limit is taken directly from the source space instead of being
-                        ' matched to an active level. If this or any other unguarded assignment
+                        ' The upper limit is matched to the nearest active level, as in
+                        ' RunRoomCopy. If any other unguarded assignment
                         ' throws, the rest of the copy for this space is abandoned and reported.
                         ' The space is kept with the values set so far.
-                        aSpace.UpperLimit = LspaceOriginal.UpperLimit
+                        If Not LspaceOriginal.UpperLimit Is Nothing Then
+                            Dim UpperLevel As Level = Nothing
+                            ClosestLevelDiff = -1
+                            For Each lev In MyLevels
+                                Dim CurrentLevel As Autodesk.Revit.DB.Level = TryCast(lev, Autodesk.Revit.DB.Level)
+                                Dim CurrentLevelDiff As Double = Math.Abs(CDbl(CurrentLevel.ProjectElevation) - (LspaceOriginal.UpperLimit.ProjectElevation + LinkTranslation.Z))
+                                If ClosestLevelDiff = -1 Or CurrentLevelDiff < ClosestLevelDiff Then
+                                    UpperLevel = CurrentLevel
+                                    ClosestLevelDiff = CurrentLevelDiff
+                                End If
+                            Next
+                            If Not UpperLevel Is Nothing Then
+                                aSpace.UpperLimit = UpperLevel
+                            End If
+                        End If
                         aSpace.WallReflectance = LspaceOriginal.WallReflectance
                         aSpace.LightingLoadUnit = LspaceOriginal.LightingLoadUnit
                         aSpace.OccupancyUnit = LspaceOriginal.OccupancyUnit
@@ -465,6 +479,7 @@ Partial Public Class ProjectSetup
         Dim Tools As New GeneralTools
 
         Dim MySpaces As ICollection(Of Element) = ReturnElementCollectionFromCategory(BuiltInCategory.OST_MEPSpaces, MyDoc)
+        Dim FailedCount As Integer = 0
 
         For Each load As Element In MySpaces
             Dim SpaceElem As Autodesk.Revit.DB.Mechanical.Space = TryCast(load, Autodesk.Revit.DB.Mechanical.Space)
@@ -490,7 +505,7 @@ Partial Public Class ProjectSetup
 
                 If Not trans Is Nothing And Not spaceOriginalUVZ Is Nothing Then
                     'Transform location point to account for link translation
-                    spaceOriginalUVZ = trans.OfPoint(spaceOriginalUVZ)
+                    spaceOriginalUVZ = trans.Inverse.OfPoint(spaceOriginalUVZ)
                 End If
 
                 If Not spaceOriginalUVZ Is Nothing Then
@@ -535,9 +550,10 @@ Partial Public Class ProjectSetup
 
             Catch ex As Exception
 
-                ' Any failure for one space is swallowed, so that space keeps its old name and
-                ' number and the loop continues.
+                ' Any failure for one space is counted and reported at the end, so that space keeps
+                ' its old name and number and the loop continues.
                 Dim spaname As String = ""
+                FailedCount += 1
             End Try
 
         Next
@@ -545,7 +561,11 @@ Partial Public Class ProjectSetup
         ' Commits all name and number changes together after every space has been visited.
         trn.Commit()
 
-        MsgBox("Finished updating space names and numbers from linked room names and numbers.", , "Refresh Space Names")
+        If FailedCount > 0 Then
+            MsgBox("Finished updating space names and numbers. " & CStr(FailedCount) & " space(s) could not be updated.", , "Refresh Space Names")
+        Else
+            MsgBox("Finished updating space names and numbers from linked room names and numbers.", , "Refresh Space Names")
+        End If
 
     End Sub
 
