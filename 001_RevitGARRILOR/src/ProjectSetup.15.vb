@@ -194,7 +194,8 @@ Partial Public Class ProjectSetup
                     Sheet1Worksheet = MyWS
                 End If
             Next
-            ' Reads from the worksheet already held in mExcelWorksheet. Only when none is held
+            mExcelWorksheet = Sheet1Worksheet
+            ' Reads from the worksheet named Sheet1 in this workbook. Only when there is none
             ' does it fall back to the workbook's first worksheet.
             If mExcelWorksheet Is Nothing Then
                 For Each MyWS As ExcelWorksheet In mExcelWorkbook.Worksheets
