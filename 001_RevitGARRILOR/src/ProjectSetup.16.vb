@@ -57,6 +57,8 @@ Partial Public Class ProjectSetup
                 'First get the Element Name
                 If row.Cells(0).Value IsNot Nothing Then
                     CurElementName = row.Cells(0).Value.ToString
+                Else
+                    CurElementName = Nothing
                 End If
                 ' A row with no id is skipped.
                 If CurElementName Is Nothing Then
