@@ -221,16 +221,17 @@ Partial Public Class ProjectSetup
             ' not part of the file on disk.
             InitializeExcel(Filename, True, Microsoft.Office.Interop.Excel.XlWindowState.xlMinimized)
 
-            Dim FoundWorksheet As Microsoft.Office.Interop.Excel.Worksheet
+            Dim FoundWorksheet As Microsoft.Office.Interop.Excel.Worksheet = Nothing
             For Each ws As Microsoft.Office.Interop.Excel.Worksheet In mExcelWorkbook.Worksheets
                 If ws.Name = "Sheet1" Then
                     FoundWorksheet = ws
                 End If
             Next
 
-            ' mExcelWorksheet may still hold the sheet set by an earlier export in this session.
-            ' Only when it is Nothing does reload fall back to the first worksheet of the newly
+            ' mExcelWorksheet is set to the Sheet1 found in the newly opened workbook. Only when
+            ' there is none does reload fall back to the first worksheet of the newly
             ' opened workbook.
+            mExcelWorksheet = FoundWorksheet
             If mExcelWorksheet Is Nothing Then
                 For Each ws As Microsoft.Office.Interop.Excel.Worksheet In mExcelWorkbook.Worksheets
                     mExcelWorksheet = ws
@@ -269,7 +270,7 @@ Partial Public Class ProjectSetup
                         ' value converts to "12345". The progress bar advances once per matched
                         ' row.
                         If CurrentRow.Cells(0).Value.ToString = mExcelWorksheet.Range("A" & CStr(Col + RowOffset)).Value.ToString Then
-                            ProgressBarBottom.Value = ProgressBarBottom.Value + 1
+                            ProgressBarBottom.Value = Math.Min(ProgressBarBottom.Value + 1, ProgressBarBottom.Maximum)
                             ProgressBarBottom.Refresh()
                             ' Grid cells 1 to 11 are compared with sheet columns B to L. Cells 5
                             ' and 6 (columns F and G) are always skipped, so edits made in those
@@ -384,8 +385,11 @@ Partial Public Class ProjectSetup
     Private Sub ManageViewsReplaceButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ManageViewsReplaceButton.Click
         Dim CurrentCell As DataGridViewCell
         Dim ReplaceText As String
+        Dim DoneRows As New List(Of Integer)
         If ManageViewsDataGridView.SelectedCells.Count > 0 Then
             For Each CurrentCell In ManageViewsDataGridView.SelectedCells
+                If DoneRows.Contains(CurrentCell.RowIndex) Then Continue For
+                DoneRows.Add(CurrentCell.RowIndex)
                 ReplaceText = ""
                 ' Reads the name from cell 1 of each selected cell's row, whichever column was
                 ' clicked. A selection in any column therefore renames that row's view.
@@ -404,6 +408,7 @@ Partial Public Class ProjectSetup
             Next
         Else
             MsgBox("Select multiple views above first by click-and-drag, CTRL key, or SHIFT key.", , "No Views Selected")
+            Exit Sub
         End If
 
         ' This counts selected cells, not rows. Two cells in one row get the plural message, and a
@@ -475,7 +480,11 @@ Partial Public Class ProjectSetup
             ' Rebuilding the list drops deleted views and discards any grid edits not yet applied,
             ' as the confirmation prompt warns.
             RefreshProjectViewsLists(ManageViewportLocationsCheckBox.Checked)
-            MsgBox("Completed delete.", , "Delete Elements")
+            If count > 0 Then
+                MsgBox("Completed delete. " & CStr(count) & " view(s) could not be deleted.", , "Delete Elements")
+            Else
+                MsgBox("Completed delete.", , "Delete Elements")
+            End If
         End If
     End Sub
 #End Region
