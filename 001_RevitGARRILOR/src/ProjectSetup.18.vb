@@ -41,6 +41,7 @@ Partial Public Class ProjectSetup
                 ProgressBarBottom.Refresh()
 
                 ' Get the Element ID
+                currvalue = Nothing
                 If Not r.Cells(0).Value Is Nothing Then
                     currvalue = r.Cells(0).Value.ToString
                 End If
@@ -301,7 +302,11 @@ FinishedChangingValues:
             ' Refresh sheets
             RefreshCurrentSheetsLists()
 
-            MsgBox("Completed delete.", , "Delete Elements")
+            If ErrorCount > 0 Then
+                MsgBox("Completed delete. " & ErrorCount & " sheet(s) could not be deleted.", , "Delete Elements")
+            Else
+                MsgBox("Completed delete.", , "Delete Elements")
+            End If
         End If
 
     End Sub
@@ -401,7 +406,11 @@ FinishedChangingValues:
         ' Refresh sheets
         RefreshCurrentSheetsLists()
 
-        MsgBox("Completed conversion.", , "Convert Placeholder Sheets")
+        If ErrorCount > 0 Then
+            MsgBox("Completed conversion. " & ErrorCount & " sheet(s) could not be converted.", , "Convert Placeholder Sheets")
+        Else
+            MsgBox("Completed conversion.", , "Convert Placeholder Sheets")
+        End If
 
     End Sub
 
@@ -728,6 +737,7 @@ FinishedChangingValues:
                             ' A failure here skips this view's remaining templates, and the
                             ' loop continues with the next view.
                             Dim test As String = ""
+                            ErrorCount = ErrorCount + 1
                         End Try
 
                     End If
@@ -753,10 +763,14 @@ FinishedChangingValues:
             ' Reset view variables
             RefreshProjectViewsLists(ManageViewportLocationsCheckBox.Checked)
 
-            ' This message appears even when some views or templates failed, because those
-            ' failures were caught above without being reported.
-            MsgBox("Completed applying view template properties.", , "View Templates Complete")
+            ' Views whose templates failed are counted above and reported here.
+            If ErrorCount > 0 Then
+                MsgBox("Completed applying view template properties. " & ErrorCount & " view(s) could not be updated.", , "View Templates Complete")
+            Else
+                MsgBox("Completed applying view template properties.", , "View Templates Complete")
+            End If
         End If
+        viewtemplateselector.Dispose()
 
     End Sub
 
