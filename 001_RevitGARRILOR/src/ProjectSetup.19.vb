@@ -63,6 +63,7 @@ Partial Public Class ProjectSetup
         ' All template changes go into one transaction, and the commit is reached even when the
         ' outer Catch runs, so views handled before an error keep their new template.
         t.Start()
+        Dim failedViews As String = ""
 
         Dim Counter As Integer = 0
 
@@ -125,7 +126,7 @@ Partial Public Class ProjectSetup
                         ApplyViewTemplateToView(v, vt, True)
                     Next
                 Catch ex As Exception
-                    Dim errMessage As String = ""
+                    failedViews = failedViews & v.Name & ": " & ex.Message & vbCrLf
                 End Try
             Next
 
@@ -144,7 +145,11 @@ Partial Public Class ProjectSetup
         ' from the model so its columns show the new template assignments.
         t.Commit()
         RefreshProjectViewsLists(ManageViewportLocationsCheckBox.Checked)
-        MsgBox("Completed setting view template.", , "Set View Template")
+        If failedViews <> "" Then
+            MsgBox("The view template could not be applied to these views:" & vbCrLf & vbCrLf & failedViews, , "Set View Template")
+        Else
+            MsgBox("Completed setting view template.", , "Set View Template")
+        End If
 
     End Sub
 
@@ -271,9 +276,10 @@ Partial Public Class ProjectSetup
                 End Try
             Next
 
-            ' This offset is added to every room location point, in both host and linked modes, to
-            ' place the tags.
+            ' This offset is added to every linked room location point to place the tags; host
+            ' rooms use no offset.
             MyOrigin = GetLinkTransformXYZ(MyOtherDoc)
+            If f.TagHostRoomsRadioButton.Checked = True Then MyOrigin = XYZ.Zero
 
             'Step 5:  Error checking
             'Done in dialog box...
