@@ -170,13 +170,17 @@ Partial Public Class ProjectSetup
             br = New SolidBrush(System.Drawing.Color.Black)
             e.DrawBackground()
             g.FillRectangle(Brushes.WhiteSmoke, e.Bounds)
+            myFont.Dispose()
             myFont = New Font("Arial", 12, System.Drawing.FontStyle.Regular, GraphicsUnit.Pixel)
         End If
 
         sf = New System.Drawing.StringFormat
         sf.Alignment = StringAlignment.Center
         sf.LineAlignment = StringAlignment.Center
-        g.DrawString(tp.Text, myFont, br, tr, New StringFormat(sf))
+        g.DrawString(tp.Text, myFont, br, tr, sf)
+        sf.Dispose()
+        br.Dispose()
+        myFont.Dispose()
     End Sub
 
     Private Sub UnplacedRoomsDataGrid_CellEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles UnplacedRoomsDataGrid.CellEnter
