@@ -24,6 +24,7 @@ Partial Public Class ProjectSetup
         ' Sheets are collected once here, so each view only scans this list instead of querying
         ' the document again.
         Dim allSheets As ICollection(Of Element) = collector.WherePasses(logicFilter).ToElements
+        Dim computeError As String = ""
 
         Try
             ' Several selected cells can share one row, so IDs are deduplicated; selecting 3 cells
@@ -145,18 +146,22 @@ Partial Public Class ProjectSetup
 
             Next
         Catch ex As Exception
-            ' An error here ends the remaining views, but the progress reset and message below
-            ' still run.
-            Dim t As String = ""
+            ' An error here ends the remaining views, but the progress reset below still runs
+            ' and the error is reported.
+            computeError = ex.Message
         End Try
 
-        ' The progress controls are reset and hidden, and the message appears however many
-        ' positions were actually filled.
+        ' The progress controls are reset and hidden, and a message reports either completion
+        ' or the error that ended the pass.
         ProgressBottomLabel.Text = "Idle..." ' add progress bar
         ProgressBarBottom.Value = 0
         ProgressBottomLabel.Visible = False
         ProgressBarBottom.Visible = False
-        MsgBox("Done computing selected viewports.", , "Compute Selected Viewports")
+        If computeError <> "" Then
+            MsgBox("Computing stopped before all selected viewports were done: " & computeError, , "Compute Selected Viewports")
+        Else
+            MsgBox("Done computing selected viewports.", , "Compute Selected Viewports")
+        End If
     End Sub
     Private Sub ManageSheetsEditInExcelButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ManageSheetsEditInExcelButton.Click
 
