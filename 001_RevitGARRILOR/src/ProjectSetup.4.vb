@@ -307,7 +307,7 @@ Partial Public Class ProjectSetup
 
         ' All duplicates, renames and crop changes in this pass belong to this single
         ' transaction, which is committed after the progress bar is reset.
-        Dim t1 As Transaction = New Transaction(Me.MyDoc, "Create Dependent Views")
+        Using t1 As Transaction = New Transaction(Me.MyDoc, "Create Dependent Views")
         t1.Start()
         For Each row As DataGridViewRow In Me.SelectParentViewsDataGridView.SelectedRows
             ProgressBarBottom.Value = ProgressBarBottom.Value + 1
@@ -482,6 +482,7 @@ Partial Public Class ProjectSetup
         ' The commit ends the single transaction. Views deleted after a failed rename are not
         ' part of what it keeps.
         t1.Commit()
+        End Using
 
         ' The view lists are reloaded only after the commit, so they include the new
         ' dependents.
@@ -516,7 +517,7 @@ Partial Public Class ProjectSetup
 
         ' Here the transaction starts before the progress bar is set up. The views are
         ' duplicated inside it in the same way.
-        Dim t1 As Transaction = New Transaction(Me.MyDoc, "Create Dependent Views")
+        Using t1 As Transaction = New Transaction(Me.MyDoc, "Create Dependent Views")
         t1.Start()
         ProgressBottomLabel.Text = "Creating views.."
         ProgressBarBottom.Maximum = SelectParentViewsDataGridView.SelectedRows.Count
@@ -578,6 +579,7 @@ Partial Public Class ProjectSetup
         ' The commit happens after the progress reset, as in the link mode. The lists and the
         ' message follow it.
         t1.Commit()
+        End Using
 
         RefreshProjectViewsLists(ManageViewportLocationsCheckBox.Checked)
         If ErrorMessage <> "" Then
