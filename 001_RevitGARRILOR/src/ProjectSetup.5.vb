@@ -113,6 +113,11 @@ Partial Public Class ProjectSetup
             End Try
         Next
 
+        If myTransform Is Nothing Then
+            MsgBox("Unable to find the linked model instance for " & LinkedModelComboBox.Text)
+            Exit Sub
+        End If
+
         Dim t As New Transaction(MyDoc, "Scope Box Copy From Link")
         t.Start()
 
@@ -137,15 +142,17 @@ Partial Public Class ProjectSetup
             NewScopeBoxIds = ElementTransformUtils.CopyElements(myRevitLinkDoc, MyScopeBoxList_linked, MyDoc, Nothing, New CopyPasteOptions)
         Catch ex As Exception
             MsgBox("Unable to Copy Scope Boxes from Linked Model")
+            t.RollBack()
+            Exit Sub
         End Try
 
         'Lets try to move the link scope boxes back now:
         Try
-            ' Only the transform's origin is used, as a translation vector; for example an origin
-            ' of (100, 50, 0) moves every copied box by (100, 50, 0). If the copy failed,
-            ' NewScopeBoxIds is Nothing and the exception from this loop is caught, so the
-            ' transaction still commits.
+            ' Each copied box is first rotated about the vertical axis through (0, 0, 0) by the
+            ' link's rotation, then moved by the transform's origin; for example an origin
+            ' of (100, 50, 0) moves every copied box by (100, 50, 0).
             For Each sb As ElementId In NewScopeBoxIds
+                ElementTransformUtils.RotateElement(MyDoc, sb, DB.Line.CreateBound(New XYZ(0, 0, 0), XYZ.BasisZ), Math.Atan2(myTransform.BasisX.Y, myTransform.BasisX.X))
                 MoveAtoB(MyDoc, MyDoc.GetElement(sb), New XYZ(0, 0, 0), myTransform.Origin)
             Next
         Catch ex As Exception
