@@ -383,7 +383,7 @@ Partial Public Class ProjectSetup
         ' Otherwise the current cell selection is captured for multi-cell editing.
         If e.ColumnIndex >= 0 Then
             selected = ViewsPerLevelDataGrid.SelectedCells
-        Else
+        ElseIf e.RowIndex >= 0 Then
             ViewsPerLevelDataGrid.Rows(e.RowIndex).Selected = True
         End If
     End Sub
@@ -418,11 +418,12 @@ Partial Public Class ProjectSetup
     ''' <summary>
     ''' Fires when the current cell first becomes dirty. With two or more cells captured, the value
     ''' being typed is written into every selected cell that is not read-only, and the edit is
-    ''' committed. If selected has not yet been set by a mouse event, reading its Count throws and
-    ''' the outer Catch leaves the edit as an ordinary single-cell edit.
+    ''' committed. The selection is first read again from this grid, so cells captured earlier
+    ''' are not reused.
     ''' </summary>
     Private Sub ViewsPerLevelDataGrid_CurrentCellDirtyStateChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ViewsPerLevelDataGrid.CurrentCellDirtyStateChanged
         Try
+            selected = ViewsPerLevelDataGrid.SelectedCells
             If selected.Count > 1 Then 'have multiple selected cells
                 Dim temp_value As String
                 Dim dgv As Windows.Forms.DataGridView = DirectCast(sender, Windows.Forms.DataGridView)
@@ -516,7 +517,7 @@ Partial Public Class ProjectSetup
         ' shared field.
         If e.ColumnIndex >= 0 Then
             selected = ViewsPerProjectDataGrid.SelectedCells
-        Else
+        ElseIf e.RowIndex >= 0 Then
             ViewsPerProjectDataGrid.Rows(e.RowIndex).Selected = True
         End If
     End Sub
@@ -556,7 +557,7 @@ Partial Public Class ProjectSetup
     ''' </summary>
     Private Sub ViewsPerProjectDataGrid_CurrentCellDirtyStateChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ViewsPerProjectDataGrid.CurrentCellDirtyStateChanged
         Try
-
+            selected = ViewsPerProjectDataGrid.SelectedCells
             If selected.Count > 1 Then 'have multiple selected cells
                 Dim temp_value As String
                 Dim dgv As Windows.Forms.DataGridView = DirectCast(sender, Windows.Forms.DataGridView)
