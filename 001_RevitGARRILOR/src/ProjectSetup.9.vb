@@ -121,11 +121,15 @@ Partial Public Class ProjectSetup
                 Next
 
                 ' Drafting views need no level, so only plan views stop here. The rollback
-                ' discards every view already made in this run. The Return then skips the progress
-                ' reset and the Commit at the end of the method.
+                ' discards every view already made in this run. The progress display is reset
+                ' before the Return, which skips the Commit at the end of the method.
                 If (TargetLevel Is Nothing) And (NewViewsToCreate(iView).ViewType <> "Drafting") Then
                     MsgBox("You have some views that are scheduled to be created on a level called '" & strLevelName & "'.  This level name cannot be found in your current project.  Check that your View List levels match existing level names and run the tool again.")
                     TransStart.RollBack()
+                    ProgressBottomLabel.Text = "Idle..."
+                    ProgressBarBottom.Value = 0
+                    ProgressBottomLabel.Visible = False
+                    ProgressBarBottom.Visible = False
                     Return
                 End If
 
@@ -165,6 +169,7 @@ Partial Public Class ProjectSetup
                 Next
 
                 Dim NewView As View
+                Dim RestoreParam As Parameter = Nothing
 
                 Try
                     If NewViewsToCreate(iView).ViewType = "Drafting" Then
@@ -209,6 +214,7 @@ Partial Public Class ProjectSetup
                     ' templates and parameters are applied.
                     If (ExcludeParam IsNot Nothing) AndAlso ExcludeParam.AsInteger() = 1 AndAlso Not ExcludeParam.IsReadOnly Then
                         WasOn = True
+                        RestoreParam = ExcludeParam
                         ExcludeParam.Set(0)
 
                         'need to re-create view
@@ -219,6 +225,7 @@ Partial Public Class ProjectSetup
                                 NewView.Name = strViewName
                             Catch ex As Exception
                                 MyDoc.Delete(NewView.Id)
+                                ExcludeParam.Set(1)
                                 CreateError = True
                                 ErrorNames = ErrorNames & vbNewLine & NewViewsToCreate(iView).Name
                                 ProgressBarBottom.Value = ProgressBarBottom.Value + 1
@@ -231,6 +238,7 @@ Partial Public Class ProjectSetup
                                 NewView.Name = strViewName
                             Catch ex As Exception
                                 MyDoc.Delete(NewView.Id)
+                                ExcludeParam.Set(1)
                                 CreateError = True
                                 ErrorNames = ErrorNames & vbNewLine & NewViewsToCreate(iView).Name
                                 ProgressBarBottom.Value = ProgressBarBottom.Value + 1
@@ -453,6 +461,7 @@ Partial Public Class ProjectSetup
                 Catch ex As Exception
                     ' Any other failure while building this view records its name. Whatever was
                     ' already made for this row stays in the transaction.
+                    If RestoreParam IsNot Nothing Then RestoreParam.Set(1)
                     CreateError = True
                     ErrorNames = ErrorNames & vbNewLine & NewViewsToCreate(iView).Name
 
