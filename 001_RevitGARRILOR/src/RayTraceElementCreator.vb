@@ -270,6 +270,7 @@ Public Class RayTraceElementCreator
         ' Everything after this runs inside one transaction on the active document, so every exit
         ' from here on has to roll back or commit it.
         MyTransaction.Start()
+        Try
 
         'Set the direction vectors
         UpVector = XYZ.BasisY
@@ -463,6 +464,14 @@ Public Class RayTraceElementCreator
                     "Used 3D view named '" + My3Dview.Name + "' for raytracing.", , "Raytrace Element Creator")
             End If
         End If
+        Catch runEx As Exception
+            If MyTransaction.GetStatus() = TransactionStatus.Started Then
+                MyTransaction.RollBack()
+            End If
+            Throw
+        Finally
+            MyTransaction.Dispose()
+        End Try
     End Sub
 
     ''' <summary>
@@ -650,8 +659,11 @@ Public Class RayTraceElementCreator
                     ' The offset is removed again so the raw hit can be compared with the
                     ' perimeter point that produced the ray; a hit more than 0.5 ft away means the
                     ' ray struck a different surface, and nothing is placed.
-                    Dim TranslateVectorY As XYZ
-                    TranslateVectorY = (CDbl(HorizOffsetBox.Text)) * YXtransform
+                    Dim TranslateVectorY As XYZ = XYZ.Zero
+                    Try
+                        TranslateVectorY = (CDbl(HorizOffsetBox.Text)) * YXtransform
+                    Catch ex As Exception
+                    End Try
                     If RayToSend.BoundaryPoint.DistanceTo(New XYZ(FinalPoint.X - TranslateVectorY.X, FinalPoint.Y - TranslateVectorY.Y, FinalPoint.Z)) > 0.5 Then
                         Exit Function
                     End If
@@ -978,6 +990,7 @@ Public Class RayTraceElementCreator
                     DistanceToPoint = 2000
                     ElementReferenceCount = 0
                     FinalPoint = Nothing
+                    OrigPoint = Nothing
                     MyElement2 = Nothing
                     'loop through all references to identify the point closest to the X,Y,Z where the raycast started and find the appropriate nearby face.
                     For RayCount = 0 To AllReferences.Count - 1
@@ -1032,6 +1045,7 @@ Public Class RayTraceElementCreator
                     If FinalPoint Is Nothing Then
                         FinalPoint = OrigPoint
                     End If
+                    If FinalPoint Is Nothing Then Continue For
 
                     Dim ElementWithFace As Element = MyLinkedDoc.GetElement(FinalReference)
                     MyGeometryObj = ElementWithFace.GetGeometryObjectFromReference(FinalReference)
