@@ -20,7 +20,8 @@ Public Class RaytraceMoveDown
         ' MoveClosestWall and RoomTag commands, which all open the same SelectOpenDocument dialog.
         ReturnForm1 = New SelectOpenDocument(revit, "Down")
 
-        ' Any exception from the dialog is caught and ignored, so Revit always sees Succeeded.
+        ' The dialog closes itself when nothing is selected, so ShowDialog then throws; that is
+        ' caught and ignored, so Revit sees Succeeded.
         Try
             ReturnForm1.ShowDialog()
         Catch ex As Exception
@@ -67,6 +68,8 @@ Public Class RaytraceElementCreatorSub
         Try
             ReturnForm1.ShowDialog()
         Catch ex As Exception
+            message = ex.Message
+            Return Autodesk.Revit.UI.Result.Failed
 
         End Try
 
@@ -110,6 +113,8 @@ Public Class RaytraceCopyWindows
         Try
             ReturnForm1.ShowDialog()
         Catch ex As Exception
+            message = ex.Message
+            Return Autodesk.Revit.UI.Result.Failed
 
         End Try
 
@@ -149,6 +154,7 @@ Public Class FreeMove
         End If
 
         tx.Start()
+        Try
 
         Dim OSnap As Autodesk.Revit.UI.Selection.ObjectSnapTypes = Autodesk.Revit.UI.Selection.ObjectSnapTypes.Centers Or _
                                        Autodesk.Revit.UI.Selection.ObjectSnapTypes.Nearest Or _
@@ -242,6 +248,16 @@ Public Class FreeMove
         Next
 
         tx.Commit()
+        Catch ex As Autodesk.Revit.Exceptions.OperationCanceledException
+            tx.RollBack()
+            Return Result.Cancelled
+        Catch ex As Exception
+            If tx.GetStatus() = TransactionStatus.Started Then tx.RollBack()
+            message = ex.Message
+            Return Result.Failed
+        Finally
+            tx.Dispose()
+        End Try
 
     End Function
 
