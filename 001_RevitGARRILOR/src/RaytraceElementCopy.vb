@@ -378,8 +378,9 @@ MovePC:
 
             'get position of element
             Dim MyLocationPoint As LocationPoint = TryCast(MyElement.Location, LocationPoint)
-            ' Each selected element is read as having a point location, and its point is copied
-            ' into a new XYZ.
+            If MyLocationPoint Is Nothing Then Continue For
+            ' Elements without a point location are skipped, and the point is copied into a new
+            ' XYZ.
             Dim ElementLocation As XYZ = New XYZ(MyLocationPoint.Point.X, MyLocationPoint.Point.Y, MyLocationPoint.Point.Z)
 
             'Check for link transform
@@ -494,11 +495,13 @@ MovePC:
         For Each MyElement As Element In SelectedElements
             'get position of element
             Dim MyLocationPoint As LocationPoint = TryCast(MyElement.Location, LocationPoint)
+            If MyLocationPoint Is Nothing Then Continue For
             Dim ElementLocation As XYZ = New XYZ(MyLocationPoint.Point.X, MyLocationPoint.Point.Y, MyLocationPoint.Point.Z)
 
             'make a vector in the direction the furniture is facing
             Dim myOrient As XYZ = New XYZ()
             Dim myFamilyInstance As FamilyInstance = TryCast(MyElement, FamilyInstance)
+            If myFamilyInstance Is Nothing Then Continue For
             myOrient = myFamilyInstance.HandOrientation
             ' Turning the hand orientation 90 degrees about Z gives the facing direction: a hand
             ' of (1, 0, 0) becomes (0, 1, 0), with Z kept.
@@ -593,6 +596,10 @@ MovePC:
         ' document as the window type chosen in the combo box, hosted by the nearest wall of the
         ' active document within the tolerance.
         ProcessCancelled = False  'process is not cancelled
+        If ToleranceTextBox.Text <> "" AndAlso Not IsNumeric(ToleranceTextBox.Text) Then
+            MsgBox("The tolerance must be a number.", , "Tolerance")
+            Exit Sub
+        End If
 
         Dim MyFamilyCollector As FilteredElementCollector
         Dim CatF1 As New ElementCategoryFilter(BuiltInCategory.OST_Windows)
