@@ -9,8 +9,8 @@ Public Class RoomTagger
 
     ''' <summary>
     ''' Opens the SelectOpenDocument dialog in "RoomTag" mode, and the dialog does the work. Any
-    ''' exception raised while it is shown is caught and discarded, so the command always reports
-    ''' Succeeded.
+    ''' exception raised while it is shown is caught and its message returned, and the command
+    ''' reports Failed.
     ''' </summary>
     Public Function Execute(ByVal revit As ExternalCommandData, ByRef message As String, _
       ByVal elements As ElementSet) As Result Implements IExternalCommand.Execute
@@ -19,7 +19,10 @@ Public Class RoomTagger
         Try
             ReturnForm1.ShowDialog()
         Catch ex As Exception
-
+            message = ex.Message
+            Return Result.Failed
+        Finally
+            ReturnForm1.Dispose()
         End Try
 
 
