@@ -186,15 +186,24 @@ Public Class SelectOpenDocument
                     RoomElements = AllElements.WherePasses(CatFilter).ToElements()
                     Dim ActiveUIDoc As Autodesk.Revit.UI.UIDocument = MyApp.ActiveUIDocument
                     Dim myview As View = ActiveUIDoc.Document.ActiveView
+                    Dim TagLink As RevitLinkInstance = Nothing
+                    If doc.PathName <> MyDoc.PathName Then TagLink = GetRoomLinkInstance(doc)
                     For Each el As Element In RoomElements
                         Dim myroom As Architecture.Room = TryCast(el, Architecture.Room)
                         Dim point As LocationPoint = TryCast(myroom.Location, LocationPoint)
                         ' Elements without a point location are skipped.
                         If point Is Nothing Then Continue For
-                        ' The room's own X and Y are used unchanged as the tag point in the active
-                        ' document's active view; the room's Z is dropped.
-                        Dim uv As New UV(point.Point.X, point.Point.Y)
-                        Dim mynewtag As Architecture.RoomTag = ActiveUIDoc.Document.Create.NewRoomTag(myroom, uv, myview)
+                        ' The room's X and Y, taken through the link instance's transform for a
+                        ' linked room, are the tag point in the active document's active view;
+                        ' the room's Z is dropped.
+                        If TagLink Is Nothing Then
+                            Dim uv As New UV(point.Point.X, point.Point.Y)
+                            Dim mynewtag As Architecture.RoomTag = ActiveUIDoc.Document.Create.NewRoomTag(myroom, uv, myview)
+                        Else
+                            Dim HostPoint As XYZ = TagLink.GetTransform().OfPoint(point.Point)
+                            Dim uv As New UV(HostPoint.X, HostPoint.Y)
+                            Dim mynewtag As Architecture.RoomTag = ActiveUIDoc.Document.Create.NewRoomTag(New LinkElementId(TagLink.Id, myroom.Id), uv, myview.Id)
+                        End If
                     Next
                     ' Stops after the first document with a matching name.
                     Exit For
@@ -209,6 +218,17 @@ Public Class SelectOpenDocument
         Me.Close()
         MsgBox("Done tagging elements.", , "Room Tagger")
     End Sub
+
+    Private Function GetRoomLinkInstance(ByVal MyLink As Document) As RevitLinkInstance
+        Dim LinkCollector As New FilteredElementCollector(MyDoc)
+        For Each el As Element In LinkCollector.OfClass(GetType(RevitLinkInstance)).ToElements()
+            Dim thelink As RevitLinkInstance = TryCast(el, RevitLinkInstance)
+            If thelink Is Nothing Then Continue For
+            Dim LinkedDoc As Document = thelink.GetLinkDocument()
+            If LinkedDoc IsNot Nothing AndAlso LinkedDoc.PathName = MyLink.PathName Then Return thelink
+        Next
+        Return Nothing
+    End Function
 
     ''' <summary>
     ''' Lifts or drops each selected point-located element straight along Z until it meets geometry
