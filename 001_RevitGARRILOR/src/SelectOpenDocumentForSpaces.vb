@@ -24,6 +24,7 @@ Public Class SelectOpenDocumentForSpaces
     ''' </summary>
     Private docs As DocumentSet
     Private SelectedElements As ElementSet
+    Private CopyRunning As Boolean = False
 
     ''' <summary>
     ''' Fills the list with the file names of every open document except the active one. It
@@ -64,12 +65,18 @@ Public Class SelectOpenDocumentForSpaces
 
     Private Sub SelectDocButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SelectDocButton.Click
 
-        ' Rooms is checked by default, so anything other than Spaces takes the room path.
-        If SpaceRadioButton.Checked = True Then
-            RunSpaceCopy()
-        Else
-            RunRoomCopy()
-        End If
+        If CopyRunning Then Exit Sub
+        CopyRunning = True
+        Try
+            ' Rooms is checked by default, so anything other than Spaces takes the room path.
+            If SpaceRadioButton.Checked = True Then
+                RunSpaceCopy()
+            Else
+                RunRoomCopy()
+            End If
+        Finally
+            CopyRunning = False
+        End Try
 
     End Sub
 
@@ -298,8 +305,8 @@ Public Class SelectOpenDocumentForSpaces
     ''' <summary>
     ''' Same flow as RunRoomCopy, with these differences. The transaction opens only once the source
     ''' document is found, so the early exit needs no rollback. There are no progress updates. Many
-    ''' more space properties are copied, and the upper limit is assigned straight from the source
-    ''' space instead of being matched by elevation.
+    ''' more space properties are copied, and the upper limit is matched by elevation to a level of
+    ''' the active document.
     ''' </summary>
     Private Sub RunSpaceCopy()
 
@@ -404,7 +411,21 @@ Public Class SelectOpenDocumentForSpaces
 
                             newSP.ReturnAirflow = space.ReturnAirflow
                             newSP.SpaceType = space.SpaceType
-                            newSP.UpperLimit = space.UpperLimit
+                            If Not space.UpperLimit Is Nothing Then
+                                Dim upperLev As Level = Nothing
+                                diffSmallest = -1
+                                For Each elem In levs
+                                    Dim lev As Autodesk.Revit.DB.Level = TryCast(elem, Autodesk.Revit.DB.Level)
+                                    diff = Math.Abs(lev.Elevation - space.UpperLimit.Elevation)
+                                    If diffSmallest = -1 Or diff < diffSmallest Then
+                                        upperLev = lev
+                                        diffSmallest = diff
+                                    End If
+                                Next elem
+                                If Not upperLev Is Nothing Then
+                                    newSP.UpperLimit = upperLev
+                                End If
+                            End If
 
                             newSP.WallReflectance = space.WallReflectance
 
@@ -472,6 +493,7 @@ Public Class SelectOpenDocumentForSpaces
 
     Private Sub CancelButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CancelButton.Click
 
+        If CopyRunning Then Exit Sub
         ' Closes without starting a transaction, so the active document is not touched.
         Me.Close()
 
