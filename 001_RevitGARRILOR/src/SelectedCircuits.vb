@@ -64,7 +64,7 @@ Public Class SelectedCircuits
 
         ' The removal pass gets its own commit, so the add pass starts from circuits that no
         ' longer hold the moved elements.
-        Dim newtran As New Transaction(RevDoc, "Merge Circuits")
+        Using newtran As New Transaction(RevDoc, "Merge Circuits")
         newtran.Start()
 
         Dim elem As Element
@@ -222,15 +222,18 @@ Public Class SelectedCircuits
 
                         merged = True
 
-                        ' Holds the same set object as selElements, so the erasures below also
-                        ' shrink selElements.
-                        Dim CurrentSelElements As ElementSet = selElements
+                        ' Holds a copy of selElements, so the erasures below leave selElements
+                        ' and its enumeration untouched.
+                        Dim CurrentSelElements As New ElementSet()
+                        For Each selElem As Element In selElements
+                            CurrentSelElements.Insert(selElem)
+                        Next
 
                         ' Filters the set down to what can be added. Instances already on the
                         ' circuit go, as do instances with no electrical connector, while elements
                         ' that are not instances stay. For example, {A on the circuit, B with an
                         ' electrical connector, C without} leaves {B}.
-                        For Each element As Element In CurrentSelElements
+                        For Each element As Element In selElements
 
                             If TypeOf element Is FamilyInstance Then
                                 If ElecSystem.Elements.Contains(element) Then
@@ -288,6 +291,7 @@ Public Class SelectedCircuits
         ' Committed even when nothing was added, so the removals from the first pass stand either
         ' way.
         newtran.Commit()
+        End Using
 
         ' StatusCommand is left "", which marks that a merge was attempted rather than a panel
         ' pick.
@@ -385,6 +389,8 @@ Public Class SelectedCircuits
 
         Dim selElements As Autodesk.Revit.DB.ElementSet = uidoc.Selection.Elements
 
+        Dim eraseElements As New ElementSet()
+
         For Each E In selElements
 
             If TypeOf E Is FamilyInstance Then
@@ -392,6 +398,10 @@ Public Class SelectedCircuits
                 Dim fi As FamilyInstance = TryCast(E, FamilyInstance)
 
                 Dim mepmodel As MEPModel = fi.MEPModel
+
+                If mepmodel Is Nothing Then
+                    Continue For
+                End If
 
                 Dim esysset As ElectricalSystemSet = mepmodel.ElectricalSystems
 
@@ -408,6 +418,9 @@ Public Class SelectedCircuits
                     ' The range includes slot index, which is still Nothing and so never equals an
                     ' id string. For example, fixtures F1 and F2 on circuit 501 and F3 on 502 give
                     ' CircuitsList {"501","502"}, two list entries and an index of 2.
+                    If index > CircuitsList.GetUpperBound(0) Then
+                        ReDim Preserve CircuitsList(index)
+                    End If
                     For Item = 0 To index
                         If CircuitsList(Item) = ElecSystem.Id.IntegerValue.ToString Then
                             found = True
@@ -432,6 +445,9 @@ Public Class SelectedCircuits
 
                 Dim found As Boolean = False
 
+                If index > CircuitsList.GetUpperBound(0) Then
+                    ReDim Preserve CircuitsList(index)
+                End If
                 For Item = 0 To index
                     If CircuitsList(Item) = elecSys.Id.IntegerValue.ToString Then
                         found = True
@@ -447,8 +463,12 @@ Public Class SelectedCircuits
             Else
                 ' Elements that are neither instances nor circuits are erased from the set read
                 ' from the selection.
-                selElements.Erase(E)
+                eraseElements.Insert(E)
             End If
+        Next
+
+        For Each E In eraseElements
+            selElements.Erase(E)
         Next
 
         ' Preselecting the first entry lets Merge work without a click.
