@@ -39,10 +39,10 @@ Public Class SheetAndViewCreatorForm
     ''' </summary>
     Dim MyFilePath As String
     ''' <summary>
-    ''' This initializer starts an Excel instance when the form is constructed; InitializeExcel
-    ''' later replaces the field with the Application that owns the bound workbook.
+    ''' The field starts as Nothing; InitializeExcel sets it to the Application that owns the
+    ''' bound workbook.
     ''' </summary>
-    Dim mExcelApplication As Excel.Application = New Excel.Application
+    Dim mExcelApplication As Excel.Application
     ''' <summary>
     ''' Workbook and worksheet last bound by InitializeExcel. They stay set between button clicks,
     ''' so later methods see whatever the previous call opened.
@@ -158,6 +158,7 @@ Public Class SheetAndViewCreatorForm
                 mExcelWorksheet = mExcelWorkbook.Worksheets(1)
                 RowOffset = 0
                 Dim NumberOfSheets As Integer = 0
+                NewSheetsToCreate = New SheetInfoToCreate() {}
                 ' Data rows start at row 5; row 4 holds the headers, one of which is checked next.
                 Dim StartingRowOffset As Integer = 5
 
@@ -188,6 +189,7 @@ Public Class SheetAndViewCreatorForm
 
                 'loop through excel table for views
                 Dim NumberOfViews As Integer = 0
+                NewViewsToCreate = New ViewInfoToCreate() {}
                 Try
                     While mExcelWorksheet.Range("A" & NumberOfViews + StartingRowOffset).Value <> ""
                         ReDim Preserve NewViewsToCreate(NumberOfViews)
@@ -331,7 +333,7 @@ Public Class SheetAndViewCreatorForm
                             Exit Sub
                         End If
                         'find viewfamilytype
-                        Dim ViewFamilyTypeVariableThatShouldGetFilled As ViewFamilyType
+                        Dim ViewFamilyTypeVariableThatShouldGetFilled As ViewFamilyType = Nothing
                         ' Picks the first ViewFamilyType, in collector order, whose family fits
                         ' the row's type text. The text tests are exact and case-sensitive:
                         ' 'Ceiling' and 'Drafting' select their families, and any other value,
@@ -916,7 +918,7 @@ Public Class SheetAndViewCreatorForm
                 ActiveView = MyDoc.ActiveView
 
 
-                ' Errors in the per-level loop are swallowed silently, so a failure keeps the rows
+                ' Errors in the per-level loop are shown in a message; a failure keeps the rows
                 ' written so far and skips the rest.
                 Try
                     Dim LevelName As String
@@ -956,7 +958,7 @@ Public Class SheetAndViewCreatorForm
                     Next
 
                 Catch ex As Exception
-
+                    MsgBox(ex.Message)
                 End Try
 
 
@@ -1002,7 +1004,7 @@ Public Class SheetAndViewCreatorForm
                     ' Per-level views: every K to Q template row is repeated for each level, with
                     ' the view name prefixed by the level name. For example, K 'Mechanical' on
                     ' 'Level 2' becomes 'Level 2 - Mechanical' with B 'Level 2'. Errors here are
-                    ' swallowed, as in the sheet loop.
+                    ' shown in a message, as in the sheet loop.
                     For Each Lev As Element In RevitLevelsList
                         LevelToAssignForNewView = TryCast(Lev, Level)
                         NumberOfSheetsCreated = 0
@@ -1025,7 +1027,7 @@ Public Class SheetAndViewCreatorForm
 
                     Next
                 Catch ex As Exception
-
+                    MsgBox(ex.Message)
                 End Try
 
             Catch ex As Exception
@@ -1053,9 +1055,9 @@ Public Class SheetAndViewCreatorForm
 
         mExcelWorkbook.Windows(1).Visible = VisibleMode   'Set to False if you don't want to show the Excel spreadsheet
 
-        ' mExcelWorksheet is a form field that is not cleared here. The first-worksheet fallback
-        ' below therefore runs only while it is still Nothing; otherwise a worksheet from an
-        ' earlier call stays selected when there is no Sheet1.
+        ' mExcelWorksheet is a form field, so it is cleared first; the first-worksheet fallback
+        ' below then runs whenever the bound workbook has no Sheet1.
+        mExcelWorksheet = Nothing
         For Each workbookSheet As Excel.Worksheet In mExcelWorkbook.Worksheets
             If workbookSheet.Name = "Sheet1" Then
                 mExcelWorksheet = workbookSheet
