@@ -120,6 +120,7 @@ Public Class SpaceAndZoneToolsForm
 
         Try
             ActivePhse = MyDoc.GetElement(LevelPhaseParameter.AsElementId)
+            If ActivePhse Is Nothing Then Throw New InvalidOperationException("Phase not found.")
         Catch ex
             'In the event that were failes to find the current phase it is typically because we're in a plan where the phase ID might be -1 (error)
             'This then reverts back to getting the last phase the project was modified in.
@@ -154,6 +155,7 @@ Public Class SpaceAndZoneToolsForm
             ' The zone is fetched again by id and its instance parameter named 'Name' (any case)
             ' is set, so a space numbered '101' gives a zone named '101'.
             WriteElementParameters(MyDoc.GetElement(zone.Id), "Instance", True, "Name", paramVal, MyTrans)
+            If MyTrans.GetStatus() <> TransactionStatus.Started Then Exit Sub
 
         Next
 
@@ -903,7 +905,9 @@ Public Class SpaceAndZoneToolsForm
 
         ' Creates an empty file at a temp path with '.txt' appended; Revit is pointed at it, so
         ' the new definition is written there.
-        tempFileName = System.IO.Path.GetTempFileName & ".txt"
+        tempFileName = System.IO.Path.GetTempFileName
+        System.IO.File.Delete(tempFileName)
+        tempFileName = tempFileName & ".txt"
         Using tempFile As System.IO.FileStream = System.IO.File.Create(tempFileName)
         End Using
 
@@ -1158,6 +1162,7 @@ Public Class SpaceAndZoneToolsForm
             ' Written by exact name on the instance; a failed write rolls back this whole
             ' transaction.
             WriteElementParameters(MyDoc.GetElement(MyElement.Id), "Instance", True, ParamNameLevelID, returnval, MyTrans)
+            If MyTrans.GetStatus() <> TransactionStatus.Started Then Exit Sub
         Next
 
         MyTrans.Commit()
@@ -1197,6 +1202,7 @@ Public Class SpaceAndZoneToolsForm
             Next
 
             WriteElementParameters(MyDoc.GetElement(MyZone.Id), "Instance", True, "Name", SpaceNumber, MyTrans)
+            If MyTrans.GetStatus() <> TransactionStatus.Started Then Exit Sub
         Next
 
         MyTrans.Commit()
