@@ -18,6 +18,8 @@ Public Class TrainingSurvey
 
     Private Declare Function ShowWindow Lib "user32.dll" (ByVal hWnd As IntPtr, ByVal nCmdShow As Integer) As Boolean
 
+    Private Declare Function SetForegroundWindowPtr Lib "user32" Alias "SetForegroundWindow" (ByVal hWnd As IntPtr) As Boolean
+
 
     Public Function Execute( _
            ByVal revit As ExternalCommandData, _
@@ -35,7 +37,8 @@ Public Class TrainingSurvey
 
         Else
             MsgBox("Unable to connect to network survey.")
-            Exit Function
+            message = "Unable to connect to network survey."
+            Return Result.Failed
         End If
         If Dir(strNetworkPath) <> "" Then
 
@@ -62,7 +65,7 @@ Public Class TrainingSurvey
 
             System.Threading.Thread.Sleep(500)
             objWindows = FindWindowByTitle("Revit Training Survey")
-            SetForegroundWindow(objWindows)
+            SetForegroundWindowPtr(objWindows)
         Else
             MsgBox("Could not connect to the Training Survey.  Contact Alex Morgan for more information.")
 
