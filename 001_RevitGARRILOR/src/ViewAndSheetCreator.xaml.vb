@@ -168,14 +168,13 @@ Public Class ViewAndSheetCreator
         End Property
     End Structure
     ''' <summary>
-    ''' Creating this field starts an Excel instance when the window is constructed; InitializeExcel
-    ''' later assigns the application that owns the bound workbook in its place.
+    ''' Excel application that owns the bound workbook; InitializeExcel assigns it when a workbook
+    ''' is opened.
     ''' </summary>
-    Dim mExcelApplication As New Microsoft.Office.Interop.Excel.Application
+    Dim mExcelApplication As Microsoft.Office.Interop.Excel.Application
     ''' <summary>
-    ''' Workbook and worksheet shared between InitializeExcel and SetTemplateArraysFromExcel; they
-    ''' are not reset between loads, so a later load starts with the previous worksheet still
-    ''' assigned.
+    ''' Workbook and worksheet shared between InitializeExcel and SetTemplateArraysFromExcel;
+    ''' InitializeExcel clears the worksheet before choosing one from the newly opened workbook.
     ''' </summary>
     Dim mExcelWorkbook As Microsoft.Office.Interop.Excel.Workbook
     Dim mExcelWorksheet As Microsoft.Office.Interop.Excel.Worksheet
@@ -347,10 +346,11 @@ Public Class ViewAndSheetCreator
                     LevelID = "9"
                 ElseIf InStr(eachElement.Name, "tenth") <> 0 Then
                     LevelID = "10"
+                Else
+                    'Total Non-convertable number
+                    LevelID = Trim(UCase(eachElement.Name).Replace("LEVEL", ""))
+                    If LevelID = "" Then LevelID = "X"  'This catches generic levels w/o numbers
                 End If
-                'Total Non-convertable number
-                LevelID = Trim(UCase(eachElement.Name).Replace("LEVEL", ""))
-                If LevelID = "" Then LevelID = "X"  'This catches generic levels w/o numbers
             Catch ex As Exception
                 ' Any exception while reading the name also yields "X", so every level still gets
                 ' a row.
@@ -467,8 +467,7 @@ Public Class ViewAndSheetCreator
         'Activate the Worksheet in Excel
         mExcelWorkbook = System.Runtime.InteropServices.Marshal.BindToMoniker(strXlsFile)
         ' BindToMoniker above returns the workbook object for the file path, and its Parent is the
-        ' Excel application hosting it; that application is assigned over the one created by the
-        ' field initializer.
+        ' Excel application hosting it.
         mExcelApplication = mExcelWorkbook.Parent
         ' The application is made visible whatever VisibleMode is; the flag only controls the
         ' workbook's first window.
@@ -477,6 +476,7 @@ Public Class ViewAndSheetCreator
 
         'Find a name which matches what we're looking for
         Dim mSheet As Microsoft.Office.Interop.Excel.Worksheet
+        mExcelWorksheet = Nothing
         For Each mSheet In mExcelWorkbook.Worksheets
             ' Picks and activates a worksheet named "Sheet1" when present; the loop keeps going
             ' after a match, but worksheet names in one workbook are unique, so at most one
@@ -488,7 +488,7 @@ Public Class ViewAndSheetCreator
         Next
         'Get just the first sheet
         If mExcelWorksheet Is Nothing Then
-            ' Fallback when there is no "Sheet1" and no worksheet is left from an earlier load:
+            ' Fallback when there is no "Sheet1" in this workbook:
             ' take the first worksheet and leave at once.
             For Each mSheet In mExcelWorkbook.Worksheets
                 mExcelWorksheet = mSheet
@@ -637,6 +637,7 @@ Public Class ViewAndSheetCreator
                 col7.Binding = New System.Windows.Data.Binding("ViewTypeProperty")
                 col7.Header = "View Type"
 
+                ViewsPerLevelDataGrid.Columns.Clear()
                 ViewsPerLevelDataGrid.Columns.Add(col1)
                 ViewsPerLevelDataGrid.Columns.Add(col2)
                 ViewsPerLevelDataGrid.Columns.Add(col3)
@@ -671,6 +672,7 @@ Public Class ViewAndSheetCreator
                 col14.Binding = New System.Windows.Data.Binding("ViewTypeProperty")
                 col14.Header = "View Type"
 
+                ViewsPerProjectDataGrid.Columns.Clear()
                 ViewsPerProjectDataGrid.Columns.Add(col8)
                 ViewsPerProjectDataGrid.Columns.Add(col9)
                 ViewsPerProjectDataGrid.Columns.Add(col10)
@@ -690,6 +692,7 @@ Public Class ViewAndSheetCreator
                 col16.Binding = New System.Windows.Data.Binding("NameProperty")
                 col16.Header = "Name"
 
+                SheetsPerLevelDataGrid.Columns.Clear()
                 SheetsPerLevelDataGrid.Columns.Add(col15)
                 SheetsPerLevelDataGrid.Columns.Add(col16)
 
@@ -702,6 +705,7 @@ Public Class ViewAndSheetCreator
                 col18.Binding = New System.Windows.Data.Binding("NameProperty")
                 col18.Header = "Name"
 
+                SheetsPerProjectDataGrid.Columns.Clear()
                 SheetsPerProjectDataGrid.Columns.Add(col17)
                 SheetsPerProjectDataGrid.Columns.Add(col18)
             Catch ex As Exception
@@ -738,6 +742,7 @@ Public Class ViewAndSheetCreator
             ' flag and skips the copy.
             isManualEditCommit = True
             LevelDataGrid.CommitEdit(DataGridEditingUnit.Row, True)
+            LevelsInProject(e.Row.GetIndex()) = CType(e.Row.Item, LevelMap)
             Dim LevelsInDataGrid As System.Collections.Generic.List(Of LevelMap) = New List(Of LevelMap)
             ' Each grid item is converted to a LevelMap as it is added, so the new list holds
             ' copies of the row values as they stand after the commit.
