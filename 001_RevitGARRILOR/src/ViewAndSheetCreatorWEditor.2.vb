@@ -146,10 +146,11 @@ Partial Public Class ViewAndSheetCreatorWEditor
                     levelIdText = "9"
                 ElseIf InStr(minilev.Name, "tenth") <> 0 Then
                     levelIdText = "10"
-                End If
+                Else
             
                 'just get rid of word "level" in levelname
                 levelIdText = Trim(UCase(minilev.Name).Replace("LEVEL", ""))
+                End If
 
                 ' A name that is only the word, such as "Level", leaves an empty string and gets
                 ' "X"; "Level 2" becomes "LEVEL 2", then " 2", then "2", and "Roof" becomes
