@@ -77,7 +77,7 @@ Partial Public Class ViewAndSheetCreatorWEditor
             Try
 
                 'Get the Sheets Per Project
-                While (ThisSheet.Range("S" & (Count + RowToStartOn)).Value() <> "")
+                While (Convert.ToString(ThisSheet.Range("S" & (Count + RowToStartOn)).Value()) <> "")
                     ' Each loop stops at the first row whose key column (S, V, C or K) is empty,
                     ' so any rows below a blank one are ignored. The row is added to the list and
                     ' to the grid together, which keeps their indexes aligned.
@@ -94,7 +94,7 @@ Partial Public Class ViewAndSheetCreatorWEditor
                 Count = 0
                 ' Count was reset above, so this table is also read from row 3 down. The project
                 ' and level tables can therefore have different lengths.
-                While (ThisSheet.Range("V" & (Count + RowToStartOn)).Value() <> "")
+                While (Convert.ToString(ThisSheet.Range("V" & (Count + RowToStartOn)).Value()) <> "")
                     Dim SheetToLevelType As SheetInfoToCreate
                     SheetToLevelType.Number = ThisSheet.Range("V" & (Count + RowToStartOn)).Value
                     SheetToLevelType.Name = ThisSheet.Range("W" & (Count + RowToStartOn)).Value
@@ -191,6 +191,18 @@ Partial Public Class ViewAndSheetCreatorWEditor
 
         Catch ex As Exception
             MsgBox("Unable to load templates using Microsoft Excel.  You will be unable to load or save templates until this is resolved.  Verify that Microsoft Excel is installed or contact support if you continue to receive this error." & vbCrLf & vbCrLf & "Error: " & ex.Message, MsgBoxStyle.OkOnly, "Microsoft Excel Missing")
+            Try
+                If mExcelWorkbook IsNot Nothing Then
+                    Me.mExcelApplication.ScreenUpdating = True
+                    mExcelWorkbook.Close()
+                    mExcelWorkbook = Nothing
+                End If
+                If mExcelApplication IsNot Nothing AndAlso mExcelApplication.Workbooks.Count = 0 Then
+                    mExcelApplication.Quit()
+                    mExcelApplication = Nothing
+                End If
+            Catch
+            End Try
         End Try
     End Sub
 
@@ -227,20 +239,28 @@ Partial Public Class ViewAndSheetCreatorWEditor
             ' workbook through its path moniker and gets the Application from the workbook's
             ' Parent.
             Dim f As New System.IO.FileInfo(strXlsFile)
-            Dim IsLocked As Boolean = IsFileLocked(f)
+            Dim IsLocked As Boolean = False
+            Dim NewExcel As Excel.Application = Nothing
 
             Try
+                IsLocked = IsFileLocked(f)
                 If IsLocked = True Then
                     Me.mExcelWorkbook = CType(Marshal.BindToMoniker(strXlsFile), Excel.Workbook)
                     Me.mExcelApplication = CType(Me.mExcelWorkbook.Parent, Excel.Application)
                 Else
-                    Me.mExcelApplication = CType(Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("00024500-0000-0000-C000-000000000046"))), Excel.Application)
+                    NewExcel = CType(Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("00024500-0000-0000-C000-000000000046"))), Excel.Application)
+                    Me.mExcelApplication = NewExcel
                     Me.mExcelWorkbook = Me.mExcelApplication.Workbooks.Open(strXlsFile)
                 End If
 
             Catch ex As Exception
                 ' If attaching or opening fails, it tries once more with a new Excel instance. An
                 ' error on this second attempt is not caught here and reaches the caller.
+                If NewExcel IsNot Nothing Then
+                    NewExcel.Quit()
+                    Marshal.ReleaseComObject(NewExcel)
+                    Me.mExcelApplication = Nothing
+                End If
                 Me.mExcelApplication = CType(Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("00024500-0000-0000-C000-000000000046"))), Excel.Application)
                 Me.mExcelWorkbook = Me.mExcelApplication.Workbooks.Open(strXlsFile)
             End Try
