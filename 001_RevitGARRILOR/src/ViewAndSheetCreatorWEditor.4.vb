@@ -145,7 +145,7 @@ Partial Public Class ViewAndSheetCreatorWEditor
                             MyLevelGridName = "X"
                         End If
                         Dim SheetNumberScheme As String = CStr(Me.SheetsPerLevelDataGrid.Rows(SheetIndex).Cells(0).Value)
-                        Dim SheetNumber As String = SheetNumberScheme.Replace("#", MyLevelGridName)
+                        Dim SheetNumber As String = If(SheetNumberScheme Is Nothing, SheetNumberScheme, SheetNumberScheme.Replace("#", MyLevelGridName))
                         ' The level name is upper-cased. For example, "Level 2" with "Floor Plan"
                         ' gives "LEVEL 2 - FLOOR PLAN".
                         Dim SheetName As String = UCase(MyLevel.Name) & " - " & Me.SheetsPerLevelDataGrid.Rows(SheetIndex).Cells(1).Value
@@ -161,6 +161,7 @@ Partial Public Class ViewAndSheetCreatorWEditor
             Me.SheetsToCreateDataGrid.Sort(Me.SheetsToCreateDataGrid.Columns(0), System.ComponentModel.ListSortDirection.Ascending)
             Me.SheetsToCreateDataGrid.Refresh()
         Catch ex As Exception
+            System.Windows.Forms.MessageBox.Show(ex.Message)
         End Try
 
     End Sub
