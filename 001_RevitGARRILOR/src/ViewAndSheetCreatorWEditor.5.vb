@@ -188,6 +188,8 @@ Partial Public Class ViewAndSheetCreatorWEditor
                     If (LevelToUse Is Nothing) And NewViewsToCreate(i).ViewType <> "Drafting" Then
                         MsgBox("You have some views that are scheduled to be created on a level called '" & LevelName & "'.  This level name cannot be found in your current project.  Check that your View List levels match existing level names and run the tool again.")
                         t.RollBack()
+                        ViewSheetProgressBar.Visible = False
+                        ViewSheetProgressLabel.Visible = False
                         Exit Sub
                     End If
 
@@ -222,8 +224,10 @@ Partial Public Class ViewAndSheetCreatorWEditor
                             Exit For
                         End If
                     Next
+                    Dim MyView As View = Nothing
+                    Dim AlteredDependency As Boolean = False
+                    Dim DependentParam As Autodesk.Revit.DB.Parameter = Nothing
                     Try
-                        Dim MyView As View
                         ' Both branches delete the new view and record it as failed when its name
                         ' cannot be set, for example when a view of that name already exists, then
                         ' move on to the next row.
@@ -258,8 +262,6 @@ Partial Public Class ViewAndSheetCreatorWEditor
 
 
                         'Check for ViewType Paramater to set accordingly
-                        Dim AlteredDependency As Boolean = False
-                        Dim DependentParam As Autodesk.Revit.DB.Parameter
                         ' Read from the view's type. When it is 1 and writable, it is cleared and
                         ' the view is deleted and made again, so the new view is created while the
                         ' setting is off. The setting is put back to 1 after the parameters below
@@ -276,6 +278,7 @@ Partial Public Class ViewAndSheetCreatorWEditor
                                 Try
                                     MyView.Name = ViewName
                                 Catch ex As Exception
+                                    DependentParam.Set(1)
                                     MyDoc.Delete(MyView.Id)
                                     ViewFailure = True
                                     FailedViewNames = FailedViewNames & vbNewLine & NewViewsToCreate(i).Name
@@ -289,6 +292,7 @@ Partial Public Class ViewAndSheetCreatorWEditor
                                 Try
                                     MyView.Name = ViewName
                                 Catch ex As Exception
+                                    DependentParam.Set(1)
                                     MyDoc.Delete(MyView.Id)
                                     ViewFailure = True
                                     FailedViewNames = FailedViewNames & vbNewLine & NewViewsToCreate(i).Name
@@ -440,6 +444,12 @@ Partial Public Class ViewAndSheetCreatorWEditor
                     Catch ex As Exception
                         ' Any other error in creating, templating or placing marks the row failed;
                         ' the row still counts toward the progress bar.
+                        If AlteredDependency = True Then
+                            DependentParam.Set(1)
+                        End If
+                        If MyView IsNot Nothing AndAlso MyView.IsValidObject Then
+                            MyDoc.Delete(MyView.Id)
+                        End If
                         ViewFailure = True
                         FailedViewNames = FailedViewNames & vbNewLine & NewViewsToCreate(i).Name
                     End Try
