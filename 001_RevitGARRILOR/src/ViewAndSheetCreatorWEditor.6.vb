@@ -136,6 +136,7 @@ Partial Public Class ViewAndSheetCreatorWEditor
     ''' </summary>
     Private Sub SaveToTemplateButton_Click(sender As Object, e As EventArgs) Handles SaveToTemplateButton.Click
         Dim ExcelWS As Microsoft.Office.Interop.Excel.Worksheet = Nothing
+        Dim WorkbookOpened As Boolean = False
         Try
             Dim InfoFile As New FileInfo(SelectedTemplateTextBox.Text)
             Dim path As String = InfoFile.DirectoryName
@@ -154,10 +155,10 @@ Partial Public Class ViewAndSheetCreatorWEditor
                             File.WriteAllBytes(openFileDiag.FileName, My.Resources.View_And_Sheet_Creator_Data)
                         Catch ex As Exception
                             If ex.Message.Contains("cannot access") Then
-                                MsgBox("Excel File is in use: '" & MyFilePath & "'." & vbNewLine & vbNewLine &
+                                MsgBox("Excel File is in use: '" & openFileDiag.FileName & "'." & vbNewLine & vbNewLine &
                                        "Please close the current Excel file before overwriting it.", MsgBoxStyle.OkOnly, "File In Use")
                             Else
-                                MsgBox("Failed to create new Excel File: " & MyFilePath & " from template." & vbNewLine &
+                                MsgBox("Failed to create new Excel File: " & openFileDiag.FileName & " from template." & vbNewLine &
                                        "Error: " & ex.ToString)
                             End If
                         End Try
@@ -173,6 +174,7 @@ Partial Public Class ViewAndSheetCreatorWEditor
             ' grids are written to that file.
             Dim ExcelFilePath As String = SelectedTemplateTextBox.Text
             InitializeExcel(ExcelFilePath, True)
+            WorkbookOpened = True
             For Each ws As Excel.Worksheet In mExcelWorkbook.Worksheets
                 If ws.Name = "Sheet2" Then
                     ExcelWS = ws
@@ -249,6 +251,7 @@ Partial Public Class ViewAndSheetCreatorWEditor
                     i = i + 1
                 Loop
             Catch ex As Exception
+                MsgBox(ex.Message)
             End Try
             Try
                 i = 0
@@ -302,6 +305,17 @@ Partial Public Class ViewAndSheetCreatorWEditor
             MsgBox("Finished Writing to Excel.", MsgBoxStyle.OkOnly, "Finished Write to Excel")
         Catch ex As Exception
             MsgBox(ex.Message)
+            If WorkbookOpened AndAlso mExcelWorkbook IsNot Nothing Then
+                Try
+                    mExcelWorkbook.Close(False)
+                    mExcelWorkbook = Nothing
+                    If mExcelApplication IsNot Nothing AndAlso mExcelApplication.Workbooks.Count = 0 Then
+                        mExcelApplication.Quit()
+                        mExcelApplication = Nothing
+                    End If
+                Catch
+                End Try
+            End If
         End Try
     End Sub
 
