@@ -67,7 +67,7 @@ Partial Public Class ViewAndSheetCreatorWEditor
                 ' compares equal to an empty string. For example, values in K5 to K7 give k = 0, 1
                 ' and 2, and the loop stops at K8. Each Add stores a copy of the structure, so
                 ' reusing NewSheet leaves earlier entries unchanged.
-                Do While mExcelWorksheet.Range("K" & CStr(k + j)).Value <> ""
+                Do While CStr(mExcelWorksheet.Range("K" & CStr(k + j)).Value) <> ""
                     NewSheet.Number = mExcelWorksheet.Range("K" & CStr(k + j)).Value
                     NewSheet.Name = mExcelWorksheet.Range("L" & CStr(k + j)).Value
 
@@ -202,6 +202,7 @@ Partial Public Class ViewAndSheetCreatorWEditor
                 Next
 
             Catch ex As Exception
+                Throw
             End Try
 
 
@@ -210,7 +211,7 @@ Partial Public Class ViewAndSheetCreatorWEditor
                 k = 0
                 ' The sheet list in columns K and L follows the same clear-then-write order, with
                 ' the same exclusion of the grid's last row.
-                Do While mExcelWorksheet.Range("K" & CStr(k + j)).Value <> ""
+                Do While CStr(mExcelWorksheet.Range("K" & CStr(k + j)).Value) <> ""
                     mExcelWorksheet.Range("K" & CStr(k + j)).Value = ""
                     mExcelWorksheet.Range("L" & CStr(k + j)).Value = ""
                     k = k + 1
