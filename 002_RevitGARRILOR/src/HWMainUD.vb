@@ -39,6 +39,7 @@ Public Class UpdateFreeMove
         myParams(1) = message
         myParams(2) = elements
         myResult = CType(obj.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, obj, myParams), Result)
+        message = CStr(myParams(1))
         Return myResult
     End Function
 
