@@ -38,7 +38,10 @@ Public Class UpdateFamilyLoadForm
             Dim famLoadAssembly As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(FamLoadDllPath)
             Dim famLoadObj As Object = famLoadAssembly.CreateInstance(commandName)
 
-            Return famLoadObj.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, famLoadObj, New Object() {revit, message, elements})
+            Dim famLoadArgs As Object() = New Object() {revit, message, elements}
+            Dim famLoadResult As Object = famLoadObj.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, famLoadObj, famLoadArgs)
+            message = CStr(famLoadArgs(1))
+            Return famLoadResult
         End If
 
     End Function
