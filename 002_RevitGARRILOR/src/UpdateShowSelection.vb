@@ -33,6 +33,7 @@ Public Class UpdateShowSelection
         Execute = myObject.GetType.InvokeMember("Execute", _
                 System.Reflection.BindingFlags.InvokeMethod, _
                 Nothing, myObject, arguments)
+        message = CType(arguments(1), String)
 
     End Function
 
