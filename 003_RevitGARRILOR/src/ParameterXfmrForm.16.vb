@@ -98,7 +98,10 @@ Partial Public Class ParameterXfmrForm
             Catch ex As Exception
             End Try
 
-            mExcelWorkbook.Save()
+            Try
+                mExcelWorkbook.Save()
+            Catch ex As Exception
+            End Try
 
             Try
                 mExcelApplication.WindowState = Excel.XlWindowState.xlMinimized
@@ -282,12 +285,18 @@ Partial Public Class ParameterXfmrForm
                                     ' may bind a new parameter and then loop back to write
                                     ' again. Any other result, including success, leaves the
                                     ' loop.
+                                    Dim bindTried As Boolean = False
                                     Do
                                         st = WriteElementParameters(el, "Both", ww, ParameterNamesToWrite(ik), ParValue, t, MyDoc)
 
                                         If st <> "Parameter matching criteria could not be found on one or more elements." Then
                                             Exit Do
                                         End If
+
+                                        If bindTried = True Then
+                                            Exit Do
+                                        End If
+                                        bindTried = True
 
                                         Dim n As String = ParameterNamesToWrite(ik)
                                         Dim NameOK As Boolean = False
@@ -318,7 +327,8 @@ Partial Public Class ParameterXfmrForm
                                             ' carries the definition.
                                             Dim currentSharedParamFileName As String = app.SharedParametersFilename
 
-                                            Dim tempNew As String = Path.GetTempFileName() + ".txt"
+                                            Dim tempBase As String = Path.GetTempFileName()
+                                            Dim tempNew As String = tempBase + ".txt"
                                             Using File.Create(tempNew)
                                             End Using
 
@@ -337,6 +347,7 @@ Partial Public Class ParameterXfmrForm
                                             app.SharedParametersFilename = currentSharedParamFileName
 
                                             System.IO.File.Delete(tempNew)
+                                            System.IO.File.Delete(tempBase)
 
                                             ' On success, st is cleared and the Do loop retries
                                             ' the write. A name already in extraParamsCreated is
