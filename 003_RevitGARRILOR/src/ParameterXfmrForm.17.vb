@@ -16,6 +16,7 @@ Partial Public Class ParameterXfmrForm
   Inherits System.Windows.Forms.Form
 
 #Region "   CLASS LEVEL VARIABLES  "
+  Private mExcelAppWasRunning As Boolean
 
 #End Region 'CLASS VARIABLES
 
@@ -29,10 +30,11 @@ Partial Public Class ParameterXfmrForm
 
     Dim FileSafeForBinding As Boolean
 
-    ' A missing file returns before any Excel object is touched, so the three Excel fields keep
-    ' whatever values they had before.
+    ' A missing file returns before any Excel object is touched; the worksheet field is cleared
+    ' and the other two Excel fields keep whatever values they had before.
     If IO.File.Exists(strXlsFile) = False Then
       MsgBox("Could not locate file: " & strXlsFile, vbOKOnly, "Missing File")
+      Me.mExcelWorksheet = Nothing
       Exit Sub
     End If
 
@@ -41,8 +43,9 @@ Partial Public Class ParameterXfmrForm
     ' IsFileLocked returns True when the file cannot be opened exclusively; such a file is taken
     ' to be open already, so the next branch attaches to it through its file moniker instead of
     ' starting a new Excel.
-    FileSafeForBinding = IsFileLocked(FileIO)
+    mExcelAppWasRunning = False
     Try
+      FileSafeForBinding = IsFileLocked(FileIO)
       DebugID = "RFT1n"
 
       If FileSafeForBinding = True Then
@@ -52,6 +55,7 @@ Partial Public Class ParameterXfmrForm
         ' Parent, so later calls drive that same instance.
         mExcelApplication = DirectCast(mExcelWorkbook.Parent, _
                                        Microsoft.Office.Interop.Excel.Application)
+        mExcelAppWasRunning = True
       Else
         Me.mExcelApplication = _
           New Microsoft.Office.Interop.Excel.Application()
@@ -65,6 +69,7 @@ Partial Public Class ParameterXfmrForm
       ' Any failure while binding or opening falls back to a fresh Excel instance that opens the
       ' file directly, whether or not the file was locked.
       Try
+        Me.mExcelApplication = Nothing
         Me.mExcelApplication = _
           New Microsoft.Office.Interop.Excel.Application()
 
@@ -72,6 +77,13 @@ Partial Public Class ParameterXfmrForm
           mExcelApplication.Workbooks.Open(strXlsFile)
 
       Catch ex2 As Exception
+        If Me.mExcelApplication IsNot Nothing Then
+          Try
+            Me.mExcelApplication.Quit()
+          Catch
+          End Try
+          Me.mExcelApplication = Nothing
+        End If
         MsgBox("Unable to initialize Microsoft Excel on this computer.  Verify that Microsoft Excel is installed or contact support if you continue to receive this error." & _
                vbNewLine & vbNewLine & "Error: " & ex2.Message, vbOKOnly, "Microsoft Excel Missing")
 
@@ -210,9 +222,11 @@ Retry:
     Catch ex As Exception
     End Try
     mExcelWorkbook = Nothing
-    ' With alerts off, Quit closes Excel without stopping on save prompts.
-    mExcelApplication.DisplayAlerts = False
-    mExcelApplication.Quit()
+    If mExcelAppWasRunning = False Then
+      ' With alerts off, Quit closes Excel without stopping on save prompts.
+      mExcelApplication.DisplayAlerts = False
+      mExcelApplication.Quit()
+    End If
     mExcelApplication = Nothing
   End Sub
 
@@ -230,6 +244,14 @@ Retry:
       End Try
       If mExcelWorksheet Is Nothing Then
         'XL initialize failed
+        If mExcelAppWasRunning = False AndAlso mExcelApplication IsNot Nothing Then
+          Try
+            mExcelApplication.DisplayAlerts = False
+            mExcelApplication.Quit()
+          Catch ex As Exception
+          End Try
+          mExcelApplication = Nothing
+        End If
         MsgBox("Process Cancelled.", vbOKOnly, "Excel Initialization Failed")
         Exit Sub
       End If
@@ -430,7 +452,7 @@ Retry:
                     Exit For
                   End If
                 Catch ex As Exception
-                  sc = ""
+                  Continue For
                 End Try
               Next
             End If
