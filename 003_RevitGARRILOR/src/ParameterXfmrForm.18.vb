@@ -226,7 +226,11 @@ Partial Public Class ParameterXfmrForm
             ' The commit runs even after the outer catch has reported an error, so deletions
             ' already made are kept.
             trans.Commit()
-            MsgBox("Completed delete.", , "Delete Elements")
+            If DeleteErrorCount > 0 Then
+                MsgBox("Completed delete. " & DeleteErrorCount & " element(s) could not be deleted.", , "Delete Elements")
+            Else
+                MsgBox("Completed delete.", , "Delete Elements")
+            End If
         End If
     End Sub
 
@@ -274,6 +278,9 @@ Partial Public Class ParameterXfmrForm
 
         '=== Check whether the Revit Saved File is workshared or not. '
         If MyDoc.IsWorkshared = False Then
+            AdditionalToolsCancelButton.Visible = False
+            AdditionalToolsProgressBar.Visible = False
+            AdditionalProgressLabel.Visible = False
             MsgBox("This tool will only work in a workshared model and will now exit.", , "Worksharing Required")
             Exit Sub
         End If
@@ -417,7 +424,7 @@ Partial Public Class ParameterXfmrForm
                                         ' compared in the same view space.
                                         Dim dependentViewBoundary As BoundingBoxXYZ = dependentView.BoundingBox(dependentView)
                                         Dim RevisionBoundary As BoundingBoxXYZ = currentelement.BoundingBox(dependentView)
-                                        If BoundingBoxesOverlap(dependentViewBoundary, RevisionBoundary) Then
+                                        If dependentViewBoundary IsNot Nothing AndAlso RevisionBoundary IsNot Nothing AndAlso BoundingBoxesOverlap(dependentViewBoundary, RevisionBoundary) Then
                                             For Each tempParameter As Parameter In dependentView.Parameters
                                                 If UCase(tempParameter.Definition.Name) = UCase("Sheet Name") Then
                                                     If RevisionInfo.RevisionSheetName Is Nothing Then
@@ -541,6 +548,12 @@ Partial Public Class ParameterXfmrForm
         AdditionalToolsProgressBar.Visible = False
         AdditionalProgressLabel.Visible = False
 
+        If HasCancelled Then
+            MsgBox("User Cancelled.", , "User Cancelled")
+            HasCancelled = False
+            Exit Sub
+        End If
+
         ' No rows means no revisions qualified, so no file is created.
         If ArrayPosVariable = 0 Then
             MsgBox("There are no Sheet Revisions to export.  Only revision clouds that are related to sheets or views on sheets qualify for export.", , "No Revisions To Export")
@@ -568,9 +581,14 @@ Partial Public Class ParameterXfmrForm
             Dim TargetFile As String = mySaveFileDialog.FileName
             Try
                 ' The embedded template is written over the chosen file so the data lands in its
-                ' layout; any write failure is ignored and the export continues.
+                ' layout. A file open in Excel cannot be overwritten; InitializeExcel then attaches
+                ' to that open workbook. Only a file that is not there stops the export.
                 File.WriteAllBytes(TargetFile, My.Resources.RevisionSheetList)
             Catch ex As Exception
+                If Not File.Exists(TargetFile) Then
+                    MsgBox("Unable to write file: " & TargetFile & vbCrLf & ex.Message, , "Export Failed")
+                    Exit Sub
+                End If
             End Try
 
             'Open the Excel workbook and get the first worksheet '
