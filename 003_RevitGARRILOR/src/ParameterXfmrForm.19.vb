@@ -123,7 +123,7 @@ Partial Public Class ParameterXfmrForm
 
             'find selected schedules
             For Each SchedName As String In ListBoxSchedules.SelectedItems
-                Dim SelectedSchedule As View
+                Dim SelectedSchedule As View = Nothing
                 For Each SchedElem As Element In New FilteredElementCollector(MyDoc).WherePasses(New ElementClassFilter(GetType(ViewSchedule))).ToElements
 
                     Dim currentschedule As ViewSchedule = TryCast(SchedElem, ViewSchedule)
