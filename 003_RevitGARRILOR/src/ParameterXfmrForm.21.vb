@@ -51,6 +51,7 @@ Partial Public Class ParameterXfmrForm
         ' A preset needs at least one category; with an empty list the dialog is never shown.
         If CategoriesToUseListBox.Items.Count < 1 Then
             MsgBox("Please add categories to your filter before saving as a template.", 0, "Specify Categories")
+            ManagePresetsForm.Dispose()
             Exit Sub
         End If
 
@@ -83,6 +84,7 @@ Partial Public Class ParameterXfmrForm
         ' ShowDialog blocks until the manager closes. The selector is then rebuilt whatever the
         ' dialog's result, so edits and deletions made there are picked up too.
         ManagePresetsForm.ShowDialog()
+        ManagePresetsForm.Dispose()
         RefreshPresetsCombobox()
     End Sub
 
@@ -92,6 +94,7 @@ Partial Public Class ParameterXfmrForm
         ' colour.
         ManagePresetsForm.TemplateNameTextBox.BackColor = Nothing
         ManagePresetsForm.ShowDialog() 'Shows this form modally
+        ManagePresetsForm.Dispose()
         RefreshPresetsCombobox() 'Update the presets selector
     End Sub
 
