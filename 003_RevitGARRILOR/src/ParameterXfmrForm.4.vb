@@ -1,3 +1,4 @@
+Imports System.Linq
 Imports System.Windows.Forms
 Imports Autodesk.Revit
 Imports Autodesk.Revit.ApplicationServices
@@ -1275,9 +1276,10 @@ Partial Public Class ParameterXfmrForm
 
 
                         If Me.CategoriesToUseListBox.Items.Contains("Wall Openings") Then
-                            ' In linked documents this block uses only the first of the two
-                            ' wall-opening category ids that the host block ORs together.
-                            Dim LinkedWallOpFilter3 As LogicalAndFilter = New LogicalAndFilter(New ElementCategoryFilter(CType(-2000999, BuiltInCategory)), linkedElHasCatFilter2)
+                            ' In linked documents this block uses the same two wall-opening
+                            ' category ids that the host block ORs together.
+                            Dim LinkedWallOpeningFilter3 As LogicalOrFilter = New LogicalOrFilter(New ElementCategoryFilter(CType(-2000999, BuiltInCategory)), New ElementCategoryFilter(CType(-2000997, BuiltInCategory)))
+                            Dim LinkedWallOpFilter3 As LogicalAndFilter = New LogicalAndFilter(LinkedWallOpeningFilter3, linkedElHasCatFilter2)
 
                             Dim LinkedWallOpOrFilter3 As LogicalOrFilter
                             If BigLinkedFilter Is Nothing Then
@@ -1365,7 +1367,7 @@ Partial Public Class ParameterXfmrForm
             ' Stored linked elements that did not survive this refresh's filtering are erased, so
             ' LinkedElementsToModify never holds more than the current result. This only runs when
             ' linked files are included.
-            For Each Anitem As Element In LinkedElementsToModify
+            For Each Anitem As Element In LinkedElementsToModify.Cast(Of Element)().ToList()
                 If ElementsToModify.Contains(Anitem) Then
                 Else
                     LinkedElementsToModify.Erase(Anitem)
