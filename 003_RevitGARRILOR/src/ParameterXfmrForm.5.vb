@@ -58,7 +58,6 @@ Partial Public Class ParameterXfmrForm
         MyDoc = MyApp.ActiveUIDocument.Document
 
         Dim t As Transaction = New Transaction(MyDoc, "Parameter Xfmr")
-        t.Start()
         Dim EndOfTypesIndexCounter As Integer = 0
         ' Failure and result lines go into this fixed array of 10001 slots, indexed by
         ' CheckStringCounter.
@@ -74,6 +73,7 @@ Partial Public Class ParameterXfmrForm
             incr = CInt(textbox_startat.Text) - 1
             newvalueStartingAt = incr
         End If
+        t.Start()
 
         ' DoneTypesList holds pairs: a "Family,Type" key at an even index and the number given to
         ' that type at the next index.
@@ -83,7 +83,7 @@ Partial Public Class ParameterXfmrForm
             ' else PathName) differs from the host path, so only elements owned by the open model
             ' are edited.
             If IncludeLinkedFilesCheckBox.Checked Then
-                Dim ElementFilePath As String
+                Dim ElementFilePath As String = Nothing
                 If Not currentElement.Document.GetWorksharingCentralModelPath Is Nothing Then
                     ElementFilePath = ModelPathUtils.ConvertModelPathToUserVisiblePath(currentElement.Document.GetWorksharingCentralModelPath())
                 End If
@@ -141,7 +141,7 @@ Partial Public Class ParameterXfmrForm
                         PrefixValue = CStr(incrcounter)
                         If CheckBox_ForceZeros.Checked Then
                             If Not Val(TextBox_digits.Text) <= 0 Then
-                                For d As Integer = 1 To CInt(TextBox_digits.Text)
+                                For d As Integer = 1 To CInt(Val(TextBox_digits.Text))
                                     If incrcounter < (10 ^ (d - 1)) Then
                                         PrefixValue = "0" + PrefixValue
                                     End If
@@ -196,7 +196,7 @@ EndOfLoop:
                         ItemString = CStr(incr)
                         If CheckBox_ForceZeros.Checked Then
                             If Not Val(TextBox_digits.Text) <= 0 Then
-                                For d As Integer = 1 To CInt(TextBox_digits.Text)
+                                For d As Integer = 1 To CInt(Val(TextBox_digits.Text))
                                     If incr < (10 ^ (d - 1)) Then
                                         ItemString = "0" + ItemString
                                     End If
