@@ -261,7 +261,7 @@ Partial Public Class ParameterXfmrForm
             ' sides are rounded to 9 decimals so a value equal to the current coordinate leaves
             ' the curve untouched. Example: end point (10, 5, 0) and a value converting to 12 feet
             ' gives a new end at (12, 5, 0).
-            If Not Math.Round(originLC.X, 9) = Math.Round(CType(ParamValueToSet, Double), 9) Then
+            If lc1 IsNot Nothing AndAlso Not Math.Round(originLC.X, 9) = Math.Round(CType(ParamValueToSet, Double), 9) Then
                 'need set end point x
 
                 Dim NewEndPoint As New XYZ(CType(ParamValueToSet, Double), originLC.Y, originLC.Z)
@@ -289,7 +289,7 @@ Partial Public Class ParameterXfmrForm
 
             ' Same rules as the X case, applied to the Y coordinate; X and Z of end point 1 keep
             ' their current values.
-            If Not Math.Round(originLC.Y, 9) = Math.Round(CType(ParamValueToSet, Double), 9) Then
+            If lc1 IsNot Nothing AndAlso Not Math.Round(originLC.Y, 9) = Math.Round(CType(ParamValueToSet, Double), 9) Then
                 'need set end point y
 
                 Dim NewEndPoint As New XYZ(originLC.X, CType(ParamValueToSet, Double), originLC.Z)
@@ -316,7 +316,7 @@ Partial Public Class ParameterXfmrForm
 
             ' Same rules as the X case, applied to the Z coordinate; X and Y of end point 1 keep
             ' their current values.
-            If Not Math.Round(originLC.Z, 9) = Math.Round(CType(ParamValueToSet, Double), 9) Then
+            If lc1 IsNot Nothing AndAlso Not Math.Round(originLC.Z, 9) = Math.Round(CType(ParamValueToSet, Double), 9) Then
                 'need set end point z
 
                 Dim NewEndPoint As New XYZ(originLC.X, originLC.Y, CType(ParamValueToSet, Double))
@@ -700,6 +700,7 @@ SkipRotation:
             'This is the generic parameter setting code root
 
             Dim matchingParamFound As Boolean = False
+            Dim enteredParamValue As String = ParamValueToSet
 
             'set type parameters first
             If TypeInstanceOrBoth = "Type" Or TypeInstanceOrBoth = "Both" Then
@@ -759,7 +760,7 @@ SkipRotation:
                                     ' Example: current text 'Level 1 North', find 'North',
                                     ' replacement 'South' yields 'Level 1 South', which then flows
                                     ' into the storage-type write below as if it had been typed.
-                                    ParamValueToSet = stringToFindValue.Replace(findText, TextBox_replace.Text)
+                                    ParamValueToSet = Microsoft.VisualBasic.Strings.Replace(stringToFindValue, findText, TextBox_replace.Text, 1, -1, CompareMethod.Text)
 
                                 End If
                             End If
@@ -1061,7 +1062,7 @@ LevelReassign:
                     isViewSheet = True
                 End If
 
-                Dim findText As String = ParamValueToSet
+                Dim findText As String = enteredParamValue
 
                 ' Iterates the element's own parameters from currentElement.Parameters, separate
                 ' from the type parameters handled above.
@@ -1101,7 +1102,7 @@ LevelReassign:
 
                                 ' The replaced text becomes the value for this parameter and for
                                 ' every later step that reads ParamValueToSet.
-                                ParamValueToSet = stringToFindValue.Replace(findText, TextBox_replace.Text)
+                                ParamValueToSet = Microsoft.VisualBasic.Strings.Replace(stringToFindValue, findText, TextBox_replace.Text, 1, -1, CompareMethod.Text)
 
                             End If
 
