@@ -234,7 +234,7 @@ Partial Public Class ParameterXfmrForm
                             For Each LinkedDocument As Document In LinkedDocuments
                                 ' Link instances are collected from the host document. The first
                                 ' one whose name starts with the linked document's title supplies
-                                ' the transform that maps host coordinates into that link.
+                                ' the transform whose inverse maps host coordinates into that link.
                                 Dim collector As New FilteredElementCollector(MyDoc)
                                 Dim ObjFamilyInstanceCollection As IList(Of Element) = collector.OfCategory(BuiltInCategory.OST_RvtLinks).OfClass(GetType(RevitLinkInstance)).ToElements()
                                 Dim TotalTransform As Transform
@@ -268,7 +268,7 @@ Partial Public Class ParameterXfmrForm
                                 ' When no link instance name matched, the host-coordinate point is
                                 ' used unchanged in the linked document.
                                 If Not (TotalTransform Is Nothing) And Not (ptLoc Is Nothing) Then
-                                    ptLoc = TotalTransform.OfPoint(ptLoc)
+                                    ptLoc = TotalTransform.Inverse.OfPoint(ptLoc)
                                 End If
                                 If ptLoc IsNot Nothing Then
                                     ' GetRoomAtPoint finds the room in the linked document that
