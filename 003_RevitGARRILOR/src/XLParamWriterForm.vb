@@ -42,7 +42,7 @@ Public Class XLParamWriterForm
     ''' <summary>
     ''' Rows read from row 7 downward, each ReDim Preserve setting the upper bound to the current
     ''' row index, so after a read the length equals the number of rows found. When a read finds no
-    ''' data row the array keeps what it held before, which is Nothing on a first read.
+    ''' data row the array is Nothing.
     ''' </summary>
     Dim AllParametersFromExcel() As XLParameterInfo
     ''' <summary>
@@ -151,9 +151,15 @@ Public Class XLParamWriterForm
             t.Start()
             ' The workbook window is opened visible and read into the fields. It is then saved,
             ' which writes any unsaved edits in the open workbook to disk before Revit is changed.
-            Me.InitializeExcel(MyFilePath, True)
-            ReadXLToArray()
-            mExcelWorkbook.Save()
+            Try
+                Me.InitializeExcel(MyFilePath, True)
+                ReadXLToArray()
+                mExcelWorkbook.Save()
+            Catch ex As Exception
+                t.RollBack()
+                MsgBox("Cannot load Excel File: " & MyFilePath & vbCrLf & "Error: " & ex.ToString)
+                Exit Sub
+            End Try
 
             'Need to check if parameter exists and create it before writing to it.  Need to do this
             'before running the write routine because when using Length_Sec the value will change if a new
@@ -198,7 +204,7 @@ Public Class XLParamWriterForm
                         strPreviousFamily = strPreviousType
                     End Try
 
-                    ' Loops over the stored rows. If no rows were ever read,
+                    ' Loops over the stored rows. If the last read found no rows,
                     ' AllParametersFromExcel is Nothing, Length throws, and control goes to the
                     ' outer catch, which reports the element being processed.
                     For counter = 0 To AllParametersFromExcel.Length - 1
@@ -241,6 +247,7 @@ Public Class XLParamWriterForm
                                     ' "Door A\t3\t" splits into "Door A", "3" and an empty
                                     ' trailing field, and c1 = 1 gives "3".
                                     Dim strValueToWrite As String = GetSpecificValueFromString(AllParametersFromExcel(counter).ValuesToWrite, c1)
+                                    strValue = ""
 
                                     'Customization should go here***************************************************************************************************
                                     If ParameterNamesToWrite(c1).ToLower = "element.type" Or ParameterNamesToWrite(c1).ToLower = "type" Then
@@ -631,7 +638,8 @@ Public Class XLParamWriterForm
                                             ' ".txt" gives a second name, which File.Create makes
                                             ' as an empty file. Leaving the Using block closes the
                                             ' handle, so Revit can open the file.
-                                            Dim path As String = System.IO.Path.GetTempFileName() & ".txt"
+                                            Dim tempName As String = System.IO.Path.GetTempFileName()
+                                            Dim path As String = tempName & ".txt"
                                             Using System.IO.File.Create(path)
                                             End Using
                                             revitApp.SharedParametersFilename = path
@@ -646,6 +654,7 @@ Public Class XLParamWriterForm
                                             Dim Result As Boolean = BindSharedParam(MyDoc, myCategory, CreateParamName, "GARRILOR Params Group", pType, True, True)
                                             revitApp.SharedParametersFilename = originalFile
                                             System.IO.File.Delete(path)
+                                            System.IO.File.Delete(tempName)
 
                                             ' On success strValue is cleared, so this element is
                                             ' not listed as a problem, and the name is stored once
@@ -654,6 +663,7 @@ Public Class XLParamWriterForm
                                             ' the category reach this step. The loop then
                                             ' continues with the next column.
                                             If Result = True Then   'A new param name was created, so write the values to it (since there are many elements called with the same param name, make shure that the name is not already in the list.
+                                                CallingForm.WriteElementParameters(thisElement, "Both", ParameterNamesExist, CreateParamName, strValueToWrite, t, MyDoc)
                                                 strValue = ""   'Now that the shared param name has been added update the value.
                                                 If Not NewParamNames Is Nothing Then
                                                     If Array.IndexOf(NewParamNames, CreateParamName) > -1 Then 'Value is in the array, so don't add it again
@@ -969,6 +979,7 @@ skip3:
                 End If
             Next
 
+            AllParametersFromExcel = Nothing
             ' Reading stops at the first row whose column A is empty. A row with a blank first key
             ' therefore ends the data, even when rows below it are filled.
             Do Until ConvertToString(mExcelWorksheet.Range("A" & CType(ArrayCounter + StartDataAtRow, String)).Value) = "" 'Read until the last entry is encountered.
@@ -1017,6 +1028,7 @@ skip3:
         mExcelWorkbook.Windows.Item(1).Visible = VisibleMode
 
         Dim xlsWorksheet As Microsoft.Office.Interop.Excel.Worksheet
+        mExcelWorksheet = Nothing
         ' A sheet named "Sheet1" is preferred. The first sheet is used only when mExcelWorksheet
         ' is still Nothing afterwards.
         For Each xlsWorksheet In mExcelWorkbook.Worksheets
@@ -1126,7 +1138,7 @@ skip3:
         Dim MyElement As Autodesk.Revit.DB.Element
         For Each MyElement In eleList
             Dim vs As ViewSchedule = TryCast(MyElement, ViewSchedule)
-            If ListBoxSchedules.SelectedItem.ToString = vs.Name Then
+            If ListBoxSchedules.SelectedItem IsNot Nothing AndAlso ListBoxSchedules.SelectedItem.ToString = vs.Name Then
                 MyViewSchedule = vs
                 Exit For
             End If
@@ -1223,6 +1235,8 @@ skip3:
             ' the next name is computed after each write.
             ColumnLetterString = ColumnLetter(ColumnNumber + 3) 'ColumnNumber ranges from 0 to n-1 (but 0 is column 3)
         Next
+        ' Header cells to the right of the last name are cleared, so the header row ends at the new names.
+        mExcelWorksheet.Range(mExcelWorksheet.Cells(5, ColumnNumber + 3), mExcelWorksheet.Cells(5, mExcelWorksheet.Columns.Count)).ClearContents()
         mExcelWorkbook.Save()
         Try
             Dim SI As New System.Diagnostics.ProcessStartInfo
@@ -1946,8 +1960,8 @@ skip3:
                                     End If
                                 Next
                                 ' Advanced only after every column succeeded. An element that
-                                ' throws part-way leaves its row index unused, so the next element
-                                ' overwrites that partly written row.
+                                ' throws part-way leaves its row index unused; the catch clears
+                                ' that partly written row, and the next element writes there.
                                 ArrCount += 1
                             Catch ex As Exception
                                 Try
@@ -1958,6 +1972,7 @@ skip3:
                                     strValue = "ElementID: " & MyElement.Id.IntegerValue.ToString & " Family: " & strFamily & " Type: " & strPreviousType
                                     strElementsWithExcessiveParamValueLength(j) = strValue
                                     j += 1
+                                    mExcelWorksheet.Range("A" & CType(ArrCount + StartDataAtRow, String) & ":" & ColumnLetter(ParameterNamesToWrite.Length + 2) & CType(ArrCount + StartDataAtRow, String)).ClearContents()
                                 Catch
 
                                 End Try

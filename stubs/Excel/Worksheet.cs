@@ -16,6 +16,7 @@ namespace Microsoft.Office.Interop.Excel
         public string Name { get => ws.Name; set { ws.Name = value; wb.changed = true; } }
         public int Index => ws.Position;
         public Range Cells => new Range(this, 1, 1, XLHelper.MaxRowNumber, XLHelper.MaxColumnNumber);
+        public Range Columns => new Range(this, 1, 1, XLHelper.MaxRowNumber, XLHelper.MaxColumnNumber, 2);
         // Excel gives $A$1 for a sheet with nothing in it.
         public Range UsedRange => new Range(this, (ws.RangeUsed() ?? ws.Range("A1")).RangeAddress);
 
