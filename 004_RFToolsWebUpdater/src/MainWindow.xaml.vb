@@ -37,6 +37,9 @@ Partial Public Class MainWindow
     'Flag to perform a Force Update
     Dim PerformForceUpdate As Boolean
 
+    'Flag to start a Force Update once the current run has completed
+    Dim ForceUpdatePending As Boolean
+
     'Current Versions
     Dim CurrentVersion_2013ParameterXfmr As String
     Dim CurrentVersion_2013AddIns As String
@@ -239,7 +242,9 @@ Partial Public Class MainWindow
             UpdatesWorking = MyFileDownload.DownloadFile("http://www.toolmaker.example/projects/files/WebUpdates2014.ini", NewVersionsINIPath)
 
         Catch ex As Exception
-            MsgBox("Error retrieving updates: " & ex.Message, vbOKOnly, "Unable To Connect To Web Updates")
+            If QuietInstall = False Then
+                MsgBox("Error retrieving updates: " & ex.Message, vbOKOnly, "Unable To Connect To Web Updates")
+            End If
 
         End Try
 
@@ -271,31 +276,31 @@ UseAlternate:
         ReDim Preserve UpdateList(0)
         iUpdatesCount = 0
 
-        If WebVersion_2013ParameterXfmr > CurrentVersion_2013ParameterXfmr Or PerformForceUpdate = True Or UseAltUpdateMethod = True Then
+        If IsNewerVersion(WebVersion_2013ParameterXfmr, CurrentVersion_2013ParameterXfmr) Or PerformForceUpdate = True Or UseAltUpdateMethod = True Then
             ReDim Preserve UpdateList(iUpdatesCount)
             UpdateList(iUpdatesCount) = "2014ParameterXfmr.dll"
             iUpdatesCount += 1
         End If
 
-        If WebVersion_2013AddIns > CurrentVersion_2013AddIns Or PerformForceUpdate = True Or UseAltUpdateMethod = True Then
+        If IsNewerVersion(WebVersion_2013AddIns, CurrentVersion_2013AddIns) Or PerformForceUpdate = True Or UseAltUpdateMethod = True Then
             ReDim Preserve UpdateList(iUpdatesCount)
             UpdateList(iUpdatesCount) = "2014AddIns.dll"
             iUpdatesCount += 1
         End If
 
-        If WebVersion_2013Bridge > CurrentVersion_2013Bridge Or PerformForceUpdate = True Or UseAltUpdateMethod = True Then
+        If IsNewerVersion(WebVersion_2013Bridge, CurrentVersion_2013Bridge) Or PerformForceUpdate = True Or UseAltUpdateMethod = True Then
             ReDim Preserve UpdateList(iUpdatesCount)
             UpdateList(iUpdatesCount) = "2014Bridge.dll"
             iUpdatesCount += 1
         End If
 
-        If WebVersion_2013FormGraph > CurrentVersion_2013FormGraph Or PerformForceUpdate = True Or UseAltUpdateMethod = True Then
+        If IsNewerVersion(WebVersion_2013FormGraph, CurrentVersion_2013FormGraph) Or PerformForceUpdate = True Or UseAltUpdateMethod = True Then
             ReDim Preserve UpdateList(iUpdatesCount)
             UpdateList(iUpdatesCount) = "2014FormGraph.dll"
             iUpdatesCount += 1
         End If
 
-        If WebVersion_2013Ribbon > CurrentVersion_2013Ribbon Or PerformForceUpdate = True Then
+        If IsNewerVersion(WebVersion_2013Ribbon, CurrentVersion_2013Ribbon) Or PerformForceUpdate = True Then
             ReDim Preserve UpdateList(iUpdatesCount)
             UpdateList(iUpdatesCount) = "2014Ribbon.dll"
             iUpdatesCount += 1
@@ -349,20 +354,16 @@ UseAlternate:
                         UseAltUpdateMethod = True
                         GoTo UseAlternate
                     Else
-                        Dim TestOpenParamXfmr As Short
                         'Try opening with exclusive lock
                         Try
-                            TestOpenParamXfmr = FreeFile()
-                            FileOpen(TestOpenParamXfmr, UpdatesFolderPath & "2014ParameterXfmr.dll",
-                            OpenMode.Binary, OpenAccess.ReadWrite, OpenShare.LockReadWrite)
-                            FileClose(TestOpenParamXfmr)
+                            File.Open(MyInstallInfo & "2014ParameterXfmr.dll", FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
                         Catch ex As Exception
                             'Figure out which error we received.
                             'It could come back as permission denied or in use
                             'share.LockRead will not throw an error unless the file is already
                             'locked or permission denied.
                             'But the other fileExists() tests should take care of in-use files
-                            If ex.Message.ToLower.Contains("is denied.") Then
+                            If IsAccessDenied(ex) Then
                                 'This file is write-protected.
                                 'Check if the ParameterXfmr also had this error.
                                 'If so, then we should attempt an alternative update method
@@ -377,20 +378,16 @@ UseAlternate:
                         End Try
 
                         'Now try the Addins file
-                        Dim TestOpenAddIns As Short
                         'Try opening with exclusive lock
                         Try
-                            TestOpenAddIns = FreeFile()
-                            FileOpen(TestOpenAddIns, UpdatesFolderPath & "2014AddIns.dll",
-                            OpenMode.Binary, OpenAccess.ReadWrite, OpenShare.LockReadWrite)
-                            FileClose(TestOpenAddIns)
+                            File.Open(MyInstallInfo & "2014AddIns.dll", FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
                         Catch ex As Exception
                             'Figure out which error we received.
                             'It could come back as permission denied or in use
                             'share.LockRead will not throw an error unless the file is already
                             'locked or permission denied.
                             'But the other fileExists() tests should take care of in-use files
-                            If ex.Message.ToLower.Contains("is denied.") Then
+                            If IsAccessDenied(ex) Then
                                 'This file is write-protected.
                                 'Check if the Addins also had this error
                                 'If so, then we should attempt an alternative update method
@@ -405,20 +402,16 @@ UseAlternate:
                         End Try
 
                         'Now try the Bridge file
-                        Dim TestOpenbridge As Short
                         'Try opening with exclusive lock
                         Try
-                            TestOpenbridge = FreeFile()
-                            FileOpen(TestOpenbridge, UpdatesFolderPath & "2014Bridge.dll",
-                            OpenMode.Binary, OpenAccess.ReadWrite, OpenShare.LockReadWrite)
-                            FileClose(TestOpenbridge)
+                            File.Open(MyInstallInfo & "2014Bridge.dll", FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
                         Catch ex As Exception
                             'Figure out which error we received.
                             'It could come back as permission denied or in use
                             'share.LockRead will not throw an error unless the file is already
                             'locked or permission denied.
                             'But the other fileExists() tests should take care of in-use files
-                            If ex.Message.ToLower.Contains("is denied.") Then
+                            If IsAccessDenied(ex) Then
                                 'This file is write-protected.
                                 'Check if the Bridge also had this error
                                 'If so, then we should attempt an alternative update method
@@ -433,19 +426,15 @@ UseAlternate:
                         End Try
 
                         'Now try the FormGraph file
-                        Dim TestOpenFormGraph As Short
                         Try
-                            TestOpenFormGraph = FreeFile()
-                            FileOpen(TestOpenFormGraph, UpdatesFolderPath & "2014FormGraph.dll",
-                            OpenMode.Binary, OpenAccess.ReadWrite, OpenShare.LockReadWrite)
-                            FileClose(TestOpenFormGraph)
+                            File.Open(MyInstallInfo & "2014FormGraph.dll", FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
                         Catch ex As Exception
                             'Figure out which error we received.
                             'It could come back as permission denied or in use
                             'share.LockRead will not throw an error unless the file is already
                             'locked or permission denied.
                             'But the other fileExists() tests should take care of in-use files
-                            If ex.Message.ToLower.Contains("is denied.") Then
+                            If IsAccessDenied(ex) Then
                                 'This file is write-protected.
                                 'Check if the FormGraph also had this error
                                 'If so, then we should attempt an alternative update method
@@ -500,7 +489,7 @@ UseAlternate:
                     End If
 
                 Catch ex As Exception
-
+                    Throw
                 End Try
 
                 iFileNum = 1
@@ -551,7 +540,7 @@ Retrylopp:
                             'share.LockRead will not throw an error unless the file is already
                             'locked or permission denied.
                             'But the other fileExists() tests should take care of in-use files
-                            If ex.Message.ToLower.Contains("is denied.") Then
+                            If IsAccessDenied(ex) Then
                                 'This file is write-protected.
                                 'However we should not switch to alternate method if
                                 'this is the Ribbon file and the user is using alt method
@@ -561,7 +550,7 @@ Retrylopp:
                                     UseAltUpdateMethod = True
                                     GoTo UseAlternate
                                 End If
-                            Else
+                            ElseIf File.Exists(UpdatePath) Then
                                 'If we don't write to the file, assume it is locked for this attempt
                                 'So no go to alternate method, instead tell user to close Revit and wait
                                 'Revit should be closed by the call that initiated the update
@@ -665,6 +654,7 @@ Retrylopp:
                 If QuietInstall = False Then
                     MsgBox("Error: " & ex.Message)
                 End If
+                UserFailedUpdate = True
 
             End Try
 
@@ -722,7 +712,26 @@ Retrylopp:
 
     Private Sub BackgroundWorker_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker.RunWorkerCompleted
 
+        If ForceUpdatePending = True Then
+            ForceUpdatePending = False
+            BackgroundWorker.RunWorkerAsync()
+        End If
+
     End Sub
+
+    Private Function IsNewerVersion(ByVal webVer As String, ByVal curVer As String) As Boolean
+        Dim w As Version = Nothing
+        Dim c As Version = Nothing
+        If Version.TryParse(webVer, w) AndAlso Version.TryParse(curVer, c) Then
+            Return w > c
+        End If
+        Return webVer > curVer
+    End Function
+
+    Private Function IsAccessDenied(ByVal ex As Exception) As Boolean
+        Return TypeOf ex Is UnauthorizedAccessException OrElse TypeOf ex.InnerException Is UnauthorizedAccessException _
+            OrElse ex.Message.ToLower.Contains("is denied.")
+    End Function
 
     Private Sub CancelButton_Click_1(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles CancelButton.Click
 
@@ -745,7 +754,11 @@ Retrylopp:
     Private Sub ForceUpdateButton_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles ForceUpdateButton.Click
         'Start a new force update
         PerformForceUpdate = True
-        BackgroundWorker.RunWorkerAsync()
+        If BackgroundWorker.IsBusy Then
+            ForceUpdatePending = True
+        Else
+            BackgroundWorker.RunWorkerAsync()
+        End If
     End Sub
 
     Private Sub ProxyLabel_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles ProxyLabel.MouseDown
