@@ -25,6 +25,8 @@ namespace Revit.GARRILOR
         static extern IntPtr GetForegroundWindow();
         [DllImport("user32.dll")]
         static extern int GetWindowText(IntPtr hWnd, StringBuilder text, int count);
+        [DllImport("gdi32.dll")]
+        static extern bool DeleteObject(IntPtr hObject);
         private string LatestDocumentUsed;
 
         private string GetActiveWindowTitle()
@@ -871,10 +873,18 @@ namespace Revit.GARRILOR
 
         private BitmapSource LoadBitmap(System.Drawing.Bitmap source)
         {
-            return Imaging.CreateBitmapSourceFromHBitmap(source.GetHbitmap(),
-                                                         IntPtr.Zero,
-                                                         Int32Rect.Empty,
-                                                         BitmapSizeOptions.FromEmptyOptions());
+            IntPtr hBitmap = source.GetHbitmap();
+            try
+            {
+                return Imaging.CreateBitmapSourceFromHBitmap(hBitmap,
+                                                             IntPtr.Zero,
+                                                             Int32Rect.Empty,
+                                                             BitmapSizeOptions.FromEmptyOptions());
+            }
+            finally
+            {
+                DeleteObject(hBitmap);
+            }
         }
         public void CheckRibbonUpdates()
         {
@@ -918,6 +928,8 @@ namespace Revit.GARRILOR
                 string textLine2;
                 string BaseDir;
                 BaseDir = "";
+                try
+                {
                 while ((textLine2 = readerJ.ReadLine()) != null)
                 {
 
@@ -934,7 +946,11 @@ namespace Revit.GARRILOR
 
 
                 }
-                readerJ.Close();
+                }
+                finally
+                {
+                    readerJ.Close();
+                }
                 if (File.Exists(PowerSuitePathLocalPopup) && File.Exists(PowerSuitePathNetworkPopup))
                 {
                     UpdatetDateCurrent = File.GetLastWriteTime(PowerSuitePathLocalPopup);
