@@ -397,11 +397,11 @@ Partial Public Class ParameterXfmrForm
 
                         End If
 
-                        ' The element's point is passed through the matched link's total transform
-                        ' before the linked document is queried. Without a matched transform, the
-                        ' point is used unchanged.
+                        ' The element's point is passed through the inverse of the matched link's total
+                        ' transform before the linked document is queried. Without a matched transform,
+                        ' the point is used unchanged.
                         If Not linkinstancetrans Is Nothing And Not locpointXYZ Is Nothing Then
-                            locpointXYZ = linkinstancetrans.OfPoint(locpointXYZ)
+                            locpointXYZ = linkinstancetrans.Inverse.OfPoint(locpointXYZ)
                         End If
 
                         'Try to get the Room using location values
