@@ -428,8 +428,9 @@ Partial Public Class PLink
         ' is listed.
         If SelectedElementMap.SourceParameterSet IsNot Nothing AndAlso SelectedElementMap.SourceParameterSet <> "" Then
             Dim ParamSetAndElem2() As String = SelectedElementMap.SourceParameterSet.Split(CChar("-"))
-            If Me.CurrentParamSetComboBox.Text <> ParamSetAndElem2(0) And Me.CurrentParamSetComboBox.Items.Contains(ParamSetAndElem2(0)) Then
-                Me.CurrentParamSetComboBox.Text = ParamSetAndElem2(0)
+            Dim ParamSetName As String = If(SelectedElementMap.SourceParameterSet.LastIndexOf("-"c) >= 0, SelectedElementMap.SourceParameterSet.Substring(0, SelectedElementMap.SourceParameterSet.LastIndexOf("-"c)), ParamSetAndElem2(0))
+            If Me.CurrentParamSetComboBox.Text <> ParamSetName And Me.CurrentParamSetComboBox.Items.Contains(ParamSetName) Then
+                Me.CurrentParamSetComboBox.Text = ParamSetName
             End If
         End If
 
@@ -528,8 +529,9 @@ Partial Public Class PLink
 
         Dim GenTools As New GeneralTools
 
+        If UseParameterSet Is Nothing Then UseParameterSet = ""
         Dim UseElem1OrElem2 As String() = UseParameterSet.Split(CChar("-"))
-        Dim UseElem1OrElem2String As String = UseElem1OrElem2(0)
+        Dim UseElem1OrElem2String As String = If(UseParameterSet.LastIndexOf("-"c) >= 0, UseParameterSet.Substring(0, UseParameterSet.LastIndexOf("-"c)), UseElem1OrElem2(0))
 
         Dim UpdatedParameterValuePairsToUse As New List(Of ParameterMap)
 
@@ -566,8 +568,9 @@ Partial Public Class PLink
 
         Dim GenTools As New GeneralTools
         Dim StatusCommand As String = ""
+        If UseParameterSet Is Nothing Then UseParameterSet = ""
         Dim UseElem1OrElem2 As String() = UseParameterSet.Split(CChar("-"))
-        Dim UseElem1OrElem2String As String = UseElem1OrElem2(0)
+        Dim UseElem1OrElem2String As String = If(UseParameterSet.LastIndexOf("-"c) >= 0, UseParameterSet.Substring(0, UseParameterSet.LastIndexOf("-"c)), UseElem1OrElem2(0))
 
         For Each ParMapToME In ParameterValuePairsToUse
 

@@ -535,11 +535,11 @@ Partial Public Class PLink
             Dim ParamNameElement1 As String = ""
             Dim ParamNameElement2 As String = ""
             If Not em.SourceParameterSet Is Nothing Then
-                ' Only the text before the first "-" names the parameter map set, e.g.
+                ' Only the text before the last "-" names the parameter map set, e.g.
                 ' "Walls-[Element2]" gives "Walls". An empty name skips all highlighting for this
                 ' element map, while its row stays in the grid.
                 Dim ParameterMapParsed() As String = em.SourceParameterSet.Split("-"c)
-                ShowParamText = ParameterMapParsed(0)
+                ShowParamText = If(em.SourceParameterSet.LastIndexOf("-"c) >= 0, em.SourceParameterSet.Substring(0, em.SourceParameterSet.LastIndexOf("-"c)), ParameterMapParsed(0))
                 If ShowParamText = "" Then Continue For
                 If Not em.ShowParameters.Contains("+") Then 'these are combined comma delmited parameters
                     'just do the singles

@@ -270,7 +270,7 @@ Public Class PlinkUpdater
                             ElementLinkToAdd.ShowParameters = "-"
                             ' The set name is stored with a side tag, for example
                             ' "Fire-[Element1]" on the source and "Fire-[Element2]" on the
-                            ' destination. During a push, the text before the first hyphen picks
+                            ' destination. During a push, the text before the last hyphen picks
                             ' the parameter maps and the tag picks which parameter-name column to
                             ' use.
                             If Rule.ParameterSet <> "" Then
@@ -525,12 +525,12 @@ Public Class PlinkUpdater
     Private Function FillParameterValuePairsFromElement(ByVal SourceElement As Element, ByVal SourceDocument As Document, ByVal SourceParameterValuePairsToModify As List(Of ParameterMap), ByVal UseParameterSet As String) As List(Of ParameterMap)
 
         Dim GT As New GeneralTools()
-        ' The set name is the text before the first hyphen. For example, "Fire-[Element2]" gives
-        ' "Fire" and selects Element2ParameterName, while "Fire-Rated-[Element1]" gives only
-        ' "Fire".
+        ' The set name is the text before the last hyphen. For example, "Fire-[Element2]" gives
+        ' "Fire" and selects Element2ParameterName, while "Fire-Rated-[Element1]" gives
+        ' "Fire-Rated".
         If UseParameterSet Is Nothing Then UseParameterSet = ""
         Dim tempparts As String() = UseParameterSet.Split(New Char() {"-"c})
-        Dim ParamSet As String = tempparts(0)
+        Dim ParamSet As String = If(UseParameterSet.LastIndexOf("-"c) >= 0, UseParameterSet.Substring(0, UseParameterSet.LastIndexOf("-"c)), tempparts(0))
         Dim NewParameterMapList As New List(Of ParameterMap)
         Dim UseParam As String
         For Each MyMap As ParameterMap In SourceParameterValuePairsToModify
@@ -558,7 +558,7 @@ Public Class PlinkUpdater
         Dim GT As New GeneralTools()
         If UseParameterSet Is Nothing Then UseParameterSet = ""
         Dim tempparts As String() = UseParameterSet.Split(New Char() {"-"c})
-        Dim ParamSet As String = tempparts(0)
+        Dim ParamSet As String = If(UseParameterSet.LastIndexOf("-"c) >= 0, UseParameterSet.Substring(0, UseParameterSet.LastIndexOf("-"c)), tempparts(0))
         Dim AllTransfersSuccessful As Boolean = True
         Dim UseParam As String
         Dim WasSuccess As String
