@@ -114,6 +114,7 @@ Partial Public Class PLink
                 Dim MyUpdater As PlinkUpdater = New PlinkUpdater(MyApp.ActiveAddInId)
                 UpdaterRegistry.RegisterUpdater(MyUpdater, True)
                 UpdateTriggerForUpdater(MyUpdater.GetUpdaterId, True)
+                RemoveHandler MyApp.Application.DocumentChanged, AddressOf ApplicationEvent_DocumentChanged_Handler
                 AddHandler MyApp.Application.DocumentChanged, AddressOf ApplicationEvent_DocumentChanged_Handler
 
                 ToggleAutoUpdatesButton.Text = "Disable Auto-Updates"
