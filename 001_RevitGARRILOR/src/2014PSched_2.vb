@@ -64,7 +64,7 @@ Partial Public Class PSched2
         ' Rereads only when the path changed. Otherwise the cached list is reused, and earlier
         ' unsaved edits stay in it.
         If LastReadTemplateFile <> MyTemplatesFilePath Then
-            If MyTemplatesFilePath.EndsWith("xlsx") Then
+            If MyTemplatesFilePath.EndsWith("xlsx", StringComparison.OrdinalIgnoreCase) Then
                 ReadExcelTemplateToArray()
             Else
                 ReadTextTemplateToArray()

@@ -681,7 +681,7 @@ Partial Public Class PSched2
         FileRoutines.WriteorCreateValueAndIni(IniFileName, "ParameterSchedulerTemplatePath", MyTemplatesFilePath)
 
         If Me.ScheduleTemplatesRadioButton.Checked Then
-            If MyTemplatesFilePath.EndsWith("xlsx") Then
+            If MyTemplatesFilePath.EndsWith("xlsx", StringComparison.OrdinalIgnoreCase) Then
                 ReadExcelTemplateToArray()
             Else
                 ReadTextTemplateToArray()
@@ -703,7 +703,7 @@ Partial Public Class PSched2
         ' works on this file's templates and does not write another file's templates into it.
         If LastReadTemplateFile <> MyTemplatesFilePath Then
 
-            If MyTemplatesFilePath.EndsWith("xlsx") Then
+            If MyTemplatesFilePath.EndsWith("xlsx", StringComparison.OrdinalIgnoreCase) Then
                 ReadExcelTemplateToArray()
             Else
                 ReadTextTemplateToArray()

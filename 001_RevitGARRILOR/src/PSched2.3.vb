@@ -82,7 +82,7 @@ Partial Public Class PSched2
         ' An .xlsx path is kept unless a .rfps file with the same base name exists; for example
         ' "C:\T\Templates.xlsx" loses its last 5 characters and becomes "C:\T\Templates.rfps",
         ' which is then stored in the settings file.
-        If MyTemplatesFilePath.EndsWith(".xlsx") Then
+        If MyTemplatesFilePath.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
             'need to test for .rfps file before going all the way; if we see it has been upgraded, we'll use .rfps afterwards
             Dim TestPath As String = MyTemplatesFilePath.Substring(0, MyTemplatesFilePath.Length - 5) & ".rfps"
             If File.Exists(TestPath) Then
