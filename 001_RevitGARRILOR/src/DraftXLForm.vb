@@ -30,10 +30,10 @@ Partial Public Class DraftXL
     Private Sub BrowseDXFButton_Click(sender As System.Object, e As System.EventArgs) Handles BrowseDXFButton.Click
         Dim DirectoryString As String
 
-        ' For a workshared model, the dialog's starting location comes from the central model's
+        ' For a workshared model, the dialog starts in the folder of the central model's
         ' user-visible path. Otherwise the starting directory is left unset.
         If Not (MyDoc.GetWorksharingCentralModelPath Is Nothing) Then
-            DirectoryString = ModelPathUtils.ConvertModelPathToUserVisiblePath(MyDoc.GetWorksharingCentralModelPath)
+            DirectoryString = IO.Path.GetDirectoryName(ModelPathUtils.ConvertModelPathToUserVisiblePath(MyDoc.GetWorksharingCentralModelPath))
         End If
         Dim saveFileDialog1 As New System.Windows.Forms.SaveFileDialog()
         saveFileDialog1.InitialDirectory = DirectoryString
