@@ -106,6 +106,7 @@ Public Class UpdateRaytraceMoveToClosestWall
         myParams(1) = message
         myParams(2) = elements
         myResult = CType(obj.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, obj, myParams), Result)
+        message = CStr(myParams(1))
         Return myResult
     End Function
 
@@ -139,6 +140,7 @@ Public Class UpdateRaytraceElementCreatorSub
         myParams(1) = message
         myParams(2) = elements
         myResult = CType(obj.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, obj, myParams), Result)
+        message = CStr(myParams(1))
         Return myResult
     End Function
 
@@ -373,6 +375,7 @@ Public Class UpdateRaytraceMoveDown
         myParams(1) = message
         myParams(2) = elements
         myResult = CType(obj.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, obj, myParams), Result)
+        message = CStr(myParams(1))
         Return myResult
     End Function
 
@@ -406,6 +409,7 @@ Public Class UpdateRaytraceMoveUp
         myParams(1) = message
         myParams(2) = elements
         myResult = CType(obj.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, obj, myParams), Result)
+        message = CStr(myParams(1))
         Return myResult
     End Function
 
@@ -538,6 +542,7 @@ Public Class UpdateTrainingSurvey
         myParams(1) = message
         myParams(2) = elements
         myResult = CType(obj.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, obj, myParams), Result)
+        message = CStr(myParams(1))
         Return myResult
     End Function
 

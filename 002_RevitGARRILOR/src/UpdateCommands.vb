@@ -8,14 +8,16 @@ Imports Autodesk.Revit.Attributes
 ''' pattern once). UpdateLicenseInfo opens the licence form itself.
 ''' </summary>
 Module BridgeHandOn
-    Function HandOn(ByVal cname As String, ByVal revit As ExternalCommandData, ByVal message As String, ByVal elements As ElementSet) As Result
+    Function HandOn(ByVal cname As String, ByVal revit As ExternalCommandData, ByRef message As String, ByVal elements As ElementSet) As Result
         Dim updtType As Integer = FileRoutines.GetInquiry()
         If updtType = 3 Then Return Nothing
         Dim myPath As String = GetType(CommonRoutines).Assembly.Location.Replace("2014Bridge.dll", "2014AddIns.dll")
         Dim cr As New CommonRoutines
         FileRoutines.GetFileUpdates(myPath, cr.GetNetworkPathForDll("2014AddIns.dll"))
         Dim obj = System.Reflection.Assembly.LoadFrom(myPath).CreateInstance(cname)
-        Return obj.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, obj, New Object() {revit, message, elements})
+        Dim args As Object() = {revit, message, elements}
+        HandOn = obj.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, obj, args)
+        message = CStr(args(1))
     End Function
 End Module
 
