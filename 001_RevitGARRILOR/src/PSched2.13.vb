@@ -129,6 +129,7 @@ Partial Public Class PSched2
     ''' </summary>
     Private Sub SelectedParamsDataGrid_CurrentCellDirtyStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SelectedParamsDataGrid.CurrentCellDirtyStateChanged
         Try
+            selected = SelectedParamsDataGrid.SelectedCells
             If selected.Count > 1 Then
                 Dim dgView As DataGridView
                 Dim dgCell As DataGridViewCell

@@ -23,6 +23,7 @@ Partial Public Class ProjectSetup
     Private Sub ViewsToCreateDataGrid_CurrentCellDirtyStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ViewsToCreateDataGrid.CurrentCellDirtyStateChanged
         Dim val, valrow, valcol As String
         Try
+            selected = ViewsToCreateDataGrid.SelectedCells
 
             ' With one cell or none selected, the grid's ordinary single-cell editing applies
             ' unchanged.

@@ -344,6 +344,7 @@ Partial Public Class ProjectSetup
     ''' </summary>
     Private Sub ManageViewsDataGridView_CurrentCellDirtyStateChanged(sender As Object, e As EventArgs) Handles ManageViewsDataGridView.CurrentCellDirtyStateChanged
         Try
+            selected = ManageViewsDataGridView.SelectedCells
 
             If selected.Count > 1 Then
                 Dim dgv As DataGridView = DirectCast(sender, DataGridView)
@@ -447,6 +448,7 @@ Partial Public Class ProjectSetup
     ''' </summary>
     Private Sub ManageSheetsDataGridView_CurrentCellDirtyStateChanged(sender As Object, e As EventArgs) Handles ManageSheetsDataGridView.CurrentCellDirtyStateChanged
         Try
+            selectedSheetcells = ManageSheetsDataGridView.SelectedCells
 
             If selectedSheetcells.Count > 1 Then
                 Dim dgv As DataGridView = DirectCast(sender, DataGridView)
