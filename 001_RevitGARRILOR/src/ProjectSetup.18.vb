@@ -198,8 +198,11 @@ FinishedChangingValues:
         ' See if there is at least one item selected
         If ManageSheetsDataGridView.SelectedCells.Count > 0 Then
 
-            ' Selecting several cells in the same row visits that row once for each cell.
+            ' Selecting several cells in the same row still visits that row once.
+            Dim DoneRows As New List(Of Integer)
             For Each Cell As DataGridViewCell In ManageSheetsDataGridView.SelectedCells
+                If DoneRows.Contains(Cell.RowIndex) Then Continue For
+                DoneRows.Add(Cell.RowIndex)
                 Dim newval As String = ""
 
                 ' Get Current Value
@@ -218,10 +221,11 @@ FinishedChangingValues:
 
         Else
             MsgBox("Select multiple sheets above first by click-and-drag, CTRL key, or SHIFT key.", , "No Sheets Selected")
+            Exit Sub
         End If
 
         ' Fewer than two selected cells brings up a warning that the replace may have covered
-        ' only one row. With nothing selected, both this message and the one above appear.
+        ' only one row.
         If ManageSheetsDataGridView.SelectedCells.Count < 2 Then
             MsgBox("Select additional rows above to include them in Find/Replace." &
                    vbCrLf & vbCrLf &
