@@ -30,7 +30,7 @@ Public Class ProjectSetupTests
                  <element id="3" class="ProjectInfo" category="OST_ProjectInformation"><param name="Project Name" type="String" value="Mech"/></element>
                  <element id="40" class="RevitLinkType" name="Arch.rvt" category="OST_RvtLinks" file="arch.xml">
                      <param name="Room Bounding" type="Integer" bip="WALL_ATTR_ROOM_BOUNDING" value="0"/></element>
-                 <element id="41" class="RevitLinkInstance" category="OST_RvtLinks" type="40" point="100,0,0"/>
+                 <element id="41" class="RevitLinkInstance" name="Arch.rvt : 1" category="OST_RvtLinks" type="40" point="100,0,0"/>
                  <dialog/>
                  <dialog set="IsRoomBoundingComboBox=True" button="BatchCopyFromLinkedButton"/>
                  <dialog/>
@@ -44,6 +44,15 @@ Public Class ProjectSetupTests
         Assert.Contains("changed: ProjectInfo 3 """" parameter Project Name: Mech -> Tower", lines)   ' replaced, not a second one
         Assert.Equal("Office", space.@name)
         Assert.Equal("105,5,0", space.@point)
+        ' Refresh Space Names looks the space's host point up in the link moved by 100 feet.
+        Dim again = XElement.Load(host)
+        Dim name = Function(m As XElement) m.<element>.Single(Function(e) e.@class = "Space").<param>.Single(Function(p) p.@name = "Name")
+        name(again).@value = "X" : name(again).Parent.@name = "X"
+        again.<dialog>.Remove()
+        again.Add(<dialog/>, <dialog button="UpdateSpaceNamesButton"/>, <dialog/>)
+        again.Save(host)
+        RevitHost.Host.Run(host, "2014AddIns.dll", "Revit.GARRILOR.CreateViewsAndSheets", "DLRUD")
+        Assert.Equal("Office", name(XElement.Load(host)).@value)
     End Sub
 
     ' A model with two levels, plan/ceiling/drafting view types and a title block; the form on it, dialogs closed as they come.
