@@ -74,6 +74,20 @@ Public Class BridgeTests
         End If
     End Sub
 
+    ' A command's failure message comes back through the bridge: Free Move's second pick is an object, not a point.
+    <Fact> Public Sub BridgeHandsTheCommandsFailureMessageBack()
+        Directory.CreateDirectory(Dir)
+        Dim file = Path.Combine(Dir, "FreeMove.xml")
+        Call <model title="Tower" activeView="10" selection="20">
+                 <element id="2" class="Level" name="Level 1" elevation="0"/>
+                 <element id="10" class="ViewPlan" name="Level 1" viewType="FloorPlan" level="2"/>
+                 <element id="20" class="Wall" name="Basic Wall" level="2" curve="0,0,0 40,0,0"/>
+                 <pick kind="point" xyz="0,0,0"/><pick kind="object" id="20"/>
+                 <dialog/>
+             </model>.Save(file)
+        Assert.Contains("Result: Failed (The next scripted pick is a object", String.Join(vbLf, RevitHost.Host.Run(file, "2014Bridge.dll", "Revit.GARRILOR.UpdateFreeMove")))
+    End Sub
+
     <Fact> Public Sub StatusIsTrialWhileTheTrialRuns()
         Assert.Equal(2, Status())
         Assert.Equal(2, Status())
