@@ -51,6 +51,14 @@ Public Class ParameterXfmrTests
         Assert.Equal({"X1", "X1", "X1"}, {Mark(result, "30"), Mark(result, "31"), Mark(result, "32")})
     End Sub
 
+    ' Find ignores case, and so does the replace it leads to.
+    <Fact>
+    Sub FindReplaceIgnoresCase()
+        Dim result = Run(<dialog button="Modify Parameters" set="TabControl1=TabPage2;textbox_byname=Comments;CheckBox_FindReplace=true;RadioButton_value=true;textbox_value=FIRE;TextBox_replace=smoke;RadioButton_InstanceOnly=true"/>)
+        Dim comments = Function(id As String) result.Elements("element").First(Function(e) e.@id = id).Elements("param").First(Function(p) p.@name = "Comments").@value
+        Assert.Equal({"smoke rated", "plain", "smoke exit"}, {comments("30"), comments("31"), comments("32")})
+    End Sub
+
     <Fact>
     Sub TypeOnlyWritesEveryType()
         Dim result = Run(<dialog button="Modify Parameters" set="TabControl1=TabPage2;textbox_byname=Type Mark;RadioButton_value=true;textbox_value=LX;RadioButton_TypeOnly=true"/>)
