@@ -331,10 +331,10 @@ TryAgain:
             Exit Sub
         End If
 
-        ' The .xlsx path is kept for the backup and delete steps. For example, "C:\T\Sched.xlsx"
+        ' The workbook's path is kept for the backup and delete steps. For example, "C:\T\Sched.xlsx"
         ' becomes "C:\T\Sched.rfps" as the new active path.
         Dim tempStr2 As String = MyTemplatesFilePath
-        MyTemplatesFilePath = MyTemplatesFilePath.Substring(0, MyTemplatesFilePath.Length - 5) & ".rfps"
+        MyTemplatesFilePath = System.IO.Path.ChangeExtension(MyTemplatesFilePath, ".rfps")
 
 
         ' The flag is lowered so that handlers guarded by it do not react while the new path is
@@ -351,9 +351,9 @@ TryAgain:
         ' Stores the .rfps path under the ParameterSchedulerTemplatePath key in RFSettings.ini.
         FileRoutines.WriteorCreateValueAndIni(SettingsFileName, "ParameterSchedulerTemplatePath", MyTemplatesFilePath)
 
-        ' The spreadsheet is copied to "<name>_Backup.xlsx" before it is deleted. A failed delete
+        ' The spreadsheet is copied to "<name>_Backup.<its extension>" before it is deleted. A failed delete
         ' is ignored, so the original may remain.
-        System.IO.File.Copy(tempStr2, tempStr2.Substring(0, tempStr2.Length - 5) & "_Backup.xlsx", True)
+        System.IO.File.Copy(tempStr2, System.IO.Path.ChangeExtension(tempStr2, Nothing) & "_Backup" & System.IO.Path.GetExtension(tempStr2), True)
         Try
             System.IO.File.Delete(tempStr2)
         Catch ex As Exception
