@@ -92,9 +92,9 @@ Partial Public Class PSched2
         Dim myLevelDBResult As System.Windows.Forms.DialogResult = MyDialogBox.ShowDialog
         If myLevelDBResult = Windows.Forms.DialogResult.OK Then
             Try
-                ' Overwrite is True, so an existing file at the chosen path is replaced. Any copy
-                ' failure, including an empty source path, reaches the Catch and is reported
-                ' rather than thrown.
+                ' Overwrite is True, so an existing file at the chosen path is replaced. An empty
+                ' template path falls back to the default templates file. Any copy failure reaches
+                ' the Catch and is reported rather than thrown.
                 System.IO.File.Copy(If(MyTemplatesFilePath <> "", MyTemplatesFilePath, RFToolsFilesPath & "ParameterSchedulerTemplates.rfps"), MyDialogBox.FileName, True)
                 MsgBox("Finished saving file to '" & MyDialogBox.FileName & "'")
             Catch ex As Exception

@@ -331,7 +331,7 @@ Partial Public Class PSched2
     ''' <param name="ApplyToCategory">Category to bind the parameters to</param>
     Private Sub SetProjectDocumentParametersForCategory(ByVal MyDoc As Document, ByVal ApplyToCategory As Category)
         'start the transaction
-        Dim t As New Transaction(MyDoc, "Project Category Parameters")
+        Using t As New Transaction(MyDoc, "Project Category Parameters")
         ' Same flow as SetProjectDocumentParameters, but every selected parameter is bound to the
         ' one category passed in and no category dialog is shown.
         t.Start()
@@ -395,6 +395,7 @@ Partial Public Class PSched2
 
         ' Commits after the user's shared parameter file has been put back.
         t.Commit()
+        End Using
     End Sub
 
     ''' <summary>
@@ -411,9 +412,9 @@ Partial Public Class PSched2
         End If
 
         'Start Transaction for making parameters in family
-        Dim t As New Transaction(MyDoc, "Parameter Scheduler")
+        Using t As New Transaction(MyDoc, "Parameter Scheduler")
         ' Every removal, replacement and addition below belongs to this transaction; it is rolled
-        ' back only when the transfer file cannot be found.
+        ' back when the transfer file cannot be found or a step throws.
         t.Start()
 
         'Make sure family has at least one new type if no types are defined:
@@ -741,6 +742,7 @@ NextParameter:
         ' Changes already made are committed after the user's shared parameter file has been
         ' restored, even when some parameters failed or were not found.
         t.Commit()
+        End Using
 
     End Sub
 End Class
