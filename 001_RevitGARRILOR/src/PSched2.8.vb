@@ -342,7 +342,8 @@ Partial Public Class PSched2
 
         'Create temp shared parameter file with my stuff.
         Dim TempParamFile As String
-        TempParamFile = System.IO.Path.GetTempFileName & ".txt"
+        Dim TempBaseFile As String = System.IO.Path.GetTempFileName
+        TempParamFile = TempBaseFile & ".txt"
         ' As in the project method, the ".txt" path is a separate empty file created so it can
         ' become Revit's shared parameter file.
         Using fs As IO.FileStream = IO.File.Create(TempParamFile)
@@ -395,6 +396,11 @@ Partial Public Class PSched2
 
         ' Commits after the user's shared parameter file has been put back.
         t.Commit()
+        Try
+            IO.File.Delete(TempParamFile)
+            IO.File.Delete(TempBaseFile)
+        Catch exDeleteTemp As Exception
+        End Try
         End Using
     End Sub
 
