@@ -17,7 +17,7 @@ Public Class RaytraceTests
         Directory.CreateDirectory(Dir)
         Dim win = Function(id As Integer, p As String) <element id=<%= id %> class="FamilyInstance" category="OST_Windows" type="81" point=<%= p %>>
                                                            <param name="Height" type="Double" value="5"/><param name="Width" type="Double" value="3"/></element>
-        Dim link = <model title="Arch" path="/proj/Arch.rvt">
+        Dim link = <model title="Arch.rvt" path="/proj/Arch.rvt">
                        <element id="12" class="View3D" name="{3D}" category="OST_Views"/>
                        <element id="80" class="Family" name="Fixed"/>
                        <element id="81" class="FamilySymbol" name="36x48" family="80" category="OST_Windows"/>
@@ -104,7 +104,7 @@ Public Class RaytraceTests
 
     <Fact> Sub RoomTaggerTagsTheLinkedRooms()
         Run("RoomTagger", <dialog button="OK" set="DocumentListBox=Arch.rvt"/>)
-        Assert.Equal("92@15,15,0", Points("RoomTag"))
+        Assert.Equal("92@20,15,0", Points("RoomTag"))
         Assert.Equal("85", Saved.<element>.Single(Function(e) e.@class = "RoomTag").@room)
     End Sub
 End Class
