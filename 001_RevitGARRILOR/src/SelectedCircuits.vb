@@ -77,6 +77,7 @@ Public Class SelectedCircuits
                 Dim fi As FamilyInstance = TryCast(elem, FamilyInstance)
 
                 Dim mepmodel As MEPModel = fi.MEPModel
+                If mepmodel Is Nothing Then Continue For
 
                 Dim esysset As ElectricalSystemSet = mepmodel.ElectricalSystems
 
@@ -202,6 +203,7 @@ Public Class SelectedCircuits
                 Dim fi As FamilyInstance = TryCast(elem, FamilyInstance)
 
                 Dim mepmodel As MEPModel = fi.MEPModel
+                If mepmodel Is Nothing Then Continue For
 
                 Dim esysset As ElectricalSystemSet = mepmodel.ElectricalSystems
 

@@ -199,7 +199,7 @@ Partial Public Class ViewAndSheetCreatorWEditor
                     Dim aViewFamSymbCollector As FilteredElementCollector, aViewFamSymbCollection As ICollection(Of Element)
                     aViewFamSymbCollector = New FilteredElementCollector(MyDoc)
                     aViewFamSymbCollection = aViewFamSymbCollector.OfClass(GetType(ViewFamilyType)).ToElements
-                    Dim ViewFamTypeToUse As ViewFamilyType
+                    Dim ViewFamTypeToUse As ViewFamilyType = Nothing
                     For Each elem2 As Element In aViewFamSymbCollection
                         Dim ThisVFS As ViewFamilyType
                         ThisVFS = TryCast(elem2, ViewFamilyType)
