@@ -66,7 +66,7 @@ Module DXF2KFunctions
         Return L
     End Function
 
-    ''' <summary>An MTEXT, its arguments as DraftXL's MText commands hold them (DraftXL.6): text size, box width,
+    ''' <summary>An MTEXT, its arguments as DraftXL's MText commands hold them (DraftXL.ExcelRange.vb): text size, box width,
     ''' attachment 1-9 (top/middle/bottom by left/centre/right, as DXF numbers them) and orientation in degrees.</summary>
     Public Function DXF2KMText(ByVal X As Double, ByVal Y As Double, ByVal TextSize As Double, ByVal BoxWidth As Double,
                                ByVal Attachment As Integer, ByVal Orientation As Double, ByVal Text As String, ByVal Handle As Long) As List(Of String)
