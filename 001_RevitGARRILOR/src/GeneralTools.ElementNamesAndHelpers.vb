@@ -2,7 +2,7 @@ Imports Autodesk.Revit.DB
 Imports Autodesk.Revit.DB.Electrical
 
 ' Members that GeneralTools and its callers call on it, written from their fullest copies elsewhere
-' (ParameterXfmrForm.5/.7/.13/.20, PSched2.DocumentAndSPFileParameters.vb) and from the inline registry code of ReferenceDB.
+' (ParameterXfmrForm.ValueChangerAndElementNames.vb, .ParameterListAndConversions.vb, .ParameterStats.vb, .Purge.vb, PSched2.DocumentAndSPFileParameters.vb) and from the inline registry code of ReferenceDB.
 Partial Public Class GeneralTools
 
     Public Function GetTypeStringFromElement(ByVal ElementToProcess As Element, ByVal MyDoc As Document) As String
