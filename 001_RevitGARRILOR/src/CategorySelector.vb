@@ -1,7 +1,7 @@
 Imports Autodesk.Revit.DB
 Imports Autodesk.Revit.UI
 
-' issue 9: the category picker that PSched2.ApplyParameters.vb (AddToProjectButton) calls: the document's categories with
+' The category picker that PSched2.ApplyParameters.vb (AddToProjectButton) calls: the document's categories with
 ' check boxes; OK hands the checked ones back in SelectedCategories.
 Public Class CategorySelector
     Inherits System.Windows.Forms.Form

@@ -1,7 +1,7 @@
 Imports Autodesk.Revit.DB
 Imports Autodesk.Revit.UI.Selection
 
-' issue 9: handlers of the controls that had none, built from the form's own methods.
+' Handlers of the controls that had none, built from the form's own methods.
 Partial Public Class PSched2
     Inherits System.Windows.Forms.Form
 

@@ -17,7 +17,7 @@ Imports System.Windows.Forms
 Partial Public Class PSched2
     Inherits System.Windows.Forms.Form
 
-#If False Then ' issue 9: these fields stand in PSched2.vb and PSched2.ConstructorAndParamList.vb
+#If False Then ' These fields stand in PSched2.vb and PSched2.ConstructorAndParamList.vb
     ''' <summary>
     ''' Revit UI application whose Application.SharedParametersFilename is temporarily redirected
     ''' when a shared parameter file is read.

@@ -1,5 +1,5 @@
 ''' <summary>
-''' The handlers of the controls the designer leaves unjoined (issue 13): the parameter filter
+''' The handlers of the controls the designer leaves unjoined: the parameter filter
 ''' button, the value/sequence choice and the sequence options that show what they govern, and
 ''' the name choice that sets how the parameter box completes what is typed.
 ''' </summary>

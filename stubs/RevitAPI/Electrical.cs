@@ -308,5 +308,5 @@ namespace Autodesk.Revit.DB
         public LogicalOrFilter(ElementFilter a, ElementFilter b) { this.a = a; this.b = b; }
         internal override bool Passes(Element e) { return a.Passes(e) || b.Passes(e); }
     }
-    // View.Scale, Document.Create and Creation.Document's constructor: one copy, in Drafting.cs (issue 11).
+    // View.Scale, Document.Create and Creation.Document's constructor: one copy, in Drafting.cs.
 }

@@ -4,7 +4,7 @@ Imports Autodesk.Revit.DB
 Imports Microsoft.Win32
 Imports Xunit
 
-' The 2014AddIns (001) jobs of issue 4, each run from the host example on a model file written here, and the
+' The 2014AddIns (001) jobs, each run from the host example on a model file written here, and the
 ' GeneralTools rules they rest on.
 Public Class AddInsTests
     Shared ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "addins-" & Guid.NewGuid().ToString("N"))

@@ -6,7 +6,7 @@ Imports Autodesk.Revit.UI
 Imports Revit.GARRILOR
 Imports Xunit
 
-' Parameter Linker (issue 10): links made from the host example, pushes, Auto-Sync and the maps file.
+' Parameter Linker: links made from the host example, pushes, Auto-Sync and the maps file.
 Public Class PLinkTests
     ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "plink-" & Guid.NewGuid().ToString("N"))
     ReadOnly Maps As String = Path.Combine(Dir, "ParameterLinkerMaps_Host.txt")

@@ -5,7 +5,7 @@ Imports Autodesk.Revit.DB
 Imports Autodesk.Revit.UI
 Imports Xunit
 
-' Issue 9: Parameter Scheduler (PSched2) jobs through the form's own controls and methods, on a project with two
+' Parameter Scheduler (PSched2) jobs through the form's own controls and methods, on a project with two
 ' lighting families, one of which lacks the schedule's shared parameters.
 Public Class ParamSchedulerTests
     Const G1 = "0c4f7a10-1111-4c1e-9d55-3e6a2c7f0a01", G2 = "0c4f7a10-2222-4c1e-9d55-3e6a2c7f0a02"

@@ -7,7 +7,7 @@ Imports Autodesk.Revit.UI
 Imports ClosedXML.Excel
 Imports Xunit
 
-' Parameter Transformer (issue 13): from the host through the bridge (Updateparametermodifier) to
+' Parameter Transformer: from the host through the bridge (Updateparametermodifier) to
 ' 2014ParameterXfmr.dll, on the example model; the form's controls are scripted by <dialog> entries.
 Public Class ParameterXfmrTests
     Function Run(answer As XElement) As XElement

@@ -6,7 +6,7 @@ Imports Autodesk.Revit.DB
 Imports Autodesk.Revit.UI
 Imports Xunit
 
-' Project Setup (issue 12) from the host example: the link's rooms become spaces, title blocks come from the link.
+' Project Setup from the host example: the link's rooms become spaces, title blocks come from the link.
 Public Class ProjectSetupTests
     Implements IDisposable
     Shared ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "ps-" & Guid.NewGuid().ToString("N"))

@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Xml.Linq
 Imports Xunit
 
-' The ray cast tools, Free Move and RoomTagger (issue 7), run from the host example: a room 40x30 ft walled
+' The ray cast tools, Free Move and RoomTagger, run from the host example: a room 40x30 ft walled
 ' in, a slab below and a ceiling at 9 ft, two fixtures at 4 ft, a space, and a linked model (placed 5 ft east)
 ' with two windows and a room.
 Public Class RaytraceTests

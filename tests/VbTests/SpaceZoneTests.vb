@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Xml.Linq
 Imports Xunit
 
-' Space And Zone Tools, Families, AHU wizard and the family parameter fixer (issue 8), from the host example on the
+' Space And Zone Tools, Families, AHU wizard and the family parameter fixer, from the host example on the
 ' model files in Models/ (a project linking an architect's model with two rooms).
 Public Class SpaceZoneTests
     Shared ReadOnly Models As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "tests", "VbTests", "Models")
