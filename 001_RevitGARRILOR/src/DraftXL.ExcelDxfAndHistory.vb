@@ -395,9 +395,9 @@ StartProcess:
         temp8 = DF.Input9 'transparency
         temp10 = DF.Input10 'rotation
 
-        ' The Y passed is Input2 minus Input4, the height, and Input3 is passed as the width. For
-        ' example, Y 10 with Input4 3 gives 7.
-        DX2K.AddRange(DXF2KFunctions.DxfCell2K(temp1, temp2 - temp4, temp3, temp4, temp5, temp6, temp9, temp7, temp8, temp10, tnum))
+        ' The Y passed is Input2 minus Input3, the height (Input3 holds the cell's height, Input4 its
+        ' width). For example, Y 10 with Input3 3 gives 7.
+        DX2K.AddRange(DXF2KFunctions.DxfCell2K(temp1, temp2 - temp3, temp3, temp4, temp5, temp6, temp9, temp7, temp8, temp10, tnum))
         tnum += 4
 
       ElseIf DF.TypeName = "Line" Then

@@ -50,9 +50,10 @@ Partial Public Class DraftXL
                     Next
 
                     ' When no name matched, an error is shown, screen updating and window
-                    ' visibility are still restored, and the empty list is returned.
+                    ' visibility are still restored, and Nothing is returned so nothing is drawn.
                     If ExcelNamedRange Is Nothing Then
                         MsgBox("Error reading range " & Range)
+                        listOfDrawingCommands = Nothing
                     Else
                         listOfDrawingCommands = GetDrawingCommandsFromExcelRange(ExcelNamedRange)
                     End If

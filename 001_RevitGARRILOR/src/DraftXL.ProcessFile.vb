@@ -320,6 +320,7 @@ Partial Public Class DraftXL
                 ' The named-range reader receives the whole record and works out the range from
                 ' its Range key.
                 CloseExcelWithoutSave()
+                If MyDrawingCommandList Is Nothing Then Exit Sub
             End If
 
 
