@@ -340,7 +340,7 @@ Partial Public Class GeneralTools
                             ' Set only when a link instance whose name starts with the linked
                             ' document's title is found. Otherwise the element's point is used
                             ' untransformed.
-                            Dim MyTransform As Autodesk.Revit.DB.Transform
+                            Dim MyTransform As Autodesk.Revit.DB.Transform = Nothing
 
                             'get links
                             Dim fec As New FilteredElementCollector(MyDoc)
