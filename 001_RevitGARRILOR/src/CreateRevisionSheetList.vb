@@ -112,13 +112,14 @@ Public Class CreateRevisionSheetList
             'handling for sheets
             Try
                 ' The sheet is parsed from the workset name. For example, View "Sheet: A101 -
-                ' First Floor" has its dash at index 18, giving number Substring(13, 4) =
+                ' First Floor" has its " - " dash at index 18, giving number Substring(13, 4) =
                 ' "A101" and name Substring(20, 11) = "First Floor", with the closing quote
-                ' dropped. If no workset matched, or there is no dash, the call throws and the
-                ' catch leaves the sheet fields empty.
+                ' dropped; a dash inside the number, as in "E-101", is not taken for it. If no
+                ' workset matched, or there is no " - ", the call throws and the catch leaves the
+                ' sheet fields empty.
                 If ti.RevisionWorkset.StartsWith("View ""Sheet:") Then
-                    ti.RevisionSheetName = ti.RevisionWorkset.Substring(ti.RevisionWorkset.IndexOf("-") + 2, (ti.RevisionWorkset.Length) - (ti.RevisionWorkset.IndexOf("-")) - 3)
-                    ti.RevisionSheetNumber = ti.RevisionWorkset.Substring(13, (ti.RevisionWorkset.IndexOf("-")) - 14)
+                    ti.RevisionSheetName = ti.RevisionWorkset.Substring(ti.RevisionWorkset.IndexOf(" - ") + 3, (ti.RevisionWorkset.Length) - (ti.RevisionWorkset.IndexOf(" - ")) - 4)
+                    ti.RevisionSheetNumber = ti.RevisionWorkset.Substring(13, (ti.RevisionWorkset.IndexOf(" - ")) - 13)
                 Else
                     'handling for other view types                          
                     Dim vname As String = ti.RevisionWorkset.Substring(ti.RevisionWorkset.IndexOf(":") + 2, (ti.RevisionWorkset.Length) - (ti.RevisionWorkset.IndexOf(":")) - 3)
@@ -277,6 +278,8 @@ Public Class CreateRevisionSheetList
 
             'initialize and prepare excel spreadsheet
             InitializeExcel(FileName, True)
+            ' Cancel on the "Excel Not Ready" prompt leaves no worksheet to write to.
+            If mExcelWorksheet Is Nothing Then Return Autodesk.Revit.UI.Result.Cancelled
 
             'begin writing information to excel spreadsheet                
             Dim revisionData(revisionsList.Count - 1, 7) As String
