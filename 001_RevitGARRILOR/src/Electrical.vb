@@ -548,8 +548,8 @@ Public Class CktNameAndRating
         Dim myTrans As Autodesk.Revit.DB.Transaction = New Autodesk.Revit.DB.Transaction(doc, "Set Spare Name and Rating")
         myTrans.Start()
 
-        ' Yes sets every power circuit's rating to 20, No changes only circuits whose rating
-        ' rounds to 0, and Cancel rolls back.
+        ' Yes sets every spare power circuit's rating to 20, No changes only circuits whose
+        ' rating rounds to 0 (on Yes these too), and Cancel rolls back.
         Dim answer As DialogResult = MessageBox.Show("Update ALL Spare ratings?" & vbCrLf & vbCrLf & " Press 'No' to update only unassigned breaker ratings", _
                                              "Assign Spare Ratings", _
                                              MessageBoxButtons.YesNoCancel, _
@@ -570,7 +570,7 @@ Public Class CktNameAndRating
                 Dim rating As Double = 0
                 rating = ElecEquip.Rating
                 Dim ElecName As String = ElecEquip.LoadName
-                If answer = DialogResult.Yes Then
+                If answer = DialogResult.Yes AndAlso UCase(ElecName).TrimEnd("_"c) = "SPARE" Then
                     ElecEquip.Rating = 20
                 ElseIf Math.Round(rating, 0) = 0 Then
                     ElecEquip.Rating = 20
