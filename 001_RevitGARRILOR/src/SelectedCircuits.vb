@@ -98,9 +98,11 @@ Public Class SelectedCircuits
 
                         Try
 
-                            ' The whole selection is passed here, not just elem, so every selected
-                            ' member leaves this circuit at once.
-                            ElecSystem.RemoveFromCircuit(selElements)
+                            ' Only elem leaves this circuit: the other selected elements need not
+                            ' be on it.
+                            Dim one As New ElementSet
+                            one.Insert(elem)
+                            ElecSystem.RemoveFromCircuit(one)
 
                             ' Every wire in the document is collected again for each circuit being
                             ' left.

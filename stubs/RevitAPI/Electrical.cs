@@ -235,6 +235,7 @@ namespace Autodesk.Revit.DB.Electrical
         }
         public void RemoveFromCircuit(ElementSet components)
         {
+            if (components.Any(c => !MemberIds.Contains(c.Id.IntegerValue))) throw new ArgumentException("An element is not in the circuit.");
             MemberIds = MemberIds.Where(id => !components.Any(c => c.Id.IntegerValue == id)).ToList();
         }
         /// <summary>Adds the instances; False (nothing added) when one has no electrical connector.</summary>
