@@ -171,7 +171,7 @@ Public Class FamilyParamFixer
                     ' ProjectDoc. It is committed before ProjectDoc.Save.
                     Dim t As New Transaction(ProjectDoc, "LoadFamily")
                     t.Start()
-                    ProjectDoc.LoadFamily(MyOpeningDoc.PathName)
+                    ProjectDoc.LoadFamily(MyOpeningDoc.PathName, MyFamilyOption, Nothing)
                     t.Commit()
                     ProjectDoc.Save()
                     ' Opens the saved project file with the program associated with its extension.
@@ -848,13 +848,13 @@ Public Class FamilyParamFixer
     ''' and AllParametersFromExcel. Any failure shows its message and closes the dialog.
     ''' </summary>
     Private Sub FamilyParamFixer_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Dim xlApp As Microsoft.Office.Interop.Excel.Application = Nothing
         Try
             ' Constructors that received command data leave MyApp unset, so it is taken from the
             ' command data here.
             If AlreadyReceivedApp = False Then MyApp = RevitCommandData.Application
 
             ' Use excel file to get all available schedule types and parameter names and set them up
-            Dim xlApp As Microsoft.Office.Interop.Excel.Application
             xlApp = New Microsoft.Office.Interop.Excel.Application
 
             Dim xlWorksheet As Microsoft.Office.Interop.Excel.Worksheet = Nothing
@@ -903,12 +903,10 @@ Public Class FamilyParamFixer
                 ' The project is captured before the copy is opened, while it is still the active
                 ' document. It becomes the target of LoadFamily in the Set handler.
                 ProjectDoc = MyApp.ActiveUIDocument.Document
-                ' Opens the copied family with the program associated with .rfa. TopMost keeps the
-                ' dialog in front. MyOpeningDoc is then read from whichever document is active at
-                ' that moment.
-                Process.Start(NewFamilyName)
+                ' Opens the copied family in this Revit session. TopMost keeps the dialog in
+                ' front. MyOpeningDoc is the opened copy.
                 Me.TopMost = True
-                MyOpeningDoc = MyApp.ActiveUIDocument.Document
+                MyOpeningDoc = MyApp.Application.OpenDocumentFile(NewFamilyName)
             Else
                 '
                 ' procedure cycles through all files in folder and sub-folders.  If not in family editor, select a folder first
@@ -1021,6 +1019,9 @@ Public Class FamilyParamFixer
         Catch ex As Exception
             MsgBox(ex.Message)
             Me.Close()
+        Finally
+            ' Excel is quit on every early exit too (it is Nothing once quit above).
+            If xlApp IsNot Nothing Then xlApp.Quit()
         End Try
     End Sub
 

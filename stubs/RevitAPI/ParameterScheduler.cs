@@ -544,6 +544,16 @@ namespace Autodesk.Revit.DB
             return family;
         }
 
+        /// <summary>Loads a family file (a family document's model file) into this project through the load options.</summary>
+        public bool LoadFamily(string filename, IFamilyLoadOptions familyLoadOptions, out Family family)
+        {
+            CheckModifiable();
+            var familyDoc = Application.OpenDocumentFile(filename);
+            family = familyDoc.LoadFamily(this, familyLoadOptions);
+            familyDoc.Close(false);
+            return true;
+        }
+
         /// <summary>Saves the document to its file (the model-file XML).</summary>
         public void Save()
         {

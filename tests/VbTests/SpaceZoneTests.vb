@@ -20,8 +20,8 @@ Public Class SpaceZoneTests
         Environment.CurrentDirectory = dir
         Try
             If cls.EndsWith("2") Then ' FamilyParamScheduler2: its ini, and the parameter writer workbook on the "share"
-                Directory.CreateDirectory("C:/Revit/Common")
-                File.WriteAllText("C:/Revit/Common/FamilyPath.ini", vbCrLf)
+                Directory.CreateDirectory("C:/Revit/Common/ProcessedFamilies")
+                File.WriteAllText("C:/Revit/Common/FamilyPath.ini", String.Concat(files.Where(Function(f) f.EndsWith(".rfa")).Select(Function(f) Path.Combine(dir, f))) & vbCrLf)
                 Dim xl As New Microsoft.Office.Interop.Excel.Application
                 Dim wb = xl.Workbooks.Add()
                 wb.Worksheets(1).Name = "ScheduleList"
@@ -98,6 +98,9 @@ Public Class SpaceZoneTests
         Assert.Equal("Fans", fam.<familyType>.<value>.First(Function(v) v.@name = "ScheduleType |G|").@value)
         Assert.StartsWith(x.Elements("element").First(Function(e) e.@class = "ConnectorElement").@id & ":", params("Voltage |G|").@associated)
         Assert.Contains("Done Setting Parameters", x.<out>.Value)
+        ' The ini names a family file: its copy is opened, set and loaded over the project's family of that name.
+        x = Run("FanProject.xml", "FamilyParamScheduler2", "Fan.rfa")
+        Assert.Contains("Airflow |G|", x.Elements("element").First(Function(e) e.@class = "Family").<familyParameter>.Select(Function(f) f.@name))
     End Sub
 
     <Fact>
