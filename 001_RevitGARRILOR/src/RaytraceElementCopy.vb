@@ -286,16 +286,26 @@ Public Class RaytraceElementCopy
                     Dim uidoc As UIDocument = MyApp.ActiveUIDocument
                     Dim doc As Document = uidoc.Document
                     Dim acview As Autodesk.Revit.DB.View = doc.ActiveView
+                    ' A linked document's rooms are tagged through the link instance that shows it.
+                    Dim TagLink As RevitLinkInstance = Nothing
+                    For Each li As RevitLinkInstance In New FilteredElementCollector(doc).OfClass(GetType(RevitLinkInstance))
+                        If d.PathName <> doc.PathName AndAlso li.GetLinkDocument() IsNot Nothing AndAlso li.GetLinkDocument().PathName = d.PathName Then TagLink = li
+                    Next
                     ' Rooms without a point location, such as rooms that were never placed, are
                     ' skipped by the Continue For.
                     For Each e As Element In Rooms
                         Dim r As Architecture.Room = TryCast(e, Architecture.Room)
                         Dim roomLoc As LocationPoint = TryCast(r.Location, LocationPoint)
                         If roomLoc Is Nothing Then Continue For
-                        ' Only X and Y of the room point are used, since the tag is placed in the
-                        ' plane of the view.
-                        Dim UV As New UV(roomLoc.Point.X, roomLoc.Point.Y)
-                        Dim tag As RoomTag = doc.Create.NewRoomTag(r, UV, acview)
+                        ' Only X and Y of the room point (in host coordinates for a linked room)
+                        ' are used, since the tag is placed in the plane of the view.
+                        If TagLink Is Nothing Then
+                            Dim UV As New UV(roomLoc.Point.X, roomLoc.Point.Y)
+                            Dim tag As RoomTag = doc.Create.NewRoomTag(r, UV, acview)
+                        Else
+                            Dim HostPoint As XYZ = TagLink.GetTransform().OfPoint(roomLoc.Point)
+                            doc.Create.NewRoomTag(New LinkElementId(TagLink.Id, r.Id), New UV(HostPoint.X, HostPoint.Y), acview.Id)
+                        End If
 
                     Next
 
