@@ -436,17 +436,16 @@ Partial Public Class ParameterXfmrForm
                 End Try
             End If
             Try
-                ' Radius goes straight through ToString without ConvertFeetToProjectUnits, so it
-                ' stays in the API's internal length unit while the coordinates use display units.
-                ' In the circle example the radius column reads 2, not 609.6.
-                arc1Radius = geoArc.Radius.ToString
+                ' Radius is converted to display units like the coordinates. In the circle
+                ' example the radius column reads 609.6.
+                arc1Radius = ConvertFeetToProjectUnits(geoArc.Radius).ToString
             Catch ex As Exception
                 'not required input so moving to next data
             End Try
             Try
-                ' Length is also written without conversion. For a full circle of radius 2 it is
-                ' the whole circumference, 2 × π × 2 ≈ 12.566.
-                arc1Length = geoCurve.Length.ToString
+                ' Length is converted too. For a full circle of radius 2 it is the whole
+                ' circumference, 2 × π × 2 ≈ 12.566 feet, 3830.2 in millimetres.
+                arc1Length = ConvertFeetToProjectUnits(geoCurve.Length).ToString
             Catch ex As Exception
                 'not required input so moving to next data
             End Try
@@ -555,21 +554,19 @@ Partial Public Class ParameterXfmrForm
                 End Try
             End If
             Try
-                ' As in the arc branch, the length is the raw API value and is not converted to
-                ' display units.
-                ellipse1Length = geoCurve.Length.ToString
+                ' As in the arc branch, the length is converted to display units.
+                ellipse1Length = ConvertFeetToProjectUnits(geoCurve.Length).ToString
             Catch ex As Exception
                 'not required input so moving to next data
             End Try
             Try
-                ' RadiusX and RadiusY are written unconverted, in the same internal unit as the
-                ' arc radius.
-                ellipse1RadiusX = geoEllipse.RadiusX.ToString
+                ' RadiusX and RadiusY are converted like the arc radius.
+                ellipse1RadiusX = ConvertFeetToProjectUnits(geoEllipse.RadiusX).ToString
             Catch ex As Exception
                 'not required input so moving to next data
             End Try
             Try
-                ellipse1RadiusY = geoEllipse.RadiusY.ToString
+                ellipse1RadiusY = ConvertFeetToProjectUnits(geoEllipse.RadiusY).ToString
             Catch ex As Exception
                 'not required input so moving to next data
             End Try
