@@ -1041,7 +1041,7 @@ namespace Revit.GARRILOR
                 pathAndFile = "C:\\Revit\\Common\\FilePaths.ini";
                 if (File.Exists(pathAndFile))
                 {
-                    System.IO.File.WriteAllText(iniPath, Ribbon.Properties.Resources.RFTools);
+                    System.IO.File.WriteAllText("C:\\Revit\\Common\\RFTools.ini", Ribbon.Properties.Resources.RFTools);
 
 
 
